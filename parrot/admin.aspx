@@ -1,0 +1,1 @@
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="admin.aspx.vb" Inherits="parrot_admin" %>

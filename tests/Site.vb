@@ -1,0 +1,78 @@
+Imports System.Net
+Imports System.Net.Http
+Imports System.Text.RegularExpressions
+
+' A browser for the started site: cookies, GET, WebForms postbacks, and the site's SQLite data.
+Public Class Site
+    Public Shared ReadOnly BaseUrl As String = If(Environment.GetEnvironmentVariable("SITE_URL"), "http://127.0.0.1:8080/")
+    Public ReadOnly Cookies As New CookieContainer()
+    Private ReadOnly client As HttpClient
+    Public LastUrl As String
+
+    Public Sub New()
+        client = New HttpClient(New HttpClientHandler() With {.CookieContainer = Cookies, .AllowAutoRedirect = True})
+        client.Timeout = TimeSpan.FromMinutes(5)
+    End Sub
+
+    Public Function [Get](path As String) As String
+        Dim r = client.GetAsync(BaseUrl & path).GetAwaiter().GetResult()
+        LastUrl = r.RequestMessage.RequestUri.ToString()
+        Return r.Content.ReadAsStringAsync().GetAwaiter().GetResult()
+    End Function
+
+    ' GETs the page, then posts its hidden fields (view state, event validation) with the given fields.
+    Public Function Post(path As String, ParamArray fields() As String) As String
+        Return PostForm(path, [Get](path), fields)
+    End Function
+
+    Public Function PostForm(path As String, page As String, ParamArray fields() As String) As String
+        Dim form As New List(Of KeyValuePair(Of String, String))
+        For Each m As Match In Regex.Matches(page, "<input[^>]*type=""hidden""[^>]*>", RegexOptions.IgnoreCase)
+            Dim name = Regex.Match(m.Value, "name=""([^""]*)""").Groups(1).Value
+            Dim value = Regex.Match(m.Value, "value=""([^""]*)""").Groups(1).Value
+            If name <> "" AndAlso Not fields.Contains(name) Then form.Add(New KeyValuePair(Of String, String)(name, WebUtility.HtmlDecode(value)))
+        Next
+        For i = 0 To fields.Length - 1 Step 2
+            form.Add(New KeyValuePair(Of String, String)(fields(i), fields(i + 1)))
+        Next
+        Dim r = client.PostAsync(BaseUrl & path, New FormUrlEncodedContent(form)).GetAwaiter().GetResult()
+        LastUrl = r.RequestMessage.RequestUri.ToString()
+        Return r.Content.ReadAsStringAsync().GetAwaiter().GetResult()
+    End Function
+
+    Public Function Cookie(name As String) As String
+        Dim c = Cookies.GetCookies(New Uri(BaseUrl))(name)
+        Return If(c Is Nothing, Nothing, c.Value)
+    End Function
+
+    Public Shared Function AdminLogin() As Site
+        Dim s As New Site()
+        s.Post("parrot/index.aspx", "admin_name", "admin", "admin_mima", "admin888", "admin_yl", "parrot", "admin_log_ok.x", "1", "admin_log_ok.y", "1")
+        Return s
+    End Function
+
+    ' Runs SQL on the site's database file with the sqlite3 command line; returns its output, rows one a line, fields joined by |.
+    Public Shared Function Sql(query As String) As String
+        Dim p As New Diagnostics.ProcessStartInfo("sqlite3", "-cmd "".timeout 10000"" """ & IO.Path.Combine(Root, "App_Data", "parrot.db") & """") With {
+            .RedirectStandardInput = True, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using proc = Diagnostics.Process.Start(p)
+            proc.StandardInput.Write(query)
+            proc.StandardInput.Close()
+            Dim output = proc.StandardOutput.ReadToEnd()
+            Dim err = proc.StandardError.ReadToEnd()
+            proc.WaitForExit()
+            If err <> "" Then Throw New Exception(err)
+            Return output.Trim()
+        End Using
+    End Function
+
+    Public Shared ReadOnly Property Root As String
+        Get
+            Dim d = New IO.DirectoryInfo(AppContext.BaseDirectory)
+            While d IsNot Nothing AndAlso Not IO.File.Exists(IO.Path.Combine(d.FullName, "App.vbproj"))
+                d = d.Parent
+            End While
+            Return d.FullName
+        End Get
+    End Property
+End Class
