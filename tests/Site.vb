@@ -51,6 +51,23 @@ Public Class Site
         Return s
     End Function
 
+    ' Inserts a member (class 1) with plain password "pw" and returns its id.
+    Public Shared Function NewMember(uid As String) As String
+        Return Sql("insert into wn_user(user_uid,user_mima,user_lei) values('" & uid & "','pw',1); select last_insert_rowid();")
+    End Function
+
+    Public Shared Function MemberLogin(uid As String) As Site
+        Dim s As New Site()
+        s.Post("web_aspx/web_user_login.aspx", "web_user_login_top_name", uid, "web_user_login_top_mima", "pw", "web_user_login_top_ok", "登录")
+        Return s
+    End Function
+
+    ' The mails that the local mail server has received (MAIL_DIR, or .run/mail of this tree).
+    Public Shared Function Mails() As String()
+        Dim dir = If(Environment.GetEnvironmentVariable("MAIL_DIR"), IO.Path.Combine(Root, ".run", "mail"))
+        Return IO.Directory.GetFiles(IO.Path.Combine(dir, "new")).Select(Function(f) IO.File.ReadAllText(f)).ToArray()
+    End Function
+
     ' Runs SQL on the site's database file with the sqlite3 command line; returns its output, rows one a line, fields joined by |.
     Public Shared Function Sql(query As String) As String
         Dim p As New Diagnostics.ProcessStartInfo("sqlite3", "-cmd "".timeout 10000"" """ & IO.Path.Combine(Root, "App_Data", "parrot.db") & """") With {
