@@ -62,6 +62,21 @@ Public Class Site
         Return s
     End Function
 
+    ' Reads the captcha image (web_aspx/web_captcha.aspx) as a person would, with the tesseract OCR program.
+    Public Function Captcha() As String
+        Dim png = client.GetByteArrayAsync(BaseUrl & "web_aspx/web_captcha.aspx").GetAwaiter().GetResult()
+        Dim file = IO.Path.GetTempFileName()
+        IO.File.WriteAllBytes(file, png)
+        Dim p As New Diagnostics.ProcessStartInfo("tesseract", file & " stdout --psm 7 -c tessedit_char_whitelist=0123456789") With {
+            .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using proc = Diagnostics.Process.Start(p)
+            Dim text = proc.StandardOutput.ReadToEnd()
+            proc.WaitForExit()
+            IO.File.Delete(file)
+            Return text.Trim()
+        End Using
+    End Function
+
     ' The mails that the local mail server has received (MAIL_DIR, or .run/mail of this tree).
     Public Shared Function Mails() As String()
         Dim dir = If(Environment.GetEnvironmentVariable("MAIL_DIR"), IO.Path.Combine(Root, ".run", "mail"))
