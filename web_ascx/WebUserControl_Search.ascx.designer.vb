@@ -1,0 +1,2 @@
+Partial Public Class web_ascx_WebUserControl_Search
+End Class
