@@ -93,9 +93,10 @@ Partial Class parrot_web_news_gather_action
                     b = Regex.Replace(b, a1(i), gather_table.rows(0).item("new_caiji_newnrnew"), RegexOptions.IgnoreCase)
                 Next
                 If gather_table.rows(0).item("new_caiji_newnrdelete") <> "" Then
+                    ' "||" is passed where a Char is expected, so this splits on a single '|'.
                     ' Only the second segment is used, as a comma list of patterns to delete. If
-                    ' the value has no "||", the index fails and the Catch skips this article.
-                    Dim a2() As String = gather_table.rows(0).item("new_caiji_newnrdelete").Split(New String() {"||"}, StringSplitOptions.None)
+                    ' the value has no '|', the index fails and the Catch skips this article.
+                    Dim a2() As String = gather_table.rows(0).item("new_caiji_newnrdelete").Split("||")
                     For i = 0 To a2(1).Split(",").Length - 1
                         b = Regex.Replace(b, a2(1).Split(",")(i), "", RegexOptions.IgnoreCase)
                     Next
