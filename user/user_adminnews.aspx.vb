@@ -33,7 +33,7 @@ Partial Class user_user_adminnews
         Dim news_class_shu() As String = ubb.tables("select user_admingrade from wn_user where user_uid='" & Server.UrlDecode(Request.Cookies("qiye_vip_name").Value).Replace("'", "''") & "'").rows(0).item("user_admingrade").ToString.Split(",")
         Dim news_class_int As String = ""
         For i = 0 To news_class_shu.Length - 1
-            news_class_int = news_class_int & "or new_lei_id=" & news_class_shu(i) & " or (new_lei_pag like '%/" & news_class_shu(i) & "' or new_lei_pag like '%/" & news_class_shu(i) & "/%') "
+            news_class_int = news_class_int & "or new_lei_id=" & Val(news_class_shu(i)) & " or (new_lei_pag like '%/" & news_class_shu(i) & "' or new_lei_pag like '%/" & news_class_shu(i) & "/%') "
         Next
         news_class_int = news_class_int.Remove(0, 3)
         Dim pan_bool_int As Boolean = False '防止越权发布在未授权分类下的文章

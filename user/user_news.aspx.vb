@@ -74,10 +74,10 @@ Public Class user_user_news
         new_tb = ubb.tables(new_sou)
 
         Dim yeshu As String '用于分页
-        If Request.QueryString("new_ye") = "" Then
+        If If(Request.QueryString("page_ye"), Request.QueryString("new_ye")) = "" Then
             yeshu = 1
         Else
-            yeshu = Request.QueryString("new_ye")
+            yeshu = If(Request.QueryString("page_ye"), Request.QueryString("new_ye"))
         End If
 
         pds.DataSource = new_tb.DefaultView

@@ -41,8 +41,8 @@ Public Class web_ascx_web_user_login
             Dim rndBytes(3) As Byte
             rng.GetBytes(rndBytes)
             insPassword = CStr(10000 + CInt(BitConverter.ToUInt32(rndBytes, 0) Mod 89999UI))
-            Response.Cookies(user_uid.Text).value = insPassword
-            Application.Item(user_uid.Text) = insPassword
+            Response.Cookies("user_login_app" & tb.Rows(0).Item("user_id")).value = insPassword
+            Application.Item("user_login_app" & tb.Rows(0).Item("user_id")) = insPassword
 
             '在 cookie 中记录已经登录的用户及验证符
             Response.Cookies("qiye_vip").value = True
