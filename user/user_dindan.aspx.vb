@@ -75,10 +75,10 @@ Partial Class user_user_dindan
             row = dt.Rows(i)
             row("dd_zhifu") = tb_fkfs(dt.Rows(i)("dd_zhifu"), dt.Rows(i)("dd_id"), dt.Rows(i)("dd_Platform_uid"), dt.Rows(i)("dd_fkfs"))
         Next
-        If Request.QueryString("dd_ye") = "" Then
+        If If(Request.QueryString("page_ye"), Request.QueryString("dd_ye")) = "" Then
             a = 1
         Else
-            a = Request.QueryString("dd_ye")
+            a = If(Request.QueryString("page_ye"), Request.QueryString("dd_ye"))
         End If
         pds.DataSource = dt.DefaultView
         pds.AllowPaging = True

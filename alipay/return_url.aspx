@@ -1,0 +1,1 @@
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="return_url.aspx.vb" Inherits="return_url" %>
