@@ -12,8 +12,8 @@ Public Class MemberTests
         Return "m" & Guid.NewGuid().ToString("N").Substring(0, 10)
     End Function
 
-    Private Shared Function BoxLogin(s As Site, uid As String, pw As String) As String
-        Return s.Post("User_Login.aspx", "UserLogin11_ascx$user_uid", uid, "UserLogin11_ascx$user_mima", pw,
+    Private Shared Function BoxLogin(s As Site, uid As String, pw As String, Optional query As String = "") As String
+        Return s.Post("User_Login.aspx" & query, "UserLogin11_ascx$user_uid", uid, "UserLogin11_ascx$user_mima", pw,
                       "UserLogin11_ascx$web_user_login_ok.x", "1", "UserLogin11_ascx$web_user_login_ok.y", "1")
     End Function
 
@@ -47,6 +47,8 @@ Public Class MemberTests
         Assert.Equal("True", s.Cookie("qiye_vip"))
         Assert.NotNull(s.Cookie("user_login_app" & id))
         Assert.Contains("<title>我的物品</title>", s.Get("user/user_mygoods.aspx"))
+        BoxLogin(s, uid, "pw", "?cp_id=7")
+        Assert.EndsWith("/Shop_Goods.aspx?cp_id=7", s.LastUrl)
     End Sub
 
     <Fact>
@@ -66,6 +68,19 @@ Public Class MemberTests
         Assert.Contains("你已经成功安全退出", s.PostForm("web_aspx/web_user_login.aspx", bar, "__EVENTTARGET", "LinkButton1"))
         Assert.Null(s.Cookie("qiye_vip"))
         Assert.Contains("你还没登陆无法访问", s.Get("user/user_mygoods.aspx"))
+    End Sub
+
+    <Fact>
+    Public Sub LoginRaisesTheClassToTheHighestGradeThePointsReach()
+        Dim uid = NewUid(), id = Site.NewMember(uid)
+        Dim lei = Site.Sql("insert into wn_user_lei(user_lei_name,user_lei_grade,user_lei_grade_True) values('金牌会员',900000,'True'); select last_insert_rowid();")
+        Try
+            Site.Sql("update wn_user set user_jifen=900000 where user_id=" & id & ";")
+            Site.MemberLogin(uid)
+            Assert.Equal(lei, Site.Sql("select user_lei from wn_user where user_id=" & id & ";"))
+        Finally
+            Site.Sql("delete from wn_user_lei where user_lei_id=" & lei & ";")
+        End Try
     End Sub
 
     <Fact>
