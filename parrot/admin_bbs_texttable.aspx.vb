@@ -154,7 +154,7 @@ Public Class parrot_admin_bbs_texttable
             For i As Integer = 0 To Request.Form("bbs_int_id").Split(",").Length - 1
                 ' Replies are removed before their topic, so no reply is left pointing at a
                 ' deleted topic.
-                cmd.commandtext = "delete from wn_bbs_reply where bbs_reply_lei_id=" & Val(Request.Form("bbs_int_id").Split(",")(i))
+                cmd.commandtext = "delete from wn_bbs_reply where bbs_reply_text_id=" & Val(Request.Form("bbs_int_id").Split(",")(i))
                 cmd.executenonquery()
                 cmd.commandtext = "delete from wn_bbs_text where bbs_text_id=" & Val(Request.Form("bbs_int_id").Split(",")(i))
                 cmd.executenonquery()

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" Debug="true" AutoEventWireup="false" CodeFile="bbs_reply.aspx.vb" Inherits="user_user_bbs_reply" EnableEventValidation="false" %>
+<%@ Page Language="VB" Debug="true" AutoEventWireup="false" CodeBehind="bbs_reply.aspx.vb" Inherits="user_user_bbs_reply" EnableEventValidation="false" %>
 
 
 <!DOCTYPE html>
@@ -57,7 +57,7 @@
                                      <tbody id="Opinions">
                                             <tr>
                                             <td class="bg_1" style="text-align:center;">
-                                            <input type="checkbox" value="<%#Container.DataItem("bbs_reply_id")%>" name="int_id">
+                                            <input type="checkbox" value="<%#Container.DataItem("bbs_reply_id")%>" name="bbs_int_id">
                                                 </td>
                                                 <td class="bg_1" style='display:none; text-align:left;text-indent:5px'><%#Container.DataItem("bbs_reply_id")%></td>
                                                 <td class="bg_1" style="text-align:center"><%#Container.ItemIndex+1%></td>
@@ -70,13 +70,13 @@
                                     <FooterTemplate>
                                         <tr class="bg_1 margin_b">
                                             <td colspan="8">
-                                               <!--#include file="page_user.aspx"-->
                                             </td>
                                         </tr>
                                         </table>
                                         
                                     </FooterTemplate>
                                 </asp:Repeater>
+                                               <!--#include file="page_user.aspx"-->
                               </form>
                               
                                 <br>

@@ -1,0 +1,15 @@
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="BBS_Publish.aspx.vb" Inherits="BBS_Publish" %>
+<!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
+<html xmlns="http://www.w3.org/1999/xhtml" runat="server">
+
+<head>
+<meta http-equiv="Content-Type" content="text/html; charset=utf-8" />
+<title><%=ubb.xml_tables("web_config.xml", "pz_name")%></title>
+</head>
+<body>
+<form id="form1" runat="server">
+<asp:PlaceHolder ID="BbsControlD1" runat="server"></asp:PlaceHolder>
+</form>
+</body>
+
+</html>

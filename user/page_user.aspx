@@ -1,0 +1,1 @@
+<asp:Label ID="web_page" runat="server"></asp:Label>
