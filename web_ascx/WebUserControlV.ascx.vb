@@ -58,7 +58,7 @@ Partial Public Class web_ascx_WebUserControlV
         Next
         web_shop_tables.DataSource = shop_tables
         web_shop_tables.DataBind()
-        Dim cpzshu As Integer = ubb.scalar("select count(*) from wn_cp where cp_id>0" & sql_where)
+        Dim cpzshu As Integer = ubb.scalar("select count(*) from wn_cp where cp_id>0 " & sql_where)
         web_page.Text = ubb.web_page(cpzshu, (cpzshu + 28 - 1) \ 28)
     End Sub
 End Class

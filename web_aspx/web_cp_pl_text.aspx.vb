@@ -21,7 +21,7 @@ Partial Public Class web_aspx_web_cp_pl_text
         Dim tp_t As New DataTable
         Dim cp_id As Long
         Long.TryParse(Request.QueryString("cp_id"), cp_id)
-        tp_t = ubb.tables("select pl_hf,pl_user_name,pl_shijian,pl_nr from wn_cp_pl where pl_uid=" & cp_id & "and pl_verify='已审' order by pl_id desc")
+        tp_t = ubb.tables("select pl_hf,pl_user_name,pl_shijian,pl_nr from wn_cp_pl where pl_uid=" & cp_id & " and pl_verify='已审' order by pl_id desc")
         For i As Integer = 0 To tp_t.Rows.Count - 1
             If tp_t.Rows(i)("pl_hf") <> "" And tp_t.Rows(i)("pl_hf") <> "&nbsp;" Then
                 tp_t.Rows(i)("pl_hf") = "<br /><br /><div class=text_cccccc_f3f3f3><span class=string_12_FF0000_bold>管理回复：</span><br />" & tp_t.Rows(i)("pl_hf") & "<br /></div>"
