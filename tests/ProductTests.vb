@@ -54,15 +54,18 @@ Public Class ProductTests
         Dim t = Tag()
         Dim flei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
         Dim zlei = NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子" & t & "'," & flei & ")")
+        Dim web = Site.BaseUrl.Replace("127.0.0.1", "localhost") & "shop_file_pages/" & Img()
         Dim s = Site.AdminLogin()
         Dim page = s.Post(Add, "__EVENTTARGET", "add_cp_lei", "add_cp_lei", flei, "add_cp_pp_lei", "-1")
         Assert.Contains("子" & t, page)
         Assert.Contains("添加成功", Upload(s, Add, page, "add_cp_image", "a.gif", Gif, "add_cp_lei", flei, "add_cp_zlei", zlei, "add_cp_pp_lei", "-1",
-            "add_cp_name", "品" & t, "add_cp_jg", "99", "add_cp_yf", "5", "add_cp_cs", "全新", "add_cp_hotzt", "on", "add_cp_ok", "添加"))
+            "add_cp_name", "品" & t, "add_cp_jg", "99", "add_cp_yf", "5", "add_cp_cs", "全新", "add_cp_hotzt", "on",
+            "add_cp_nr", "<img src=""" & web & """>", "loadwebfile", "on", "add_cp_ok", "添加"))
         Dim row = Site.Sql("select cp_flei,cp_zlei,cp_pp_flei,cp_jg,cp_yf,cp_cs,cp_hotzt,cp_zt,cp_verify,cp_image from wn_cp where cp_name='品" & t & "';").Split("|"c)
         Assert.Equal({flei, zlei, "False", "99", "5", "全新", "True", "False", "上架"}, row.Take(9).ToArray())
         Assert.True(File.Exists(Shop(row(9))))
         Assert.True(File.Exists(Shop("sl/" & row(9))))
+        Assert.Matches("^<img src=""/uploadfile/[^""]+\.gif"">$", Site.Sql("select cp_nr from wn_cp where cp_name='品" & t & "';"))
     End Sub
 
     <Fact>

@@ -47,6 +47,11 @@ Public Class ShopTests
         Assert.Contains("content=""词" & t & """", page)
         Assert.Contains("价格: 80", page)
         Assert.Contains("web_aspx/web_cp_pl_text.aspx?cp_id=" & cp, page)
+        Dim wide = ProductTests.Gif.ToArray()
+        wide(6) = &H90 : wide(7) = 1 : wide(8) = 100 ' 400x100: fits in 330 wide
+        IO.File.WriteAllBytes(IO.Path.Combine(Site.Root, "shop_file_pages", t & ".gif"), wide)
+        Site.Sql("update wn_cp set cp_image='" & t & ".gif' where cp_id=" & cp & ";")
+        Assert.Contains("/shop_file_pages/" & t & ".gif"" width=330 height=82 ", New Site().Get("Shop_Text.aspx?cp_id=" & cp))
         Dim half = NewRow("insert into wn_user_lei(user_lei_name,user_lei_jiage) values('半价',0.5)")
         Site.Sql("update wn_user set user_lei=" & half & " where user_id=" & Site.NewMember("m" & t) & ";")
         Dim m = Site.MemberLogin("m" & t)
