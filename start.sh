@@ -14,7 +14,7 @@ stop() {
 stop
 [ "$1" = stop ] && { echo "stopped"; exit 0; }
 dotnet build App.vbproj -nologo -v q
-mkdir -p "$RUN/mail/"{tmp,new,cur} uploadfile news_file_pages/sl shop_file_pages/sl user/user_document Platform_caifutong parrot/user_leiimg
+mkdir -p "$RUN/mail/"{tmp,new,cur} uploadfile news_file_pages/sl shop_file_pages/sl user/user_document user_aspx Platform_caifutong parrot/user_leiimg
 [ -f App_Data/parrot.db ] || sqlite3 App_Data/parrot.db < App_Data/schema.sql
 export PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all
 setsid fastcgi-mono-server4 --applications=/:"$ROOT" --socket=unix:"$RUN/fcgi.sock" \

@@ -156,7 +156,7 @@ Public Class parrot_admin_StyleControl
                 file_path = "web_html/UserRegister.html"
                 control_bt.Text = "UserRegister.html"
             ElseIf type = "userform" Then
-                file_path = "web_html/userform.html"
+                file_path = "web_html/UserForm.html"
                 control_bt.Text = "Userform.html"
             ElseIf type = "shoptable" Then
                 file_path = "web_html/Shop_Tables.html"
