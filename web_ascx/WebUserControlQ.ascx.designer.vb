@@ -1,0 +1,2 @@
+Partial Public Class web_ascx_WebUserControlQ
+End Class
