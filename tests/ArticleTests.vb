@@ -229,7 +229,12 @@ Public Class ArticleTests
         Assert.Contains("错误提示：对不起！您当前所浏览的信息已不存在！", s.Get("news_tables.aspx?new_lei=999999"))
         Dim uid = "look" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Site.NewMember(uid)
-        Assert.Contains("正文会员文", Site.MemberLogin(uid).Get("news_text.aspx?new_id=" & a))
+        Dim m = Site.MemberLogin(uid)
+        Assert.Contains("正文会员文", m.Get("news_text.aspx?new_id=" & a))
+        Dim vip = Site.Sql("insert into wn_user_lei(user_lei_name) values('高级会员'); select last_insert_rowid();")
+        Dim high = Cat("高级类", ",new_lei_look", ",'" & vip & "'")
+        Assert.Contains("对不起！本类文章只对[高级会员]以上会员公开。", m.Get("news_tables.aspx?new_lei=" & high))
+        Assert.Contains("对不起！本类文章只对[高级会员]以上会员公开。", m.Get("news_text.aspx?new_id=" & Art(high, "高级文")))
     End Sub
 
     <Fact>
@@ -289,6 +294,9 @@ Public Class ArticleTests
         Assert.Contains("请先登录或者注册后再下载！", Download(New Site(), PaidArticle(author, "/README.md", 3)))
         Dim s = Site.MemberLogin(buyer)
         Assert.Contains("你的积分不足于支付本次下载！", Download(s, PaidArticle(author, "/README.md", 50)))
+        Dim red = PaidArticle(author, "/README.md", 3)
+        Site.Sql("update wn_new set new_DownLoad_lei='红币' where new_id=" & red & ";")
+        Assert.Contains("你的红币不足于支付本次下载！请登录会员中心充值后再下载资源。", Download(s, red))
         Dim broken = PaidArticle(author, "/no_such_file.zip", 3)
         Assert.Contains("下载被终止，资源文件存在错误，详情请联系作者或管理员！", Download(s, broken))
         Assert.Equal("1", Q("select count(*) from wn_email where email_your_name='" & author & "' and email_bt='来自系统的消息'"))
