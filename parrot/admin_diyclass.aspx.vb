@@ -35,9 +35,9 @@ Class parrot_admin_diyclass
                 Dim zt As String = ""
                 Dim sz() As String = types1.Rows(i)("new_lei_pag").ToString().Remove(0, 1).Split("/")
                 For h = 0 To sz.Length - 1
-                    zt = zt & "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" & sz(h)).rows(0).item("new_lei_bt")
+                    If sz(h) <> "0" Then zt = zt & "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" & sz(h)).rows(0).item("new_lei_bt")
                 Next
-                class_category.Items.Add(zt.ToString.Remove(0, 1) & "/" & types1.Rows(i)("new_lei_bt"))
+                class_category.Items.Add((zt & "/" & types1.Rows(i)("new_lei_bt")).Remove(0, 1))
                 class_category.Items(class_category.Items.Count - 1).Value = types1.Rows(i)("new_lei_id")
             End If
         Next

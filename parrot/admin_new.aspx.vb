@@ -41,9 +41,9 @@ Public Class qiye_admin_admin_new
                 Dim tj10 As Integer, class_pag() As String
                 class_pag = new_lei_id.Rows(tj).Item("new_lei_pag").ToString.Remove(0, 1).Split("/")
                 For tj10 = 0 To class_pag.Length - 1
-                    me_lei_pat &= "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" + class_pag(tj10)).rows(0).item("new_lei_bt")
+                    If class_pag(tj10) <> "0" Then me_lei_pat &= "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" + class_pag(tj10)).rows(0).item("new_lei_bt")
                 Next
-                new_quantity_lei.Items.Add(me_lei_pat.ToString.Remove(0, 1) & "/" & new_lei_id.Rows(tj).Item("new_lei_bt"))
+                new_quantity_lei.Items.Add((me_lei_pat & "/" & new_lei_id.Rows(tj).Item("new_lei_bt")).Remove(0, 1))
                 new_quantity_lei.Items.Item(new_quantity_lei.Items.Count - 1).Value = new_lei_id.Rows(tj).Item("new_lei_id")
             End If
         Next

@@ -53,9 +53,9 @@ Partial Public Class parrot_admin_news_gather_update
                 Dim pagstr As String = ""
                 Dim listPath() As String = tar1.Rows(i)("new_lei_pag").ToString.Remove(0, 1).Split("/")
                 For it = 0 To listPath.Length - 1
-                    pagstr = pagstr & "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" & listPath(it)).rows(0).item("new_lei_bt")
+                    If listPath(it) <> "0" Then pagstr = pagstr & "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" & listPath(it)).rows(0).item("new_lei_bt")
                 Next
-                up_gather_category.Items.Add(pagstr.ToString.Remove(0, 1) & "/" & tar1.Rows(i)("new_lei_bt"))
+                up_gather_category.Items.Add((pagstr & "/" & tar1.Rows(i)("new_lei_bt")).Remove(0, 1))
                 up_gather_category.Items(up_gather_category.Items.Count - 1).Value = tar1.Rows(i)("new_lei_id")
             End If
         Next

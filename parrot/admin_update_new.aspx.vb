@@ -15,9 +15,9 @@ Partial Class qiye_admin_admin_update_new
                 Dim bt As String = ""
                 Dim page As String() = dv.Rows(i)("new_lei_pag").ToString.Remove(0, 1).Split("/")
                 For h As Integer = 0 To page.Length - 1
-                    bt = bt & "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" & page(h)).rows(0).item("new_lei_bt")
+                    If page(h) <> "0" Then bt = bt & "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" & page(h)).rows(0).item("new_lei_bt")
                 Next
-                up_new_lei.Items.Add(bt.ToString.Remove(0, 1) & "/" & dv.Rows(i)("new_lei_bt"))
+                up_new_lei.Items.Add((bt & "/" & dv.Rows(i)("new_lei_bt")).Remove(0, 1))
                 up_new_lei.Items(up_new_lei.Items.Count - 1).Value = dv.Rows(i)("new_lei_id")
             End If
         Next

@@ -12,7 +12,8 @@ Public Class ShopTests
     End Function
 
     Private Shared Function NewProduct(name As String, Optional more As String = "") As String
-        Return NewRow("insert into wn_cp(cp_name,cp_image,cp_jg,cp_cs" & If(more = "", "", ",cp_vipdz,cp_keywords") & ") values('" & name & "','" & ProductTests.Img() & "',80,'全新'" & more & ")")
+        Dim lei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & name & "')")
+        Return NewRow("insert into wn_cp(cp_flei,cp_name,cp_image,cp_jg,cp_cs" & If(more = "", "", ",cp_vipdz,cp_keywords") & ") values('" & lei & "','" & name & "','" & ProductTests.Img() & "',80,'全新'" & more & ")")
     End Function
 
     <Fact>
