@@ -2,17 +2,13 @@ Imports Xunit
 
 ' Ads, link categories and guest book in the admin back end.
 Public Class AdminMiscTests
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
     Private Shared Function Ad(s As Site, path As String, page As String, button As String, wz As String, fs As String, img As String, url As String, html As String) As String
         Return s.PostForm(path, page, "add_gg_wz", wz, "add_gg_fs", fs, "add_gg_page", img, "add_gg_url", url, "add_gg_sm", "说明", "add_gg_px", "3", "add_gg_html", html, button, "提交")
     End Function
 
     <Fact>
     Public Sub AddsAndEditsAdsWithTheirChecks()
-        Dim p = "ad" & Tag()
+        Dim p = "ad" & Site.Tag()
         Dim s = Site.AdminLogin()
         Const path = "parrot/admin_gg.aspx"
         Dim page = s.Get(path)
@@ -41,7 +37,7 @@ Public Class AdminMiscTests
 
     <Fact>
     Public Sub SlideshowTakesAtMostTenAds()
-        Dim p = "sl" & Tag()
+        Dim p = "sl" & Site.Tag()
         Site.Sql("with recursive n(i) as (select 1 union all select i+1 from n where i<10) insert into wn_gg(gg_wz,gg_sm) select '幻灯片六图轮显','" & p & "' from n;")
         Try
             Dim s = Site.AdminLogin()
@@ -68,7 +64,7 @@ Public Class AdminMiscTests
 
     <Fact>
     Public Sub AddsEditsAndDeletesLinkCategories()
-        Dim p = "yq" & Tag()
+        Dim p = "yq" & Site.Tag()
         Dim s = Site.AdminLogin()
         Const path = "parrot/admin_youqing_lei.aspx"
         Assert.Contains("请输入分类名称", s.Post(path, "yq_lei_name", "", "yq_lei_ok", "添加"))
@@ -91,7 +87,7 @@ Public Class AdminMiscTests
 
     <Fact>
     Public Sub ListsPagesAndDeletesGuestBookMessages()
-        Dim p = "ly" & Tag()
+        Dim p = "ly" & Site.Tag()
         Site.Sql("with recursive n(i) as (select 1 union all select i+1 from n where i<21) insert into wn_ly(ly_bt,ly_name) select '" & p & "x'||i,'客人' from n;")
         Dim s = Site.AdminLogin()
         Const path = "parrot/admin_liuyan.aspx"

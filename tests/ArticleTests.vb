@@ -1,5 +1,3 @@
-Imports System.Net.Http
-Imports System.Text.RegularExpressions
 Imports Xunit
 
 ' Articles: admin list, edit and categories (issue 5); front list, article page, comments (issue 6).
@@ -29,26 +27,6 @@ Public Class ArticleTests
         Next
         Return f.ToArray()
     End Function
-
-    ' A multipart postback of the page with one file.
-    Private Shared Function PostFile(s As Site, path As String, fileName As String, file As Byte(), ParamArray fields() As String) As String
-        Dim page = s.Get(path)
-        Dim form As New MultipartFormDataContent()
-        For Each m As Match In Regex.Matches(page, "<input[^>]*type=""hidden""[^>]*>")
-            form.Add(New StringContent(Net.WebUtility.HtmlDecode(Regex.Match(m.Value, "value=""([^""]*)""").Groups(1).Value)), Regex.Match(m.Value, "name=""([^""]*)""").Groups(1).Value)
-        Next
-        For i = 0 To fields.Length - 1 Step 2
-            form.Add(New StringContent(fields(i + 1)), fields(i))
-        Next
-        Dim part As New ByteArrayContent(file)
-        part.Headers.ContentDisposition = New Headers.ContentDispositionHeaderValue("form-data") With {.Name = """up_new_image""", .FileName = """" & fileName & """"}
-        form.Add(part)
-        Using c As New HttpClient(New HttpClientHandler() With {.CookieContainer = s.Cookies})
-            Return c.PostAsync(Site.BaseUrl & path, form).GetAwaiter().GetResult().Content.ReadAsStringAsync().GetAwaiter().GetResult()
-        End Using
-    End Function
-
-    Private Shared ReadOnly Gif As Byte() = Convert.FromBase64String("R0lGODlhAQABAIAAAP///wAAACH5BAEAAAAALAAAAAABAAEAAAICRAEAOw==")
 
     ' ---------------- issue 5: admin ----------------
 
@@ -114,9 +92,9 @@ Public Class ArticleTests
         Dim c = Cat("图片类", ",new_lei_photo", ",'True'"), a = Art(c, "图片文", ",new_tw", ",'True'")
         Dim s = Site.AdminLogin()
         Dim path = "parrot/admin_update_new.aspx?update_id=" & a
-        Assert.Contains("请选择正确的图片路径", PostFile(s, path, "", {}, EditFields(c, "up_new_tw", "on")))
-        Assert.Contains("上传的图片格式不正确，必须是 jpg,gif 格式的图片", PostFile(s, path, "x.png", Gif, EditFields(c, "up_new_tw", "on")))
-        PostFile(s, path, "x.gif", Gif, EditFields(c, "up_new_tw", "on"))
+        Assert.Contains("请选择正确的图片路径", s.Upload(path, s.Get(path), "up_new_image", "", {}, EditFields(c, "up_new_tw", "on")))
+        Assert.Contains("上传的图片格式不正确，必须是 jpg,gif 格式的图片", s.Upload(path, s.Get(path), "up_new_image", "x.png", Site.Gif, EditFields(c, "up_new_tw", "on")))
+        s.Upload(path, s.Get(path), "up_new_image", "x.gif", Site.Gif, EditFields(c, "up_new_tw", "on"))
         Dim img = Q("select new_image from wn_new where new_id=" & a)
         Assert.EndsWith("_x.gif", img)
         Assert.True(IO.File.Exists(IO.Path.Combine(Site.Root, "news_file_pages", img)))

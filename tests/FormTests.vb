@@ -4,7 +4,7 @@ Imports Xunit
 
 ' Custom forms: parrot/admin_form.aspx, parrot/admin_form_text.aspx, and UserForm.aspx with web_ascx/WebUserControlT.ascx.
 Public Class FormTests
-    Private ReadOnly tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+    Private ReadOnly tag As String = Site.Tag()
 
     Private Function NewForm(fields As String) As String
         Return Site.Sql("insert into wn_form(form_name,form_from) values('表单" & tag & "','" & fields & "'); select last_insert_rowid();")

@@ -5,7 +5,7 @@ Public Class ForumTests
     Private Const C As String = "BbsControlC1_ascx$", D As String = "BbsControlD1_ascx$"
 
     Private Shared Function Uid() As String
-        Return "f" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Return "f" & Site.Tag()
     End Function
 
     ' a member who writes the threads and replies that a test needs from someone else (the thread page shows its author's profile)

@@ -4,10 +4,6 @@ Imports Xunit
 
 ' Home page and its controls, template editor, custom display blocks, embeddable script pages, image rotator.
 Public Class FrontTests
-    Private Shared Function NewRow(sql As String) As String
-        Return Site.Sql(sql & "; select last_insert_rowid();")
-    End Function
-
     Private Shared Function TextArea(page As String, id As String) As String
         Dim t = WebUtility.HtmlDecode(Regex.Match(page, "<textarea[^>]*id=""" & id & """[^>]*>([\s\S]*?)</textarea>").Groups(1).Value)
         Return Regex.Replace(t, "^\r?\n", "")
@@ -35,7 +31,7 @@ Public Class FrontTests
     <Fact>
     Public Sub HomePageShowsSettingsHeadlinesAndProducts()
         Site.Sql("insert into wn_new(new_bt,new_verify,new_paihang,new_bt_color) values('首页头条','已审',900000001,'red'),('未审头条','未审',900000002,'');")
-        Dim special = NewRow("insert into wn_cp(cp_name,cp_jg,cp_tj,cp_tjjg,cp_newzt) values('首页新品',100,'True',80,'True')")
+        Dim special = Site.NewRow("insert into wn_cp(cp_name,cp_jg,cp_tj,cp_tjjg,cp_newzt) values('首页新品',100,'True',80,'True')")
         Site.Sql("insert into wn_cp(cp_name,cp_newzt,cp_verify) values('下架新品','True','下架');")
         WithConfig(Function(x) x.Replace("<pz_by />", "<pz_by>口号ABC</pz_by>").Replace("<pz_dhtext />", "<pz_dhtext>关键词ABC</pz_dhtext>").Replace("<pz_dh />", "<pz_dh>描述ABC</pz_dh>"),
             Sub()
@@ -54,7 +50,7 @@ Public Class FrontTests
 
     <Fact>
     Public Sub HomeHeadlinesFollowTheConfiguredCategory()
-        Dim lei = NewRow("insert into wn_new_lei(new_lei_bt) values('首页栏目')")
+        Dim lei = Site.NewRow("insert into wn_new_lei(new_lei_bt) values('首页栏目')")
         Site.Sql("insert into wn_new(new_bt,new_flei,new_verify) values('栏目头条','" & lei & "','已审');")
         WithConfig(Function(x) x.Replace("<pz_index_newtj>False</pz_index_newtj>", "<pz_index_newtj>" & lei & "</pz_index_newtj>"),
             Sub()
@@ -105,7 +101,7 @@ Public Class FrontTests
 
     <Fact>
     Public Sub CustomBlockIsAddedListedAndRenderedAsScript()
-        Dim lei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('块分类')")
+        Dim lei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('块分类')")
         Site.Sql("insert into wn_cp(cp_name,cp_flei,cp_jg,cp_yf) values('块商品','" & lei & "',55,0);")
         Dim s = Site.AdminLogin()
         Dim picked = s.Post("parrot/admin_diyclass.aspx", "__EVENTTARGET", "class_item", "class_item", "wn_cp")
@@ -126,8 +122,8 @@ Public Class FrontTests
     <Fact>
     Public Sub CustomBlockIsEditedInNumberedModeAndDeletedInBulk()
         Site.Sql("insert into wn_new(new_bt,new_verify) values('块文章甲','已审'),('块文章乙','已审');")
-        Dim a = NewRow("insert into wn_diyclass(class_name,class_item,class_count,class_config,class_code,class_timesing) values('文章块','wn_new',2,'For','x','yyyy')")
-        Dim b = NewRow("insert into wn_diyclass(class_name,class_item,class_count,class_config,class_code,class_timesing) values('待删块','wn_nav',2,'For','x','yyyy')")
+        Dim a = Site.NewRow("insert into wn_diyclass(class_name,class_item,class_count,class_config,class_code,class_timesing) values('文章块','wn_new',2,'For','x','yyyy')")
+        Dim b = Site.NewRow("insert into wn_diyclass(class_name,class_item,class_count,class_config,class_code,class_timesing) values('待删块','wn_nav',2,'For','x','yyyy')")
         Dim s = Site.AdminLogin()
         Dim path = "parrot/admin_diyclass.aspx?update=True&id=" & a
         Dim edit = s.Get(path)
@@ -146,7 +142,7 @@ Public Class FrontTests
         Dim s = Site.AdminLogin()
         Dim added = s.Post("parrot/admin_diyclass.aspx", "class_name", "空块", "class_item", "-1", "class_code", "x", "diy_class_ok", "保存")
         Assert.Contains("有必填项未填，请修正后重试！", added)
-        Dim a = NewRow("insert into wn_diyclass(class_name,class_item,class_count,class_config,class_code,class_timesing) values('改空块','wn_wz',2,'For','x','yyyy')")
+        Dim a = Site.NewRow("insert into wn_diyclass(class_name,class_item,class_count,class_config,class_code,class_timesing) values('改空块','wn_wz',2,'For','x','yyyy')")
         Dim edited = s.Post("parrot/admin_diyclass.aspx?update=True&id=" & a, "class_name", "", "update_class_ok", "修改")
         Assert.Contains("样式标题，显示参数，显示条数与样式代码不能为空，请修正后重试！", edited)
         Assert.Equal("改空块", Site.Sql("select class_name from wn_diyclass where class_id=" & a & ";"))
@@ -155,9 +151,9 @@ Public Class FrontTests
 
     <Fact>
     Public Sub ScriptListsShowArticlesAndProductsOfACategory()
-        Dim nl = NewRow("insert into wn_new_lei(new_lei_bt,new_lei_jsnumber) values('脚本栏目','jsnews1')")
+        Dim nl = Site.NewRow("insert into wn_new_lei(new_lei_bt,new_lei_jsnumber) values('脚本栏目','jsnews1')")
         Site.Sql("insert into wn_new(new_bt,new_flei,new_verify) values('脚本文章','" & nl & "','已审'),('脚本未审','" & nl & "','未审');")
-        Dim cl = NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_jsnumber) values('脚本分类','jsshop1')")
+        Dim cl = Site.NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_jsnumber) values('脚本分类','jsshop1')")
         Site.Sql("insert into wn_cp(cp_name,cp_flei,cp_tj) values('脚本特价','" & cl & "','True'),('脚本普通','" & cl & "','False');")
         Dim news = New Site().Get("web_js/web_news_table.aspx?news_jsno=jsnews1&news_top=5&news_weight=True")
         Assert.Contains("document.write(", news)

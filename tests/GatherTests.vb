@@ -9,7 +9,7 @@ Public Class GatherTests
 
     Private ReadOnly listener As New HttpListener()
     Private ReadOnly host As String
-    Private ReadOnly tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+    Private ReadOnly tag As String = Site.Tag()
     Private ReadOnly pages As New Dictionary(Of String, String)
 
     Public Sub New()

@@ -3,7 +3,7 @@ Imports Xunit
 ' Internal mail (wn_email): admin write, admin inbox/outbox, member write, read one mail.
 Public Class MailTests
     Private Shared Function Uid() As String
-        Return "m" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Return "m" & Site.Tag()
     End Function
 
     Private Shared Function Rows(where As String) As String

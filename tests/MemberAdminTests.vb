@@ -3,17 +3,13 @@ Imports Xunit
 
 ' Member admin pages: list and bulk actions, edit, posting rights, classes, notes, items.
 Public Class MemberAdminTests
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
     Private Shared Function Q(sql As String) As String
         Return Site.Sql(sql)
     End Function
 
     <Fact>
     Public Sub MemberListSearchesPagesAndCounts()
-        Dim p = "ml" & Tag()
+        Dim p = "ml" & Site.Tag()
         Q("with recursive n(i) as (select 1 union all select i+1 from n where i<21) insert into wn_user(user_uid,user_lei) select '" & p & "x'||i,1 from n;")
         Dim s = Site.AdminLogin()
         Dim first = s.Post("parrot/admin_user.aspx", "select_user_item", "user_uid", "select_user_name", p, "select_user_button", "查找")
@@ -36,7 +32,7 @@ Public Class MemberAdminTests
 
     <Fact>
     Public Sub MemberListFiltersByClassAndIgnoresEmptySearch()
-        Dim p = "mc" & Tag()
+        Dim p = "mc" & Site.Tag()
         Dim lei = Q("insert into wn_user_lei(user_lei_name) values('" & p & "'); select last_insert_rowid();")
         Q("insert into wn_user(user_uid,user_lei) values('" & p & "',"  & lei & ");")
         Dim s = Site.AdminLogin()
@@ -50,7 +46,7 @@ Public Class MemberAdminTests
 
     <Fact>
     Public Sub ClearsReferralRecords()
-        Dim id = Site.NewMember("sp" & Tag())
+        Dim id = Site.NewMember("sp" & Site.Tag())
         Q("insert into wn_user_spread(s_uid) values(" & id & ");")
         Site.AdminLogin().Get("parrot/admin_user.aspx?spread_delete=True")
         Assert.Equal("0", Q("select count(*) from wn_user_spread;"))
@@ -58,7 +54,7 @@ Public Class MemberAdminTests
 
     <Fact>
     Public Sub BulkDeletesMembersAndTheirPosts()
-        Dim p = "bd" & Tag()
+        Dim p = "bd" & Site.Tag()
         Dim a = Site.NewMember(p & "a"), b = Site.NewMember(p & "b"), keep = Site.NewMember(p & "k")
         Q("insert into wn_user_notepad(user_notepad_uid) values(" & a & "); insert into wn_bbs_text(bbs_text_user_uid) values('" & p & "a'); insert into wn_new_pl(pl_user_name) values('" & p & "b');")
         Dim s = Site.AdminLogin()
@@ -71,7 +67,7 @@ Public Class MemberAdminTests
 
     <Fact>
     Public Sub BulkChangesClassAndPoints()
-        Dim p = "bp" & Tag()
+        Dim p = "bp" & Site.Tag()
         Dim a = Site.NewMember(p & "a"), b = Site.NewMember(p & "b")
         Dim lei = Q("insert into wn_user_lei(user_lei_name) values('" & p & "'); select last_insert_rowid();")
         Dim s = Site.AdminLogin()
@@ -92,7 +88,7 @@ Public Class MemberAdminTests
 
     <Fact>
     Public Sub EditsOneMember()
-        Dim p = "ed" & Tag()
+        Dim p = "ed" & Site.Tag()
         Dim id = Site.NewMember(p)
         Dim cat = Q("insert into wn_new_lei(new_lei_bt,new_lei_fid) values('" & p & "',0); select last_insert_rowid();")
         Dim s = Site.AdminLogin()
@@ -113,7 +109,7 @@ Public Class MemberAdminTests
 
     <Fact>
     Public Sub GrantsPostingRights()
-        Dim p = "gr" & Tag()
+        Dim p = "gr" & Site.Tag()
         Dim id = Site.NewMember(p)
         Dim parent = Q("insert into wn_new_lei(new_lei_bt,new_lei_fid,new_lei_tougao) values('" & p & "p',0,'False'); select last_insert_rowid();")
         Dim leaf = Q("insert into wn_new_lei(new_lei_bt,new_lei_fid) values('" & p & "leaf'," & parent & "); select last_insert_rowid();")
@@ -133,7 +129,7 @@ Public Class MemberAdminTests
 
     <Fact>
     Public Sub KeepsNotesOnAMember()
-        Dim id = Site.NewMember("nt" & Tag())
+        Dim id = Site.NewMember("nt" & Site.Tag())
         Dim s = Site.AdminLogin()
         Dim path = "parrot/admin_user_notepad.aspx?user_id=" & id
         Assert.Contains(DateTime.Now.ToString("yyyy-MM-dd"), s.Get(path))
@@ -146,17 +142,14 @@ Public Class MemberAdminTests
         Assert.Equal("0", Q("select count(*) from wn_user_notepad where user_notepad_uid=" & id & ";"))
     End Sub
     ' a 1x1 GIF, put on the server as the admin's own file (the class pages take a server path, not an upload)
-    Private Shared ReadOnly Gif As Byte() = {&H47, &H49, &H46, &H38, &H39, &H61, 1, 0, 1, 0, &H80, 0, 0, 0, 0, 0, &HFF, &HFF, &HFF, &H21, &HF9, 4, 1, 0, 0, 0, 0,
-        &H2C, 0, 0, 0, 0, 1, 0, 1, 0, 0, 2, 2, &H44, 1, 0, &H3B}
-
     Private Shared Function ServerGif(name As String) As String
-        IO.File.WriteAllBytes(IO.Path.Combine(Site.Root, "uploadfile", name), Gif)
+        IO.File.WriteAllBytes(IO.Path.Combine(Site.Root, "uploadfile", name), Site.Gif)
         Return "../uploadfile/" & name
     End Function
 
     <Fact>
     Public Sub AddsEditsAndDeletesMemberClasses()
-        Dim p = "lc" & Tag()
+        Dim p = "lc" & Site.Tag()
         Dim icon = ServerGif(p & ".gif")
         Dim s = Site.AdminLogin()
         Dim add = Function(name As String, grade As String, img As String) s.Post("parrot/admin_user_lei.aspx", "user_lei_name", name, "user_lei_jiage", "0.9", "user_lei_grade", grade, "user_lei_image", img, "user_lei_grade_true", "on", "user_lei_ok", "添加会员类别")
@@ -169,7 +162,7 @@ Public Class MemberAdminTests
         Dim id = Q("select user_lei_id from wn_user_lei where user_lei_name='" & p & "';")
         Assert.Equal("0.9|100|True", Q("select user_lei_jiage,user_lei_grade,user_lei_grade_True from wn_user_lei where user_lei_id=" & id & ";"))
         Dim copy = IO.Path.Combine(Site.Root, "parrot", "user_leiimg", id & ".gif")
-        Assert.Equal(Gif, IO.File.ReadAllBytes(copy))
+        Assert.Equal(Site.Gif, IO.File.ReadAllBytes(copy))
 
         Dim edit = "parrot/admin_user_lei_update.aspx?user_lei_id=" & id
         Dim form = s.Get(edit)
@@ -190,7 +183,7 @@ Public Class MemberAdminTests
     End Sub
     <Fact>
     Public Sub AddsItemsThroughTheDependentLists()
-        Dim p = "gd" & Tag()
+        Dim p = "gd" & Site.Tag()
         Dim s = Site.AdminLogin()
         Const path = "parrot/admin_goods.aspx"
         Dim page = s.Post(path, "__EVENTTARGET", "g_site", "g_site", "订单运算")
@@ -217,7 +210,7 @@ Public Class MemberAdminTests
 
     <Fact>
     Public Sub EditsSweepsAndBulkChangesItems()
-        Dim p = "ge" & Tag()
+        Dim p = "ge" & Site.Tag()
         Dim id = Q("insert into wn_goods(g_name,g_img_url,g_site,g_manner,g_equation,g_quantity,g_effective_time) values('" & p & "','a.gif','自定使用','会员积分','累加',5,'2099-01-01'); select last_insert_rowid();")
         Dim old = Q("insert into wn_goods(g_name,g_effective_time,g_user_id) values('" & p & "o','2000-01-01','999999'); select last_insert_rowid();")
         Dim s = Site.AdminLogin()
@@ -256,7 +249,7 @@ Public Class MemberAdminTests
 
     <Fact>
     Public Sub ManagesOneMembersItems()
-        Dim p = "ug" & Tag()
+        Dim p = "ug" & Site.Tag()
         Dim member = Site.NewMember(p)
         Dim mine = Q("insert into wn_goods(g_name,g_img_url,g_effective_time,g_user_id,g_outuser_time) values('" & p & "m','m.gif','2099-01-01','" & member & "','2026-01-01'); select last_insert_rowid();")
         Dim pool = Q("insert into wn_goods(g_name,g_effective_time) values('" & p & "p','2099-01-01'); select last_insert_rowid();")

@@ -1,13 +1,8 @@
-Imports System.Net
-Imports System.Net.Http
-Imports System.Net.Http.Headers
 Imports System.Text.RegularExpressions
 Imports Xunit
 
 ' Member login (box and top bar) and the member centre: items, images, articles, moderation.
 Public Class MemberTests
-    Private Shared ReadOnly Gif As Byte() = Convert.FromBase64String("R0lGODlhAQABAIAAAAAAAP///yH5BAEAAAAALAAAAAABAAEAAAIBRAA7")
-
     Private Shared Function NewUid() As String
         Return "m" & Guid.NewGuid().ToString("N").Substring(0, 10)
     End Function
@@ -15,27 +10,6 @@ Public Class MemberTests
     Private Shared Function BoxLogin(s As Site, uid As String, pw As String, Optional query As String = "") As String
         Return s.Post("User_Login.aspx" & query, "UserLogin11_ascx$user_uid", uid, "UserLogin11_ascx$user_mima", pw,
                       "UserLogin11_ascx$web_user_login_ok.x", "1", "UserLogin11_ascx$web_user_login_ok.y", "1")
-    End Function
-
-    ' Posts the page's hidden fields, the fields and one file field as a browser's multipart form (fileName "" = no file chosen).
-    Friend Shared Function Upload(s As Site, path As String, page As String, fileField As String, fileName As String, bytes As Byte(), ParamArray fields() As String) As String
-        Dim form As New MultipartFormDataContent()
-        For Each m As Match In Regex.Matches(page, "<input[^>]*type=""hidden""[^>]*>")
-            Dim name = Regex.Match(m.Value, "name=""([^""]*)""").Groups(1).Value
-            If name <> "" AndAlso Not fields.Contains(name) Then form.Add(New StringContent(WebUtility.HtmlDecode(Regex.Match(m.Value, "value=""([^""]*)""").Groups(1).Value)), name)
-        Next
-        For i = 0 To fields.Length - 1 Step 2
-            form.Add(New StringContent(fields(i + 1)), fields(i))
-        Next
-        Dim file As New ByteArrayContent(bytes)
-        file.Headers.ContentDisposition = New ContentDispositionHeaderValue("form-data") With {.Name = """" & fileField & """", .FileName = """" & fileName & """"}
-        file.Headers.ContentType = New MediaTypeHeaderValue("application/octet-stream")
-        form.Add(file)
-        Using c As New HttpClient(New HttpClientHandler() With {.CookieContainer = s.Cookies})
-            Dim r = c.PostAsync(Site.BaseUrl & path, form).GetAwaiter().GetResult()
-            s.LastUrl = r.RequestMessage.RequestUri.ToString()
-            Return r.Content.ReadAsStringAsync().GetAwaiter().GetResult()
-        End Using
     End Function
 
     <Fact>
@@ -125,7 +99,7 @@ Public Class MemberTests
         Dim uid = NewUid()
         Site.NewMember(uid)
         Dim s = Site.MemberLogin(uid)
-        Dim page = Upload(s, "user/user_images.aspx", s.Get("user/user_images.aspx"), "add_page_page", "pic.gif", Gif, "add_page_ok", "上传")
+        Dim page = s.Upload("user/user_images.aspx", s.Get("user/user_images.aspx"), "add_page_page", "pic.gif", Site.Gif, "add_page_ok", "上传")
         Dim url = Regex.Match(page, "name=""image_int_id"" value=""([^""]*)""").Groups(1).Value
         Assert.StartsWith("/user/user_document/" & uid & "/image/", url)
         Dim file = IO.Path.Combine(Site.Root, url.TrimStart("/"c))
@@ -141,9 +115,9 @@ Public Class MemberTests
         Site.NewMember(uid)
         Dim s = Site.MemberLogin(uid)
         Dim page = s.Get("user/user_images.aspx")
-        Assert.Contains("请选择文件的路径", Upload(s, "user/user_images.aspx", page, "add_page_page", "", New Byte() {}, "add_page_ok", "上传"))
-        Assert.Contains("上传的文件不是图象文件", Upload(s, "user/user_images.aspx", page, "add_page_page", "a.txt", Gif, "add_page_ok", "上传"))
-        Assert.Contains("上传的文件不能大于1MB", Upload(s, "user/user_images.aspx", page, "add_page_page", "big.jpg", New Byte(1024 * 1024) {}, "add_page_ok", "上传"))
+        Assert.Contains("请选择文件的路径", s.Upload("user/user_images.aspx", page, "add_page_page", "", New Byte() {}, "add_page_ok", "上传"))
+        Assert.Contains("上传的文件不是图象文件", s.Upload("user/user_images.aspx", page, "add_page_page", "a.txt", Site.Gif, "add_page_ok", "上传"))
+        Assert.Contains("上传的文件不能大于1MB", s.Upload("user/user_images.aspx", page, "add_page_page", "big.jpg", New Byte(1024 * 1024) {}, "add_page_ok", "上传"))
     End Sub
 
     Private Shared Function NewCategory(photo As String) As String
@@ -159,7 +133,7 @@ Public Class MemberTests
     Private Shared Function PostArticle(s As Site, lei As String, fileName As String, bytes As Byte(), title As String) As String
         Dim page = PostForm(s, lei), r = ""
         For i = 1 To 3
-            r = Upload(s, "user/user_add_news.aspx", page, "add_new_image", fileName, bytes, "add_new_lei", lei, "add_new_bt", title,
+            r = s.Upload("user/user_add_news.aspx", page, "add_new_image", fileName, bytes, "add_new_lei", lei, "add_new_bt", title,
                        "add_new_nr", "正文", "add_new_DownLoad_jifen", "0", "add_new_captcha", s.Captcha(), "add_new_ok", "发表")
             If Not r.Contains("输入的验证码不正确") Then Exit For
         Next
@@ -182,8 +156,8 @@ Public Class MemberTests
         Site.NewMember(uid)
         Dim s = Site.MemberLogin(uid)
         Assert.Contains("！请选择正确的图片路径", PostArticle(s, lei, "", New Byte() {}, "图"))
-        Assert.Contains("！上传的图片文件格式不正确，必须是 JPG 或 GIF 格式", PostArticle(s, lei, "a.bmp", Gif, "图"))
-        Assert.Contains("你已经成功添加一篇文章", PostArticle(s, lei, "a.gif", Gif, "图"))
+        Assert.Contains("！上传的图片文件格式不正确，必须是 JPG 或 GIF 格式", PostArticle(s, lei, "a.bmp", Site.Gif, "图"))
+        Assert.Contains("你已经成功添加一篇文章", PostArticle(s, lei, "a.gif", Site.Gif, "图"))
         Dim image = Site.Sql("select new_image from wn_new where new_Author='" & uid & "' and new_tw='True';")
         Assert.True(IO.File.Exists(IO.Path.Combine(Site.Root, "news_file_pages", "sl", image)))
     End Sub
@@ -231,7 +205,7 @@ Public Class MemberTests
         Assert.Contains("有必填项未填，请修正后重试", s.PostForm(path, page, "update_new_bt", "", "update_new_ok", "修改"))
         Assert.Contains("下载分数必须大于或等于0", s.PostForm(path, page, "up_new_DownLoad_jifen", "-1", "update_new_ok", "修改"))
         path = "user/user_up_news.aspx?update_id=" & photo
-        Assert.Contains("请选择正确的图片路径", Upload(s, path, s.Get(path), "up_new_image", "", New Byte() {}, "update_new_ok", "修改"))
+        Assert.Contains("请选择正确的图片路径", s.Upload(path, s.Get(path), "up_new_image", "", New Byte() {}, "update_new_ok", "修改"))
         s.Get("user/user_up_news.aspx?update_id=" & others)
         Assert.Contains("user/user_news.aspx", s.LastUrl)
     End Sub

@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Article polls (web_aspx/web_news_diaocha.aspx, parrot/admin_new_diaocha.aspx) and the site poll (parrot/admin_diaocha.aspx).
 Public Class PollTests
-    Private ReadOnly tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+    Private ReadOnly tag As String = Site.Tag()
 
     ' An article poll with two options (options are made by no page of this code); returns poll id and option ids.
     Private Function NewPoll() As String()

@@ -1,31 +1,18 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Http
-Imports System.Text.RegularExpressions
 Imports Xunit
 
 ' Admin products: add, edit, list and bulk actions, product categories and brands with their sub-category popups.
 Public Class ProductTests
-    ' A 1x1 GIF: the pages read uploads back through System.Drawing.
-    Friend Shared ReadOnly Gif As Byte() = Convert.FromHexString("47494638396101000100800000000000ffffff21f90401000000002c00000000010001000002024401003b")
     Private Const Add As String = "parrot/admin_add_changpin.aspx"
     Private Const List As String = "parrot/admin_changpin.aspx"
     Private Const Lei As String = "parrot/admin_add_changpin_lei.aspx"
     Private Const PpLei As String = "parrot/admin_add_changpin_pp_lei.aspx"
 
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Private Shared Function NewRow(sql As String) As String
-        Return Site.Sql(sql & "; select last_insert_rowid();")
-    End Function
-
     ' An image file as the add page leaves it: the picture and its thumbnail.
     Friend Shared Function Img() As String
-        Dim name = Tag() & ".gif"
-        File.WriteAllBytes(Path.Combine(Site.Root, "shop_file_pages", name), Gif)
-        File.WriteAllBytes(Path.Combine(Site.Root, "shop_file_pages", "sl", name), Gif)
+        Dim name = Site.Tag() & ".gif"
+        File.WriteAllBytes(Path.Combine(Site.Root, "shop_file_pages", name), Site.Gif)
+        File.WriteAllBytes(Path.Combine(Site.Root, "shop_file_pages", "sl", name), Site.Gif)
         Return name
     End Function
 
@@ -33,32 +20,16 @@ Public Class ProductTests
         Return Path.Combine(Site.Root, "shop_file_pages", name)
     End Function
 
-    ' Posts the page's form as multipart/form-data with one file, as a browser sends a FileUpload.
-    Private Shared Function Upload(s As Site, path As String, page As String, fileField As String, fileName As String, bytes As Byte(), ParamArray fields() As String) As String
-        Dim form As New MultipartFormDataContent()
-        For Each m As Match In Regex.Matches(page, "<input[^>]*type=""hidden""[^>]*>")
-            Dim n = Regex.Match(m.Value, "name=""([^""]*)""").Groups(1).Value
-            If n <> "" AndAlso Not fields.Contains(n) Then form.Add(New StringContent(WebUtility.HtmlDecode(Regex.Match(m.Value, "value=""([^""]*)""").Groups(1).Value)), n)
-        Next
-        For i = 0 To fields.Length - 1 Step 2
-            form.Add(New StringContent(fields(i + 1)), fields(i))
-        Next
-        form.Add(New ByteArrayContent(bytes), fileField, fileName)
-        Using c As New HttpClient(New HttpClientHandler() With {.CookieContainer = s.Cookies})
-            Return c.PostAsync(Site.BaseUrl & path, form).Result.Content.ReadAsStringAsync().Result
-        End Using
-    End Function
-
     <Fact>
     Public Sub AdminAddsProductWithImageInSubCategory()
-        Dim t = Tag()
-        Dim flei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
-        Dim zlei = NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子" & t & "'," & flei & ")")
+        Dim t = Site.Tag()
+        Dim flei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
+        Dim zlei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子" & t & "'," & flei & ")")
         Dim web = Site.BaseUrl.Replace("127.0.0.1", "localhost") & "shop_file_pages/" & Img()
         Dim s = Site.AdminLogin()
         Dim page = s.Post(Add, "__EVENTTARGET", "add_cp_lei", "add_cp_lei", flei, "add_cp_pp_lei", "-1")
         Assert.Contains("子" & t, page)
-        Assert.Contains("添加成功", Upload(s, Add, page, "add_cp_image", "a.gif", Gif, "add_cp_lei", flei, "add_cp_zlei", zlei, "add_cp_pp_lei", "-1",
+        Assert.Contains("添加成功", s.Upload(Add, page, "add_cp_image", "a.gif", Site.Gif, "add_cp_lei", flei, "add_cp_zlei", zlei, "add_cp_pp_lei", "-1",
             "add_cp_name", "品" & t, "add_cp_jg", "99", "add_cp_yf", "5", "add_cp_cs", "全新", "add_cp_hotzt", "on",
             "add_cp_nr", "<img src=""" & web & """>", "loadwebfile", "on", "add_cp_ok", "添加"))
         Dim row = Site.Sql("select cp_flei,cp_zlei,cp_pp_flei,cp_jg,cp_yf,cp_cs,cp_hotzt,cp_zt,cp_verify,cp_image from wn_cp where cp_name='品" & t & "';").Split("|"c)
@@ -70,24 +41,24 @@ Public Class ProductTests
 
     <Fact>
     Public Sub AddProductRefusesMissingFieldsBigImagesAndOtherTypes()
-        Dim flei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & Tag() & "')")
+        Dim flei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & Site.Tag() & "')")
         Dim s = Site.AdminLogin()
         Dim page = s.Get(Add)
-        Dim post = Function(name As String, bytes As Byte(), lei As String, yf As String) Upload(s, Add, page, "add_cp_image", name, bytes,
+        Dim post = Function(name As String, bytes As Byte(), lei As String, yf As String) s.Upload(Add, page, "add_cp_image", name, bytes,
             "add_cp_lei", lei, "add_cp_pp_lei", "-1", "add_cp_jg", "1", "add_cp_yf", yf, "add_cp_ok", "添加")
-        Assert.Contains("有必填项未填请修正后重试", post("a.gif", Gif, "-1", "1"))
-        Assert.Contains("有必填项未填请修正后重试", post("a.gif", Gif, flei, ""))
-        Assert.Contains("上传的图片不能大于500kb", post("a.gif", Gif.Concat(New Byte(500000) {}).ToArray(), flei, "1"))
-        Assert.Contains("上传的图片格式不正确", post("a.png", Gif, flei, "1"))
+        Assert.Contains("有必填项未填请修正后重试", post("a.gif", Site.Gif, "-1", "1"))
+        Assert.Contains("有必填项未填请修正后重试", post("a.gif", Site.Gif, flei, ""))
+        Assert.Contains("上传的图片不能大于500kb", post("a.gif", Site.Gif.Concat(New Byte(500000) {}).ToArray(), flei, "1"))
+        Assert.Contains("上传的图片格式不正确", post("a.png", Site.Gif, flei, "1"))
         Assert.Equal("0", Site.Sql("select count(*) from wn_cp where cp_flei='" & flei & "';"))
     End Sub
 
     <Fact>
     Public Sub AdminEditsProductMovesItAndReplacesItsImage()
-        Dim t = Tag(), old = Img()
-        Dim flei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
-        Dim zlei = NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子" & t & "'," & flei & ")")
-        Dim cp = NewRow("insert into wn_cp(cp_name,cp_image,cp_jg,cp_cs,cp_flei) values('旧" & t & "','" & old & "',10,'全新','1')")
+        Dim t = Site.Tag(), old = Img()
+        Dim flei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
+        Dim zlei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子" & t & "'," & flei & ")")
+        Dim cp = Site.NewRow("insert into wn_cp(cp_name,cp_image,cp_jg,cp_cs,cp_flei) values('旧" & t & "','" & old & "',10,'全新','1')")
         Dim path = "parrot/admin_update_changpin.aspx?update_id=" & cp
         Dim s = Site.AdminLogin()
         Dim page = s.Get(path)
@@ -95,7 +66,7 @@ Public Class ProductTests
         Assert.Contains("shop_file_pages/sl/" & old, page)
         page = s.PostForm(path, page, "__EVENTTARGET", "up_cp_lei", "up_cp_lei", flei)
         Assert.Contains("子" & t, page)
-        Assert.Contains("修改成功", Upload(s, path, page, "up_cp_image", "b.jpg", Gif, "up_cp_lei", flei, "up_cp_zlei", zlei, "up_cp_pp_lei", "-1",
+        Assert.Contains("修改成功", s.Upload(path, page, "up_cp_image", "b.jpg", Site.Gif, "up_cp_lei", flei, "up_cp_zlei", zlei, "up_cp_pp_lei", "-1",
             "up_cp_name", "新" & t, "up_cp_jg", "20", "up_cp_yf", "3", "up_cp_cs", "二手", "up_cp_newzt", "on", "up_cp_ok", "修改"))
         Dim row = Site.Sql("select cp_name,cp_jg,cp_yf,cp_cs,cp_newzt,cp_flei,cp_zlei,cp_image from wn_cp where cp_id=" & cp & ";").Split("|"c)
         Assert.Equal({"新" & t, "20", "3", "二手", "True", flei, zlei}, row.Take(7).ToArray())
@@ -108,10 +79,10 @@ Public Class ProductTests
 
     <Fact>
     Public Sub ProductListSearchesFiltersSortsAndTogglesFlags()
-        Dim t = Tag()
-        Dim flei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
-        Dim a = NewRow("insert into wn_cp(cp_name,cp_jg,cp_flei) values('甲" & t & "',5,'" & flei & "')")
-        NewRow("insert into wn_cp(cp_name,cp_jg,cp_flei) values('乙" & t & "',50,'" & flei & "')")
+        Dim t = Site.Tag()
+        Dim flei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
+        Dim a = Site.NewRow("insert into wn_cp(cp_name,cp_jg,cp_flei) values('甲" & t & "',5,'" & flei & "')")
+        Site.NewRow("insert into wn_cp(cp_name,cp_jg,cp_flei) values('乙" & t & "',50,'" & flei & "')")
         Dim s = Site.AdminLogin()
         Dim found = s.Get(List & "?sou=" & t & "&sou_px=cp_jg")
         Assert.True(found.IndexOf("乙" & t) > 0 AndAlso found.IndexOf("乙" & t) < found.IndexOf("甲" & t))
@@ -129,13 +100,13 @@ Public Class ProductTests
 
     <Fact>
     Public Sub ProductListBulkActions()
-        Dim t = Tag(), image = Img()
-        Dim flei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
-        Dim zlei = NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子" & t & "'," & flei & ")")
-        Dim pp = NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt) values('牌" & t & "')")
-        Dim a = NewRow("insert into wn_cp(cp_name,cp_image) values('甲" & t & "','" & image & "')")
-        Dim b = NewRow("insert into wn_cp(cp_name) values('乙" & t & "')")
-        NewRow("insert into wn_cp_pl(pl_uid,pl_user_name) values(" & a & ",'u')")
+        Dim t = Site.Tag(), image = Img()
+        Dim flei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
+        Dim zlei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子" & t & "'," & flei & ")")
+        Dim pp = Site.NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt) values('牌" & t & "')")
+        Dim a = Site.NewRow("insert into wn_cp(cp_name,cp_image) values('甲" & t & "','" & image & "')")
+        Dim b = Site.NewRow("insert into wn_cp(cp_name) values('乙" & t & "')")
+        Site.NewRow("insert into wn_cp_pl(pl_uid,pl_user_name) values(" & a & ",'u')")
         Dim both = a & "," & b, path = List & "?sou=" & t
         Dim s = Site.AdminLogin()
         Dim page = s.Post(path, "__EVENTTARGET", "cp_quantity_lei", "cp_quantity_lei", flei)
@@ -156,11 +127,11 @@ Public Class ProductTests
 
     <Fact>
     Public Sub CategoriesAreAddedEditedShownHiddenAndDeleted()
-        Dim t = Tag()
+        Dim t = Site.Tag()
         Dim s = Site.AdminLogin()
         Assert.Contains("类" & t, s.Post(Lei, "add_cp_lei_bt", "类" & t, "add_cp_lei_px", "7", "add_cp_lei_jsnumber", "j" & t, "add_cp_lei_gg_img_showmap", "True", "add_cp_lei_ok", "添加"))
         Dim id = Site.Sql("select cp_lei_id from wn_cp_lei where cp_lei_bt='类" & t & "';")
-        Dim child = NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子" & t & "'," & id & ")")
+        Dim child = Site.NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子" & t & "'," & id & ")")
         Dim edit = Lei & "?admin_url=uplei&leiid=" & id
         Assert.Contains("value=""j" & t & """", s.Get(edit))
         Assert.Contains("改" & t, s.Post(edit, "add_cp_lei_bt", "改" & t, "add_cp_lei_px", "8", "add_cp_lei_category", "g" & t, "up_cp_lei_ok", "修改"))
@@ -179,9 +150,9 @@ Public Class ProductTests
 
     <Fact>
     Public Sub SubCategoryPopupAddsAndMovesChildren()
-        Dim t = Tag()
-        Dim p1 = NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_category) values('一" & t & "','g1')")
-        Dim p2 = NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_category) values('二" & t & "','g2')")
+        Dim t = Site.Tag()
+        Dim p1 = Site.NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_category) values('一" & t & "','g1')")
+        Dim p2 = Site.NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_category) values('二" & t & "','g2')")
         Dim s = Site.AdminLogin()
         Assert.Contains("一" & t, s.Get(Lei))
         Dim add = "parrot/admin_cp_lei.aspx?admin_url=add&fleiid=" & p1
@@ -198,8 +169,8 @@ Public Class ProductTests
 
     <Fact>
     Public Sub CategoryFormsRefuseEmptyNameOrSort()
-        Dim p = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & Tag() & "')")
-        Dim c = NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子'," & p & ")")
+        Dim p = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & Site.Tag() & "')")
+        Dim c = Site.NewRow("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('子'," & p & ")")
         Dim s = Site.AdminLogin()
         Assert.Contains("！请输入类名称", s.Post(Lei, "add_cp_lei_bt", "", "add_cp_lei_px", "1", "add_cp_lei_ok", "添加"))
         Assert.Contains("！请输入类排序", s.Post(Lei, "add_cp_lei_bt", "x", "add_cp_lei_px", "", "add_cp_lei_ok", "添加"))
@@ -217,7 +188,7 @@ Public Class ProductTests
 
     <Fact>
     Public Sub BrandsAndTheirSubBrandsAreAddedEditedAndDeleted()
-        Dim t = Tag()
+        Dim t = Site.Tag()
         Dim s = Site.AdminLogin()
         Assert.Contains("牌" & t, s.Post(PpLei, "add_cp_pp_lei_bt", "牌" & t, "add_cp_pp_lei_px", "5", "add_cp_pp_lei_photo", "p.gif", "add_cp_pp_lei_ok", "添加"))
         Dim id = Site.Sql("select cp_pp_lei_id from wn_cp_pp_lei where cp_pp_lei_bt='牌" & t & "';")
@@ -225,7 +196,7 @@ Public Class ProductTests
         Assert.Contains("value=""p.gif""", s.Get(edit))
         Assert.Contains("改" & t, s.Post(edit, "add_cp_pp_lei_bt", "改" & t, "add_cp_pp_lei_px", "6", "add_cp_pp_lei_photo", "q.gif", "up_cp_pp_lei_ok", "修改"))
         Assert.Equal("改" & t & "|6|q.gif", Site.Sql("select cp_pp_lei_bt,cp_pp_lei_px,cp_pp_lei_photo from wn_cp_pp_lei where cp_pp_lei_id=" & id & ";"))
-        Dim other = NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt) values('他" & t & "')")
+        Dim other = Site.NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt) values('他" & t & "')")
         Dim add = "parrot/admin_cp_pp_lei.aspx?admin_url=add&fleiid=" & id
         Assert.Contains("value=""改" & t & """", s.Get(add))
         Assert.Contains("成功添加一个新子类", s.Post(add, "add_cp_pp_flei_id", id, "add_cp_pp_zlei_bt", "子" & t, "add_cp_pp_zlei_px", "2", "add_cp_pp_zlei_ok", "添加"))
@@ -240,8 +211,8 @@ Public Class ProductTests
 
     <Fact>
     Public Sub BrandFormsRefuseEmptyNameOrSort()
-        Dim p = NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt) values('牌" & Tag() & "')")
-        Dim c = NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt,cp_pp_lei_fid) values('子'," & p & ")")
+        Dim p = Site.NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt) values('牌" & Site.Tag() & "')")
+        Dim c = Site.NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt,cp_pp_lei_fid) values('子'," & p & ")")
         Dim s = Site.AdminLogin()
         Assert.Contains("！请输入类名称", s.Post(PpLei, "add_cp_pp_lei_bt", "", "add_cp_pp_lei_px", "1", "add_cp_pp_lei_ok", "添加"))
         Assert.Contains("！请输入类排序", s.Post(PpLei, "add_cp_pp_lei_bt", "x", "add_cp_pp_lei_px", "", "add_cp_pp_lei_ok", "添加"))

@@ -3,24 +3,16 @@ Imports Xunit
 
 ' Shop front: product list (Shop_Tables), product page (Shop_Text), its reviews, and the admin's review list.
 Public Class ShopTests
-    Private Shared Function Tag() As String
-        Return Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Private Shared Function NewRow(sql As String) As String
-        Return Site.Sql(sql & "; select last_insert_rowid();")
-    End Function
-
     Private Shared Function NewProduct(name As String, Optional more As String = "") As String
-        Dim lei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & name & "')")
-        Return NewRow("insert into wn_cp(cp_flei,cp_name,cp_image,cp_jg,cp_cs" & If(more = "", "", ",cp_vipdz,cp_keywords") & ") values('" & lei & "','" & name & "','" & ProductTests.Img() & "',80,'全新'" & more & ")")
+        Dim lei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & name & "')")
+        Return Site.NewRow("insert into wn_cp(cp_flei,cp_name,cp_image,cp_jg,cp_cs" & If(more = "", "", ",cp_vipdz,cp_keywords") & ") values('" & lei & "','" & name & "','" & ProductTests.Img() & "',80,'全新'" & more & ")")
     End Function
 
     <Fact>
     Public Sub ProductListFiltersByCategoryBrandAndSearchSortsAndPages()
-        Dim t = Tag()
-        Dim lei = NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
-        Dim pp = NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt) values('牌" & t & "')")
+        Dim t = Site.Tag()
+        Dim lei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
+        Dim pp = Site.NewRow("insert into wn_cp_pp_lei(cp_pp_lei_bt) values('牌" & t & "')")
         Site.Sql(String.Join(";", Enumerable.Range(1, 29).Select(Function(i) "insert into wn_cp(cp_name,cp_jg,cp_flei) values('" & t & "-" & i.ToString("00") & "'," & i & ",'" & lei & "')")) & ";" &
             "insert into wn_cp(cp_name,cp_flei,cp_pp_flei,cp_verify) values('下" & t & "','" & lei & "','" & pp & "','下架'),('牌品" & t & "','0','" & pp & "','上架');")
         Dim v As New Site()
@@ -41,19 +33,19 @@ Public Class ShopTests
 
     <Fact>
     Public Sub ProductPageShowsDetailsAndMembersPriceByClass()
-        Dim t = Tag()
+        Dim t = Site.Tag()
         Dim cp = NewProduct("品" & t, ",'True','词" & t & "'")
         Dim page = New Site().Get("Shop_Text.aspx?cp_id=" & cp)
         Assert.Contains("<title>品" & t & " - ", page)
         Assert.Contains("content=""词" & t & """", page)
         Assert.Contains("价格: 80", page)
         Assert.Contains("web_aspx/web_cp_pl_text.aspx?cp_id=" & cp, page)
-        Dim wide = ProductTests.Gif.ToArray()
+        Dim wide = Site.Gif.ToArray()
         wide(6) = &H90 : wide(7) = 1 : wide(8) = 100 ' 400x100: fits in 330 wide
         IO.File.WriteAllBytes(IO.Path.Combine(Site.Root, "shop_file_pages", t & ".gif"), wide)
         Site.Sql("update wn_cp set cp_image='" & t & ".gif' where cp_id=" & cp & ";")
         Assert.Contains("/shop_file_pages/" & t & ".gif"" width=330 height=82 ", New Site().Get("Shop_Text.aspx?cp_id=" & cp))
-        Dim half = NewRow("insert into wn_user_lei(user_lei_name,user_lei_jiage) values('半价',0.5)")
+        Dim half = Site.NewRow("insert into wn_user_lei(user_lei_name,user_lei_jiage) values('半价',0.5)")
         Site.Sql("update wn_user set user_lei=" & half & " where user_id=" & Site.NewMember("m" & t) & ";")
         Dim m = Site.MemberLogin("m" & t)
         Assert.Contains("价格: 40", m.Get("Shop_Text.aspx?cp_id=" & cp))
@@ -62,7 +54,7 @@ Public Class ShopTests
 
     <Fact>
     Public Sub ReviewsShowApprovedOnesWithRepliesTenAPage()
-        Dim t = Tag()
+        Dim t = Site.Tag()
         Dim cp = NewProduct("品" & t)
         Site.Sql("insert into wn_cp_pl(pl_uid,pl_user_name,pl_nr,pl_verify) values(" & cp & ",'u','最早" & t & "','已审');" &
             String.Join(";", Enumerable.Range(1, 10).Select(Function(i) "insert into wn_cp_pl(pl_uid,pl_user_name,pl_nr,pl_verify,pl_hf) values(" & cp & ",'u','评" & i & "','已审','谢谢" & t & "')")) &
@@ -79,7 +71,7 @@ Public Class ShopTests
 
     <Fact>
     Public Sub MembersPostOneReviewHeldForApprovalVisitorsCannot()
-        Dim t = Tag()
+        Dim t = Site.Tag()
         Dim path = "web_aspx/web_cp_pl_text.aspx?cp_id=" & NewProduct("品" & t)
         Assert.Contains("评论提交失败!只有注册用户才能评论该商品", New Site().Post(path, "cp_pl_nr", "好", "cp_pl_ok", "发表评论"))
         Site.NewMember("m" & t)
@@ -91,11 +83,11 @@ Public Class ShopTests
 
     <Fact>
     Public Sub AdminReviewListApprovesWithdrawsDeletesAndDropsOrphans()
-        Dim t = Tag()
+        Dim t = Site.Tag()
         Dim cp = NewProduct("品" & t)
-        Dim r1 = NewRow("insert into wn_cp_pl(pl_uid,pl_user_name) values(" & cp & ",'a" & t & "')")
-        Dim r2 = NewRow("insert into wn_cp_pl(pl_uid,pl_user_name) values(" & cp & ",'b" & t & "')")
-        Dim orphan = NewRow("insert into wn_cp_pl(pl_uid,pl_user_name) values(999999999,'c" & t & "')")
+        Dim r1 = Site.NewRow("insert into wn_cp_pl(pl_uid,pl_user_name) values(" & cp & ",'a" & t & "')")
+        Dim r2 = Site.NewRow("insert into wn_cp_pl(pl_uid,pl_user_name) values(" & cp & ",'b" & t & "')")
+        Dim orphan = Site.NewRow("insert into wn_cp_pl(pl_uid,pl_user_name) values(999999999,'c" & t & "')")
         Dim s = Site.AdminLogin()
         Dim list = s.Get("parrot/admin_cp_pl.aspx")
         Assert.Contains(">品" & t & "</a>", list)

@@ -26,6 +26,24 @@ Public Class Site
     End Function
 
     Public Function PostForm(path As String, page As String, ParamArray fields() As String) As String
+        Return Send(path, New FormUrlEncodedContent(FormFields(page, fields)))
+    End Function
+
+    ' Posts the page's hidden fields, the fields and one file field as a browser's multipart form (fileName "" = no file chosen).
+    Public Function Upload(path As String, page As String, fileField As String, fileName As String, bytes As Byte(), ParamArray fields() As String) As String
+        Dim form As New MultipartFormDataContent()
+        For Each f In FormFields(page, fields)
+            form.Add(New StringContent(f.Value), f.Key)
+        Next
+        Dim file As New ByteArrayContent(bytes)
+        file.Headers.ContentDisposition = New Headers.ContentDispositionHeaderValue("form-data") With {.Name = """" & fileField & """", .FileName = """" & fileName & """"}
+        file.Headers.ContentType = New Headers.MediaTypeHeaderValue("application/octet-stream")
+        form.Add(file)
+        Return Send(path, form)
+    End Function
+
+    ' The page's hidden fields (view state, event validation) that are not given, then the given fields.
+    Private Shared Function FormFields(page As String, fields() As String) As List(Of KeyValuePair(Of String, String))
         Dim form As New List(Of KeyValuePair(Of String, String))
         For Each m As Match In Regex.Matches(page, "<input[^>]*type=""hidden""[^>]*>", RegexOptions.IgnoreCase)
             Dim name = Regex.Match(m.Value, "name=""([^""]*)""").Groups(1).Value
@@ -35,7 +53,11 @@ Public Class Site
         For i = 0 To fields.Length - 1 Step 2
             form.Add(New KeyValuePair(Of String, String)(fields(i), fields(i + 1)))
         Next
-        Dim r = client.PostAsync(BaseUrl & path, New FormUrlEncodedContent(form)).GetAwaiter().GetResult()
+        Return form
+    End Function
+
+    Private Function Send(path As String, content As HttpContent) As String
+        Dim r = client.PostAsync(BaseUrl & path, content).GetAwaiter().GetResult()
         LastUrl = r.RequestMessage.RequestUri.ToString()
         Return r.Content.ReadAsStringAsync().GetAwaiter().GetResult()
     End Function
@@ -51,9 +73,22 @@ Public Class Site
         Return s
     End Function
 
+    ' A 1x1 GIF: the pages read uploads back through System.Drawing.
+    Public Shared ReadOnly Gif As Byte() = Convert.FromHexString("47494638396101000100800000000000ffffff21f90401000000002c00000000010001000002024401003b")
+
+    ' A unique 8-character piece for the names a test makes.
+    Public Shared Function Tag() As String
+        Return Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    ' Runs an insert and returns the new row's id.
+    Public Shared Function NewRow(sql As String) As String
+        Return Site.Sql(sql & "; select last_insert_rowid();")
+    End Function
+
     ' Inserts a member (class 1) with plain password "pw" and returns its id.
     Public Shared Function NewMember(uid As String) As String
-        Return Sql("insert into wn_user(user_uid,user_mima,user_lei) values('" & uid & "','pw',1); select last_insert_rowid();")
+        Return NewRow("insert into wn_user(user_uid,user_mima,user_lei) values('" & uid & "','pw',1)")
     End Function
 
     Public Shared Function MemberLogin(uid As String) As Site
