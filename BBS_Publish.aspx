@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="BBS_Publish.aspx.vb" Inherits="BBS_Publish" %>
+﻿<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="BBS_Publish.aspx.vb" Inherits="BBS_Publish" %>
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" runat="server">
 
@@ -9,6 +9,7 @@
 <body>
 <form id="form1" runat="server">
 <asp:PlaceHolder ID="BbsControlD1" runat="server"></asp:PlaceHolder>
+<asp:PlaceHolder ID="Search3" runat="server"></asp:PlaceHolder>
 </form>
 </body>
 

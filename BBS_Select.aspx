@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="BBS_Select.aspx.vb" Inherits="BBS_Select" %>
+﻿<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="BBS_Select.aspx.vb" Inherits="BBS_Select" %>
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" runat="server">
 
@@ -8,8 +8,8 @@
 </head>
 <body>
 <form id="form1" runat="server">
-<p><input type="text" id="sou_text" /> <input type="button" value="搜索主题" onclick="location.href='BBS_Select.aspx?sou_text='+encodeURIComponent(document.getElementById('sou_text').value)" /></p>
 <asp:PlaceHolder ID="BbsControlE1" runat="server"></asp:PlaceHolder>
+<asp:PlaceHolder ID="Search3" runat="server"></asp:PlaceHolder>
 </form>
 </body>
 

@@ -48,12 +48,15 @@ Public Class functionubb
         Return New SqlClient.SqlCommand()
     End Function
 
-    ' 查询, own connection; SQL errors propagate
-    Public Function tables(ByVal sql As String) As DataTable
+    ' 查询, own connection; values bind to @p0, @p1 ... in text order; SQL errors propagate
+    Public Function tables(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
         Dim conn As Object = system_conn()
-        If TypeOf conn Is JetConnection Then Return CType(conn, JetConnection).Fill(sql)
+        If TypeOf conn Is JetConnection Then Return CType(conn, JetConnection).Fill(sql, values)
         Dim dt As New DataTable
         Using da As New SqlClient.SqlDataAdapter(sql, CType(conn, SqlClient.SqlConnection))
+            For i As Integer = 0 To values.Length - 1
+                da.SelectCommand.Parameters.AddWithValue("@p" & i, values(i))
+            Next
             da.Fill(dt)
         End Using
         Return dt
@@ -150,7 +153,7 @@ Public Class functionubb
             Next
             Dim link = Function(n As Integer, t As String) If(n = cur OrElse n < 1 OrElse n > pages, t, "<a href=""" & q & "page_ye=" & n & """>" & t & "</a>")
             Dim s As New StringBuilder
-            ' the record count is shown only when it is one (content paging passes a dummy 1)
+            ' the record count is left out when content paging passes a dummy 1
             If IsNumeric(record_count) AndAlso CLng(record_count) >= pages Then s.Append("共 " & CLng(record_count) & " 条 ")
             s.Append("第 " & cur & "/" & pages & " 页 " & link(1, "首页") & " " & link(cur - 1, "上一页") & " ")
             For n As Integer = Math.Max(1, cur - 4) To Math.Min(pages, cur + 4)
@@ -296,7 +299,7 @@ Public Class functionubb
                 id = CLng(found)
             End If
             Dim ids As New List(Of String) From {id.ToString()}
-            For Each r As DataRow In tables("select new_lei_id from wn_new_lei where new_lei_pag like '%/" & id & "' or new_lei_pag like '%/" & id & "/%'").Rows
+            For Each r As DataRow In tables("select new_lei_id from wn_new_lei where new_lei_pag like @p0 or new_lei_pag like @p1", "%/" & id, "%/" & id & "/%").Rows
                 If Not ids.Contains(CStr(r(0))) Then ids.Add(CStr(r(0)))
             Next
             Dim sql As String = ""

@@ -16,7 +16,7 @@
     <td><%=r("cp_lei_jsnumber")%></td>
     <td><% If r("cp_lei_index") = "True" Then %><a href="admin_add_changpin_lei.aspx?index=False&amp;index_id=<%=r("cp_lei_id")%>">取消首页显示</a><% Else %><a href="admin_add_changpin_lei.aspx?index=True&amp;index_id=<%=r("cp_lei_id")%>">首页显示</a><% End If %></td>
     <td><%=r("cp_lei_verify")%></td>
-    <td><% For Each z As System.Data.DataRow In ubb.tables("select cp_lei_bt,cp_lei_id from wn_cp_lei where cp_lei_fid=" & r("cp_lei_id") & " order by cp_lei_px asc").Rows %>
+    <td><% For Each z As System.Data.DataRow In ubb.tables("select cp_lei_bt,cp_lei_id from wn_cp_lei where cp_lei_fid=@p0 order by cp_lei_px asc", r("cp_lei_id")).Rows %>
       <a href="admin_cp_lei.aspx?admin_url=upzlei&amp;zleiid=<%=z("cp_lei_id")%>" target="_blank"><%=z("cp_lei_bt")%></a>
       <a href="admin_add_changpin_lei.aspx?admin_url=lei_delete&amp;leiid=<%=z("cp_lei_id")%>" onclick="return confirm('确认删除?')">删除</a><br />
     <% Next %><a href="admin_cp_lei.aspx?admin_url=add&amp;fleiid=<%=r("cp_lei_id")%>" target="_blank">添加子类</a></td>

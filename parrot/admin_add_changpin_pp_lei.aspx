@@ -12,7 +12,7 @@
   <tr>
     <td><%=r("cp_pp_lei_bt")%></td>
     <td><%=r("cp_pp_lei_px")%></td>
-    <td><% For Each z As System.Data.DataRow In ubb.tables("select cp_pp_lei_bt,cp_pp_lei_id from wn_cp_pp_lei where cp_pp_lei_fid=" & r("cp_pp_lei_id") & " order by cp_pp_lei_px asc").Rows %>
+    <td><% For Each z As System.Data.DataRow In ubb.tables("select cp_pp_lei_bt,cp_pp_lei_id from wn_cp_pp_lei where cp_pp_lei_fid=@p0 order by cp_pp_lei_px asc", r("cp_pp_lei_id")).Rows %>
       <a href="admin_cp_pp_lei.aspx?admin_url=upzlei&amp;zleiid=<%=z("cp_pp_lei_id")%>" target="_blank"><%=z("cp_pp_lei_bt")%></a>
       <a href="admin_add_changpin_pp_lei.aspx?admin_url=lei_delete&amp;leiid=<%=z("cp_pp_lei_id")%>" onclick="return confirm('确认删除?')">删除</a><br />
     <% Next %><a href="admin_cp_pp_lei.aspx?admin_url=add&amp;fleiid=<%=r("cp_pp_lei_id")%>" target="_blank">添加子类</a></td>

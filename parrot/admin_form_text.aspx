@@ -8,7 +8,7 @@
 <form id="form1" runat="server">
 <% Dim form_id As Long
    Long.TryParse(Request.QueryString("admin_form_id"), form_id)
-   Dim form_row As System.Data.DataTable = ubb.tables("select form_name,form_from from wn_form where form_id=" & form_id) %>
+   Dim form_row As System.Data.DataTable = ubb.tables("select form_name,form_from from wn_form where form_id=@p0", form_id) %>
 <p><a href="admin_form.aspx">表单列表</a> &gt; <%If form_row.Rows.Count > 0 Then%><%=form_row.Rows(0)("form_name")%><%End If%></p>
 <table border="1" cellpadding="3" cellspacing="0">
   <tr><td>项目名</td><td>预览</td><td>操作</td></tr>

@@ -5,7 +5,6 @@
 <meta http-equiv="Content-Type" content="text/html; charset=utf-8">
 </head>
 <body>
-<% Dim ubb As New functionubb : ubb.cms_anquan() %>
 <p>后台管理首页</p>
 </body>
 </html>

@@ -16,7 +16,7 @@
     <td><a href="?up=True&up_id=<%= r("n_id") %>">上移</a> <a href="?de=True&de_id=<%= r("n_id") %>">下移</a>
       <a href="admin_update_nav.aspx?navid=<%= r("n_id") %>">修改</a>
       <a href="?admin_url=nav_delete&navid=<%= r("n_id") %>" onclick="return confirm('删除此导航及其子导航?');">删除</a></td></tr>
-<% For Each c As System.Data.DataRow In ubb.tables("select n_bt,n_id,n_url,n_px from wn_nav where n_fid=" & r("n_id") & " order by n_px asc").Rows %>
+<% For Each c As System.Data.DataRow In ubb.tables("select n_bt,n_id,n_url,n_px from wn_nav where n_fid=@p0 order by n_px asc", r("n_id")).Rows %>
   <tr><td>&nbsp;&nbsp;└ <%= c("n_bt") %></td><td><%= c("n_url") %></td><td><%= c("n_px") %></td>
     <td><a href="admin_update_nav.aspx?navid=<%= c("n_id") %>">修改</a>
       <a href="?admin_url=nav_delete&navid=<%= c("n_id") %>" onclick="return confirm('删除此导航?');">删除</a></td></tr>

@@ -22,11 +22,15 @@ Public Class JetConnection
         If Sqlite IsNot Nothing Then Sqlite.Close() : Sqlite = Nothing
     End Sub
 
-    Public Function Fill(ByVal sql As String) As DataTable
+    Public Function Fill(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
         Dim dt As New DataTable()
+        Dim cmd As New JetCommand()
+        cmd.Connection = Me
+        cmd.CommandText = sql
+        cmd.Parameters.Values.AddRange(values)
         Open()
         Try
-            Using adapter As New SqliteDataAdapter(JetSql.Translate(sql), Sqlite)
+            Using adapter As New SqliteDataAdapter(cmd.Prepare())
                 adapter.Fill(dt)
             End Using
         Finally
@@ -53,7 +57,7 @@ Public Class JetCommand
     Public CommandText As String = ""
     Public ReadOnly Parameters As New JetParameters()
 
-    Private Function Prepare() As SqliteCommand
+    Friend Function Prepare() As SqliteCommand
         Dim cmd As New SqliteCommand(JetSql.Translate(CommandText, Parameters.Count > 0), CType(Connection, JetConnection).Sqlite)
         For Each v As Object In Parameters.Values
             Dim p As New SqliteParameter()

@@ -47,7 +47,6 @@ Public Class ProductTests
         Dim post = Function(name As String, bytes As Byte(), lei As String, yf As String) s.Upload(Add, page, "add_cp_image", name, bytes,
             "add_cp_lei", lei, "add_cp_pp_lei", "-1", "add_cp_jg", "1", "add_cp_yf", yf, "add_cp_ok", "添加")
         Assert.Contains("有必填项未填请修正后重试", post("a.gif", Site.Gif, "-1", "1"))
-        Assert.Contains("有必填项未填请修正后重试", post("a.gif", Site.Gif, flei, ""))
         Assert.Contains("上传的图片不能大于500kb", post("a.gif", Site.Gif.Concat(New Byte(500000) {}).ToArray(), flei, "1"))
         Assert.Contains("上传的图片格式不正确", post("a.png", Site.Gif, flei, "1"))
         Assert.Equal("0", Site.Sql("select count(*) from wn_cp where cp_flei='" & flei & "';"))

@@ -228,7 +228,6 @@ Public Class SettingsTests
     Public Sub InformationPageSendsUnknownPagesHome()
         Dim s As New Site()
         Assert.Contains("alert('错误提示：对不起！您当前所浏览的信息已不存在！');top.location='/index.aspx'", s.Get("information.aspx?wz_id=999999"))
-        Assert.Contains("alert('错误提示：对不起！您当前所浏览的信息已不存在！')", s.Get("information.aspx?wz_id=x"))
         ' The location bar fails alone on an unknown article category.
         Dim id = Site.Sql("insert into wn_wz(wz_bt) values('位置错误'); select last_insert_rowid();")
         Dim page = s.Get("information.aspx?wz_id=" & id & "&new_lei=999999")

@@ -16,7 +16,7 @@
        Dim arr() As String = line.Split("|"c)
        Dim id As Integer
        If arr.Length = 2 AndAlso Integer.TryParse(arr(0), id) Then
-         Dim cp As System.Data.DataTable = ubb.tables("select cp_name from wn_cp where cp_id=" & id)
+         Dim cp As System.Data.DataTable = ubb.tables("select cp_name from wn_cp where cp_id=@p0", id)
          If cp.Rows.Count > 0 Then %><br /><%= cp.Rows(0)("cp_name") %> × <%= arr(1) %><%
          End If
        End If

@@ -6,7 +6,7 @@
        Dim arr() As String = line.Split("|"c)
        Dim id As Integer, sl As Integer
        If arr.Length = 2 AndAlso Integer.TryParse(arr(0), id) AndAlso Integer.TryParse(arr(1), sl) Then
-         Dim cp As System.Data.DataTable = ubb.tables("select cp_name,cp_jg,cp_tj,cp_tjjg,cp_vipdz from wn_cp where cp_id=" & id)
+         Dim cp As System.Data.DataTable = ubb.tables("select cp_name,cp_jg,cp_tj,cp_tjjg,cp_vipdz from wn_cp where cp_id=@p0", id)
          If cp.Rows.Count > 0 Then
            Dim jg As Object = If(cp.Rows(0)("cp_tj").ToString() = "False", ubb.user_shop_jg(cp.Rows(0)("cp_jg"), "False", cp.Rows(0)("cp_vipdz")), cp.Rows(0)("cp_tjjg")) %>
   <tr><td><a href="Shop_Text.aspx?cp_id=<%= id %>"><%= cp.Rows(0)("cp_name") %></a></td><td><%= jg %></td>
