@@ -3,6 +3,16 @@
 ' xml_tables, system_conn and system_cmd, so those keep this exact casing).
 Public Class functionubb
 
+    ' 每个请求播一次随机数种子: Mono starts each request thread's Rnd() at the same value, and the
+    ' Timer that Randomize() uses would repeat within the same 1/128 s, so the seed is a Guid's hash
+    Public Sub New()
+        Dim c As HttpContext = HttpContext.Current
+        If c IsNot Nothing AndAlso c.Items("rnd_seed") Is Nothing Then
+            c.Items("rnd_seed") = True
+            Randomize(Guid.NewGuid().GetHashCode())
+        End If
+    End Sub
+
     ' 网站根目录 (virtual path, "/" at both ends, the same on every page)
     Public Function url() As String
         Dim root As String = HttpRuntime.AppDomainAppVirtualPath

@@ -1,9 +1,13 @@
 ' Stand-in for the Alipay SDK classes that the order pages call (Com.Alipay.Service, Com.Alipay.Notify);
-' it is not the real service. Service signs the escrow trade request (MD5 with the merchant key) and returns
-' the self-submitting form that posts it to the gateway address from settings. Notify.Verify checks that
-' MD5 signature and nothing else: it never asks a remote service, and an unsigned or wrongly signed call
-' is always unpaid (False). Settings: web.config appSettings alipay_partner, alipay_key,
-' alipay_seller_email, alipay_gateway, alipay_notify_url, alipay_return_url.
+' it is not the real service (billing is not rebuilt). Service signs the escrow trade request (MD5 with the
+' merchant key) and returns the self-submitting form that posts it to the gateway address from settings.
+' Notify.Verify does the real Verify's two checks: the MD5 signature with the merchant key, and Alipay's
+' answer whether notify_id is genuine. That question cannot be asked here, so its stand-in answers "not
+' genuine" for every notify_id, except one that a test itself has listed beforehand in
+' App_Data/alipay_notify_id.txt (ships absent, git-ignored, not served; the test removes it after its call).
+' Nothing that ships, no setting, start or browser request makes it answer paid: every notify and return
+' is unpaid. Settings: web.config appSettings alipay_partner, alipay_key, alipay_seller_email,
+' alipay_gateway, alipay_notify_url, alipay_return_url.
 Imports System.Configuration
 Imports System.Security.Cryptography
 
@@ -60,15 +64,20 @@ Namespace Com.Alipay
     End Class
 
     Public Class Notify
-        ' True only when sign is the MD5 signature of the other parameters with the merchant key;
-        ' notify_id is not checked with any remote service.
+        ' True only when sign is the MD5 signature of the other parameters with the merchant key
+        ' and notify_id is genuine (see the top of this file).
         Public Function Verify(ByVal inputPara As SortedDictionary(Of String, String), ByVal notify_id As String, ByVal sign As String) As Boolean
             Try
                 If Setting("alipay_key") = "" OrElse String.IsNullOrEmpty(sign) OrElse inputPara Is Nothing Then Return False
-                Return String.Equals(AlipaySign.Sign(inputPara), sign, StringComparison.OrdinalIgnoreCase)
+                Return String.Equals(AlipaySign.Sign(inputPara), sign, StringComparison.OrdinalIgnoreCase) AndAlso Genuine(notify_id)
             Catch ex As Exception
                 Return False
             End Try
+        End Function
+
+        Private Function Genuine(ByVal notify_id As String) As Boolean
+            Dim f As String = HttpContext.Current.Server.MapPath("~/App_Data/alipay_notify_id.txt")
+            Return Not String.IsNullOrEmpty(notify_id) AndAlso IO.File.Exists(f) AndAlso Array.IndexOf(IO.File.ReadAllLines(f), notify_id) >= 0
         End Function
     End Class
 

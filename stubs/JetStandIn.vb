@@ -2,7 +2,9 @@
 ' The same database file path is opened as an SQLite database through Mono.Data.Sqlite, and the Access SQL
 ' that the site sends is made SQLite's: SELECT TOP n -> LIMIT n at the end of its own SELECT (subqueries too),
 ' ? and @name placeholders bound by position whatever name the caller gives, @@IDENTITY -> last_insert_rowid(),
-' text + 'literal' -> ||. functionubb's system_conn/system_cmd/tables/scalar hand these objects to the pages.
+' text + 'literal' -> ||, a date-time literal in the culture's general form (a Now written into the SQL) ->
+' yyyy-MM-dd HH:mm:ss, the sortable form that Access keeps and the schema's defaults use.
+' functionubb's system_conn/system_cmd/tables/scalar hand these objects to the pages.
 Imports Mono.Data.Sqlite
 
 Public Class JetConnection
@@ -117,7 +119,9 @@ Public Module JetSql
                     End If
                     j += 1
                 End While
-                sb.Append(s, i, Math.Min(j + 1, s.Length) - i)
+                Dim lit As String = s.Substring(i, Math.Min(j + 1, s.Length) - i), d As Date
+                If lit.Length > 2 AndAlso Date.TryParseExact(lit.Substring(1, lit.Length - 2), "G", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, d) Then lit = "'" & d.ToString("yyyy-MM-dd HH:mm:ss") & "'"
+                sb.Append(lit)
                 i = j + 1
             ElseIf c = "+"c AndAlso (s.Substring(i + 1).TrimStart().StartsWith("'") OrElse sb.ToString().TrimEnd().EndsWith("'")) Then
                 sb.Append("||")

@@ -194,26 +194,51 @@ Public Class OrderTests
     End Function
 
     <Fact>
-    Public Sub AlipayNotifySetsTheOrderStatusOnlyWhenSigned()
+    Public Sub OrderNumbersMadeInTheSameSecondDiffer()
+        Dim v As New Site()
+        Dim numbers = Enumerable.Range(1, 10).Select(Function(i) Regex.Match(v.Get("shoptrolley.aspx"), "id=""[^""]*shop_trolley_dd_bh"">(\d+)<").Groups(1).Value).ToArray()
+        Assert.DoesNotContain("", numbers)
+        Assert.Equal(10, numbers.Distinct().Count())
+    End Sub
+
+    ' Names notify_ids as genuine for the Alipay stand-in (App_Data/alipay_notify_id.txt) while the action runs, then removes them.
+    Private Shared Sub WithGenuineNotifyIds(action As Action, ParamArray ids() As String)
+        Dim f = IO.Path.Combine(Site.Root, "App_Data", "alipay_notify_id.txt")
+        IO.File.WriteAllLines(f, ids)
+        Try
+            action()
+        Finally
+            IO.File.Delete(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AlipayNotifySetsTheOrderStatusOnlyWhenSignedAndGenuine()
         Dim uid = NewUid(), uidId = Site.NewMember(uid)
         Dim id = NewOrder(uid, 13)
         Dim no = Site.Sql("select dd_uid from wn_cp_dd where dd_id=" & id & ";")
-        Assert.Equal("success", Notify(Signed("out_trade_no", no, "trade_no", "2026001", "trade_status", "WAIT_SELLER_SEND_GOODS", "notify_id", "n1")))
-        Assert.Equal("支付宝|3|2026001", Site.Sql("select dd_fkfs,dd_zhifu,dd_Platform_uid from wn_cp_dd where dd_id=" & id & ";"))
-        Dim forged = Signed("out_trade_no", no, "trade_no", "2026001", "trade_status", "TRADE_CLOSED", "notify_id", "n2")
-        forged(2) = New KeyValuePair(Of String, String)("trade_status", "TRADE_FINISHED")
-        Assert.Equal("fail", Notify(forged))
-        Assert.Equal("无通知参数", Notify(Nothing))
-        Assert.Equal("3", Site.Sql("select dd_zhifu from wn_cp_dd where dd_id=" & id & ";"))
-        Assert.Equal("success", Notify(Signed("out_trade_no", no, "trade_no", "2026001", "trade_status", "TRADE_FINISHED", "notify_id", "n3")))
+        Dim paid = Signed("out_trade_no", no, "trade_no", "2026001", "trade_status", "WAIT_SELLER_SEND_GOODS", "notify_id", "n1")
+        Assert.Equal("fail", Notify(paid))
+        Assert.Equal("0", Site.Sql("select count(*) from wn_cp_dd where dd_id=" & id & " and dd_zhifu='3';"))
+        WithGenuineNotifyIds(Sub()
+                                 Assert.Equal("success", Notify(paid))
+                                 Assert.Equal("支付宝|3|2026001", Site.Sql("select dd_fkfs,dd_zhifu,dd_Platform_uid from wn_cp_dd where dd_id=" & id & ";"))
+                                 Dim forged = Signed("out_trade_no", no, "trade_no", "2026001", "trade_status", "TRADE_CLOSED", "notify_id", "n1")
+                                 forged(2) = New KeyValuePair(Of String, String)("trade_status", "TRADE_FINISHED")
+                                 Assert.Equal("fail", Notify(forged))
+                                 Assert.Equal("无通知参数", Notify(Nothing))
+                                 Assert.Equal("3", Site.Sql("select dd_zhifu from wn_cp_dd where dd_id=" & id & ";"))
+                                 Assert.Equal("success", Notify(Signed("out_trade_no", no, "trade_no", "2026001", "trade_status", "TRADE_FINISHED", "notify_id", "n3")))
+                             End Sub, "n1", "n3")
         Assert.Equal("5|10", Site.Sql("select dd_zhifu,(select user_jifen from wn_user where user_id=" & uidId & ") from wn_cp_dd where dd_id=" & id & ";"))
     End Sub
 
     <Fact>
-    Public Sub AlipayReturnSendsTheBuyerToThePayPageOnlyWhenSigned()
+    Public Sub AlipayReturnSendsTheBuyerToThePayPageOnlyWhenSignedAndGenuine()
         Dim s As New Site()
-        Dim query = Function(l As List(Of KeyValuePair(Of String, String))) String.Join("&", l.Select(Function(p) p.Key & "=" & Uri.EscapeDataString(p.Value)))
-        s.Get("alipay/return_url.aspx?" & query(Signed("out_trade_no", "R100", "price", "13", "trade_status", "WAIT_SELLER_SEND_GOODS", "notify_id", "n")))
+        Dim query = "alipay/return_url.aspx?" & String.Join("&", Signed("out_trade_no", "R100", "price", "13", "trade_status", "WAIT_SELLER_SEND_GOODS", "notify_id", "n").Select(Function(p) p.Key & "=" & Uri.EscapeDataString(p.Value)))
+        Assert.Equal("验证失败", s.Get(query))
+        WithGenuineNotifyIds(Sub() s.Get(query), "n")
         Assert.Contains("Shop_Goods_Pay.aspx?Platform=支付宝担保交易&dd_uid=R100&dd_jg=13", WebUtility.UrlDecode(s.LastUrl))
         Assert.Equal("验证失败", s.Get("alipay/return_url.aspx?out_trade_no=R100&price=13&sign=00"))
         Assert.Equal("无返回参数", s.Get("alipay/return_url.aspx"))

@@ -81,7 +81,7 @@ Public Class ProductTests
         Dim t = Site.Tag()
         Dim flei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & t & "')")
         Dim a = Site.NewRow("insert into wn_cp(cp_name,cp_jg,cp_flei) values('甲" & t & "',5,'" & flei & "')")
-        Site.NewRow("insert into wn_cp(cp_name,cp_jg,cp_flei) values('乙" & t & "',50,'" & flei & "')")
+        Site.NewRow("insert into wn_cp(cp_name,cp_jg,cp_flei,cp_zt_px) values('乙" & t & "',50,'" & flei & "','2000-01-01 00:00:00')")
         Dim s = Site.AdminLogin()
         Dim found = s.Get(List & "?sou=" & t & "&sou_px=cp_jg")
         Assert.True(found.IndexOf("乙" & t) > 0 AndAlso found.IndexOf("乙" & t) < found.IndexOf("甲" & t))
@@ -91,6 +91,8 @@ Public Class ProductTests
         Assert.Contains("<option selected=""selected"" value="""">类" & t & "</option>", byLei)
         s.Get(List & "?ztlei=1&ztid=" & a & "&ztuid=False&sou=" & t)
         Assert.Contains("sou=" & t, s.LastUrl)
+        Dim shop = New Site().Get("shop_tables.aspx?cp_lei=" & flei) ' 推荐 just now: first in the shop's list
+        Assert.True(shop.IndexOf("甲" & t) > 0 AndAlso shop.IndexOf("甲" & t) < shop.IndexOf("乙" & t))
         s.Get(List & "?ztlei=4&ztid=" & a & "&ztuid=False")
         Assert.Equal("True|True", Site.Sql("select cp_zt,cp_hotzt from wn_cp where cp_id=" & a & ";"))
         s.Get(List & "?ztlei=4&ztid=" & a & "&ztuid=True")
