@@ -17,7 +17,7 @@ function wsug(e, html) { }
   <tr><td>排序</td><td><asp:TextBox ID="add_new_lei_px" runat="server" Columns="6"></asp:TextBox></td></tr>
   <tr><td>显示位置</td><td><asp:DropDownList ID="add_new_lei_wz" runat="server"><asp:ListItem Value="">默认</asp:ListItem><asp:ListItem>导航栏</asp:ListItem></asp:DropDownList></td></tr>
   <tr><td>图文显示</td><td><asp:CheckBox ID="add_new_lei_photo" runat="server" Text="是" /></td></tr>
-  <tr><td>投稿权限</td><td><asp:DropDownList ID="add_new_userlei_tougao" runat="server" AppendDataBoundItems="true"><asp:ListItem Value="False">不开放投稿</asp:ListItem><asp:ListItem Value="True">所有会员</asp:ListItem></asp:DropDownList></td></tr>
+  <tr><td>投稿权限</td><td><asp:DropDownList ID="add_new_userlei_tougao" runat="server" AppendDataBoundItems="true"><asp:ListItem Value="False">不开放投稿</asp:ListItem></asp:DropDownList></td></tr>
   <tr><td>投稿审核</td><td><asp:RadioButtonList ID="add_new_lei_tougao_sh" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"><asp:ListItem>已审</asp:ListItem><asp:ListItem Selected="True">未审</asp:ListItem></asp:RadioButtonList></td></tr>
   <tr><td>浏览权限</td><td><asp:DropDownList ID="add_new_user_look" runat="server" AppendDataBoundItems="true"><asp:ListItem Value="True">对所有人公开</asp:ListItem></asp:DropDownList></td></tr>
   <tr><td>约显码</td><td><asp:TextBox ID="add_new_lei_jsnumber" runat="server"></asp:TextBox></td></tr>

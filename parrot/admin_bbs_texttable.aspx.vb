@@ -126,10 +126,9 @@ Public Class parrot_admin_bbs_texttable
             If page_ye = 1 Then
                 sql = "select top " & page_rows & " " & sql_xs & " from wn_bbs_text where " & tj_text & " " & sql_px
             Else
-                ' For later pages, rows are taken with an id below the smallest id among the first
-                ' page_rows*(page_ye-1) rows. For example, with 20 rows per page, page 3 reads the
-                ' top 40 ids and then the next 20 below their minimum.
-                sql = "SELECT TOP " & page_rows & " " & sql_xs & " FROM wn_bbs_text WHERE bbs_text_id <(SELECT min(bbs_text_id) FROM (SELECT TOP " & page_rows * (page_ye - 1) & " bbs_text_id FROM wn_bbs_text where " & tj_text & " " & sql_px & ") A) and " & tj_text & " " & sql_px
+                ' For later pages, rows are taken whose id is not among the first page_rows*(page_ye-1)
+                ' rows in the same order. For example, with 20 rows per page, page 3 skips the top 40.
+                sql = "SELECT TOP " & page_rows & " " & sql_xs & " FROM wn_bbs_text WHERE bbs_text_id not in (SELECT TOP " & page_rows * (page_ye - 1) & " bbs_text_id FROM wn_bbs_text where " & tj_text & " " & sql_px & ") and " & tj_text & " " & sql_px
             End If
 
             bbs_Repeater.DataSource = ubb.tables(sql)

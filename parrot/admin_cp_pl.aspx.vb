@@ -59,10 +59,9 @@ Partial Class parrot_admin_cp_pl
         If web_page_dqy = 1 Then
             cp_pl_sql = "SELECT TOP " & web_page_sum & " " & cp_pl_field & " from wn_cp_pl " & cp_pl_order
         Else
-            ' Later pages take the rows whose pl_id is below the smallest pl_id of all earlier
-            ' pages. With a page size of 20, page 3 reads the first 40 ids and returns the next 20
-            ' below their minimum.
-            cp_pl_sql = "SELECT TOP " & web_page_sum & " " & cp_pl_field & " from wn_cp_pl WHERE pl_id <(SELECT min(pl_id) FROM (SELECT TOP " & web_page_sum * (web_page_dqy - 1) & " pl_id from wn_cp_pl where pl_id>0 " & cp_pl_order & ") A) " & cp_pl_order
+            ' Later pages take the rows whose pl_id is not among those of all earlier pages in the
+            ' same order. With a page size of 20, page 3 skips the first 40.
+            cp_pl_sql = "SELECT TOP " & web_page_sum & " " & cp_pl_field & " from wn_cp_pl WHERE pl_id not in (SELECT TOP " & web_page_sum * (web_page_dqy - 1) & " pl_id from wn_cp_pl where pl_id>0 " & cp_pl_order & ") " & cp_pl_order
         End If
 
         cp_pl_ds = ubb.tables(cp_pl_sql)

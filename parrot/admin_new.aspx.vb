@@ -123,7 +123,7 @@ Public Class qiye_admin_admin_new
         If page_ye = 1 Then
             biaoge_sql = "select top " & page_rows & " " & sql_you & " from wn_new where new_id>0 " & sql_zuo & " " & order_px
         Else
-            biaoge_sql = "SELECT TOP " & page_rows & " " & sql_you & " FROM wn_new WHERE new_id <(SELECT min(new_id) FROM (SELECT TOP " & (page_rows * (page_ye - 1)) & " new_id FROM wn_new where new_id>0 " & sql_zuo & " " & order_px & ") A) " & sql_zuo & " " & order_px
+            biaoge_sql = "SELECT TOP " & page_rows & " " & sql_you & " FROM wn_new WHERE new_id not in (SELECT TOP " & (page_rows * (page_ye - 1)) & " new_id FROM wn_new where new_id>0 " & sql_zuo & " " & order_px & ") " & sql_zuo & " " & order_px
         End If
 
         data_new_data.DataSource = ubb.tables(biaoge_sql)

@@ -36,11 +36,10 @@ Partial Public Class parrot_admin_new_pl
         If page_ye = 1 Then
             tstr = "SELECT TOP " & Str_Page_Size & " " & sqlstr & " FROM " & "wn_new_pl " & tsql
         Else
-            ' Pages after the first skip earlier rows by id: with a page size of 20, page 3 takes
-            ' the 40 rows before it, finds their smallest pl_id, then takes the next 20 rows below
-            ' that id.
-            tstr = "SELECT TOP " & Str_Page_Size & " " & sqlstr & " FROM " & "wn_new_pl WHERE pl_id <" & _
-            "(SELECT min(pl_id) FROM (SELECT TOP " & Str_Page_Size * (page_ye - 1) & " pl_id FROM wn_new_pl where pl_id>0 " & tsql & ") A) " & tsql
+            ' Pages after the first skip the ids of the earlier rows in the same order: with a page
+            ' size of 20, page 3 skips the 40 rows before it.
+            tstr = "SELECT TOP " & Str_Page_Size & " " & sqlstr & " FROM " & "wn_new_pl WHERE pl_id not in " & _
+            "(SELECT TOP " & Str_Page_Size * (page_ye - 1) & " pl_id FROM wn_new_pl where pl_id>0 " & tsql & ") " & tsql
         End If
         new_pl_dt = ubb.tables(tstr)
         Dim r As Integer

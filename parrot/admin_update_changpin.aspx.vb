@@ -81,6 +81,7 @@ Partial Class qiye_admin_admin_update_cp
                 size = up_cp_image.PostedFile.ContentLength
                 If size > ubb.xml_tables("web_config.xml", "pz_kb") * 1000 Then
                     up_cp_ts.Text = "上传的图片不能大于" & ubb.xml_tables("web_config.xml", "pz_kb") & "kb"
+                    Exit Sub
                 Else
                     If ext = ".jpg" Or ext = ".JPG" Or ext = ".gif" Or ext = ".GIF" Then
                         IO.File.Delete(Server.MapPath("../shop_file_pages/" & up_cp_image_url.Text))
@@ -112,6 +113,7 @@ Partial Class qiye_admin_admin_update_cp
                         new_file_name = ",cp_image='" & new_file_name & "'"
                     Else
                         up_cp_ts.Text = "上传的图片格式不正确"
+                        Exit Sub
                     End If
                 End If
             Else

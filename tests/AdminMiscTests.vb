@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Ads, link categories and guest book in the admin back end.
+' Ads, link categories and guest book in the admin back end; paging of the admin lists.
 Public Class AdminMiscTests
     Private Shared Function Ad(s As Site, path As String, page As String, button As String, wz As String, fs As String, img As String, url As String, html As String) As String
         Return s.PostForm(path, page, "add_gg_wz", wz, "add_gg_fs", fs, "add_gg_page", img, "add_gg_url", url, "add_gg_sm", "说明", "add_gg_px", "3", "add_gg_html", html, button, "提交")
@@ -101,5 +101,28 @@ Public Class AdminMiscTests
         Dim after = s.Post(path, "lyspl_int_id", a, "lyspl_int_id", "x", "lyspl_int_id", b, "user_quantity_delete", "批量删除")
         Assert.DoesNotContain(">" & p & "x21<", after)
         Assert.Equal("19", Site.Sql("select count(*) from wn_ly where ly_bt like '" & p & "%';"))
+    End Sub
+    ' Each list's later pages skip the rows of the earlier pages in the list's own order: under a sort by
+    ' sticky or by state, the newest row of the second group and the oldest of a sticky board are on a page.
+    <Fact>
+    Public Sub AdminListsPageEveryRowWhateverTheirSort()
+        Dim t = Site.Tag(), s = Site.AdminLogin()
+        Dim onSomePage = Function(path As String, table As String, marker As String) Enumerable.Range(1, CInt(Site.Sql("select count(*) from " & table & ";")) \ 20 + 2).Any(Function(p) s.Get(path & "&page_ye=" & p).Contains(marker))
+        Dim many = Function(n As Integer, sql As String) Site.Sql(String.Join(";", Enumerable.Range(1, n).Select(Function(i) String.Format(sql, i))) & ";")
+        Dim lei = Site.NewRow("insert into wn_bbs_lei(bbs_lei_name) values('版" & t & "')")
+        Site.Sql("insert into wn_bbs_text(bbs_text_lei_uid,bbs_text_title,bbs_text_top) values(" & lei & ",'顶" & t & "','True');")
+        many(20, "insert into wn_bbs_text(bbs_text_lei_uid,bbs_text_title) values(" & lei & ",'帖{0}-" & t & "')")
+        Assert.Contains(">帖1-" & t & "<", s.Get("parrot/admin_bbs_texttable.aspx?select_lei=" & lei & "&page_ye=2"))
+        Dim c = Site.NewRow("insert into wn_new_lei(new_lei_bt,new_lei_px) values('类" & t & "',1)")
+        many(20, "insert into wn_new(new_bt,new_flei,new_verify) values('审{0}-" & t & "','" & c & "','已审')")
+        Dim a = Site.NewRow("insert into wn_new(new_bt,new_flei) values('未审-" & t & "','" & c & "')")
+        Assert.Contains("未审-" & t, s.Get("parrot/admin_new.aspx?sou=" & t & "&new_zt=Verify&page_ye=2"))
+        many(20, "insert into wn_new_pl(pl_uid,pl_user_name,pl_verify) values(" & a & ",'a{0}-" & t & "','已审')")
+        Site.Sql("insert into wn_new_pl(pl_uid,pl_user_name) values(" & a & ",'未审-" & t & "');")
+        Assert.True(onSomePage("parrot/admin_new_pl.aspx?new_pl_zt=asc", "wn_new_pl", "未审-" & t))
+        Dim cp = Site.NewRow("insert into wn_cp(cp_name) values('品" & t & "')")
+        many(20, "insert into wn_cp_pl(pl_uid,pl_user_name,pl_verify) values(" & cp & ",'a{0}-" & t & "','已审')")
+        Site.Sql("insert into wn_cp_pl(pl_uid,pl_user_name) values(" & cp & ",'未审-" & t & "');")
+        Assert.True(onSomePage("parrot/admin_cp_pl.aspx?cp_pl_zt=asc", "wn_cp_pl", "未审-" & t))
     End Sub
 End Class

@@ -85,6 +85,8 @@ Public Class ArticleTests
         Assert.Contains("有必填项未填，请修正后重试", s.Post(path, EditFields(c, "update_new_bt", "")))
         Assert.Contains("点击总数必须为数字，不能为空", s.Post(path, EditFields(c, "up_new_paihang", "abc")))
         Assert.Equal("检查文", Q("select new_bt from wn_new where new_id=" & a))
+        s.Post(path, EditFields(c, "up_new_tw", "on")) ' 图片文章 follows the category, not a hand tick
+        Assert.Equal("改后标题|False", Q("select new_bt,new_tw from wn_new where new_id=" & a))
     End Sub
 
     <Fact>
@@ -127,7 +129,9 @@ Public Class ArticleTests
         Dim name = "顶级" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Assert.Contains("恭喜你已经成功创建一个顶级分类", s.Post("parrot/admin_add_new_lei.aspx", fields.Concat({"add_new_lei_bt", name}).ToArray()))
         Assert.Equal("/0|0|3|1|True|已审", Q("select new_lei_pag,new_lei_fid,new_lei_px,new_lei_tougao,new_lei_look,new_lei_tougao_sh from wn_new_lei where new_lei_bt='" & name & "'"))
-        Assert.Contains(name, s.Get("parrot/admin_add_new_lei.aspx"))
+        Dim list = s.Get("parrot/admin_add_new_lei.aspx")
+        Assert.Contains(name, list)
+        Assert.DoesNotContain("所有会员", list)
     End Sub
 
     <Fact>
@@ -185,6 +189,7 @@ Public Class ArticleTests
         Dim c = Cat("前台类")
         Dim ch = Cat("前台子类", ",new_lei_pag,new_lei_fid", ",'/" & c & "'," & c)
         Art(c, "前台文章甲") : Art(ch, "前台子文乙") : Site.Sql("update wn_new set new_verify='未审' where new_id=" & Art(c, "前台未审丙") & ";")
+        Art(Cat("别的前台类"), "别类文章丁")
         Dim s As New Site()
         Dim page = s.Get("news_tables.aspx?new_lei=" & c)
         Assert.Contains("<title>前台类 - ", page)
@@ -192,6 +197,9 @@ Public Class ArticleTests
         Assert.Contains("news_tables.aspx?new_lei=" & ch & """", page)
         Assert.Contains("前台子文乙", page)
         Assert.DoesNotContain("前台未审丙", page)
+        Dim related = s.Get("news_tables.aspx?new_lei=" & ch) ' its top category's articles, no other's
+        Assert.Contains("前台文章甲", related)
+        Assert.DoesNotContain("别类文章丁", related)
         Dim found = s.Get("news_tables.aspx?web_dh_sou_lei=news_tables&sou_text=" & Uri.EscapeDataString("子文乙"))
         Assert.Contains("站内搜索《子文乙》", found)
         Assert.Contains("前台子文乙", found)

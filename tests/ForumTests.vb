@@ -74,6 +74,7 @@ Public Class ForumTests
         Assert.Contains("web_aspx/web_captcha.aspx", page)
         s.Get("BBS_Text.aspx?text_id=" & id)
         Assert.Equal("1", Site.Sql("select bbs_text_click from wn_bbs_text where bbs_text_id=" & id & ";"))
+        Assert.DoesNotContain("bbs_reply_nr", New Site().Get("BBS_Text.aspx?text_id=" & id)) ' members only
         Dim done = PostWithCaptcha(s, "BBS_Text.aspx?text_id=" & id, C, "bbs_reply_ok", C & "bbs_reply_nr", "我来回复")
         Assert.Contains("回复成功！", done)
         Assert.Equal(lei & "|" & Name(s) & "|我来回复", Site.Sql("select bbs_reply_lei_id,bbs_reply_user_uid,bbs_reply_text from wn_bbs_reply where bbs_reply_text_id=" & id & ";"))

@@ -102,7 +102,7 @@ Public Class FrontTests
     <Fact>
     Public Sub CustomBlockIsAddedListedAndRenderedAsScript()
         Dim lei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('块分类')")
-        Site.Sql("insert into wn_cp(cp_name,cp_flei,cp_jg,cp_yf) values('块商品','" & lei & "',55,0);")
+        Site.Sql("insert into wn_cp(cp_name,cp_flei,cp_jg,cp_yf,cp_tj,cp_tjjg) values('块商品','" & lei & "',55,0,'True',44);")
         Dim s = Site.AdminLogin()
         Dim picked = s.Post("parrot/admin_diyclass.aspx", "__EVENTTARGET", "class_item", "class_item", "wn_cp")
         Assert.Contains("<option value=""" & lei & """>块分类</option>", picked)
@@ -115,7 +115,7 @@ Public Class FrontTests
         Dim block = Site.Sql("select max(class_id) from wn_diyclass where class_name='商品块';")
         Assert.Contains("web_js/web_diyclass.aspx?id=" & block, s.Get("parrot/admin_diyclass.aspx"))
         Dim js = New Site().Get("web_js/web_diyclass.aspx?id=" & block)
-        Assert.Matches("^\s*document.write\("".*\\u003e块商品\\u003c/a\\u003e 55 卖家承担运费\\u003c/li\\u003e""\);\s*$", js)
+        Assert.Matches("^\s*document.write\("".*\\u003e块商品\\u003c/a\\u003e 44 卖家承担运费\\u003c/li\\u003e""\);\s*$", js)
         Assert.Contains("shop_text.aspx?cp_id=", js)
     End Sub
 

@@ -211,6 +211,15 @@ Public Class MemberTests
     End Sub
 
     <Fact>
+    Public Sub ArticleEditListsTheOneClosedCategoryTheMemberIsGranted()
+        Dim uid = NewUid()
+        Dim closed = Site.NewRow("insert into wn_new_lei(new_lei_bt) values('授权区')")
+        Site.Sql("update wn_user set user_grade='" & closed & "' where user_id=" & Site.NewMember(uid) & ";")
+        Dim page = Site.MemberLogin(uid).Get("user/user_up_news.aspx?update_id=" & NewArticle(uid, closed, "授权文"))
+        Assert.Contains("<option selected=""selected"" value=""" & closed & """>", page)
+    End Sub
+
+    <Fact>
     Public Sub MyArticlesSearchPageAndDelete()
         Dim uid = NewUid(), id = Site.NewMember(uid), lei = NewCategory("False")
         Site.Sql("with recursive n(i) as (select 1 union all select i+1 from n where i<21) insert into wn_new(new_Author,new_bt,new_flei) select '" & uid & "','第'||i||'篇','" & lei & "' from n;")

@@ -73,6 +73,8 @@ Public Class ProductTests
         Assert.True(File.Exists(Shop("sl/" & row(7))))
         Assert.False(File.Exists(Shop(old)))
         Assert.Contains("产品名称不能为空，请修改正后重试！", s.Post(path, "up_cp_name", "", "up_cp_ok", "修改"))
+        Assert.Contains("上传的图片格式不正确", s.Upload(path, s.Get(path), "up_cp_image", "c.png", Site.Gif, "up_cp_lei", flei, "up_cp_zlei", zlei, "up_cp_pp_lei", "-1",
+            "up_cp_name", "再改" & t, "up_cp_jg", "20", "up_cp_yf", "3", "up_cp_cs", "二手", "up_cp_ok", "修改"))
         Assert.Equal("新" & t, Site.Sql("select cp_name from wn_cp where cp_id=" & cp & ";"))
     End Sub
 

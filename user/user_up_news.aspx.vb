@@ -106,7 +106,7 @@ Partial Class user_user_up_news
 
                 '如果可以投稿的话
 
-                If new_lei_system_tb.Rows(0)("new_lei_tougao") <= Request.Cookies("qiye_vip_lei_id").Value Or tmp_huser_grade.Contains(new_lei_system_tb.Rows(0)("new_lei_id") & ",") Or tmp_huser_grade.Contains("," & new_lei_system_tb.Rows(0)("new_lei_id")) Then
+                If new_lei_system_tb.Rows(0)("new_lei_tougao") <= Request.Cookies("qiye_vip_lei_id").Value Or ("," & tmp_huser_grade & ",").Contains("," & new_lei_system_tb.Rows(0)("new_lei_id") & ",") Then
 
                     lei_pag = (new_lei_system_tb.Rows(0)("new_lei_pag").ToString.Remove(0, 1)).Split("/")
 

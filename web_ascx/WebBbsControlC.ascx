@@ -20,8 +20,10 @@
       <hr /><%=r("bbs_reply_text")%></td></tr>
 <% Next %>
   <tr><td colspan="2"><asp:Label ID="web_page" runat="server"></asp:Label></td></tr>
+<% If Request.Cookies("qiye_vip") IsNot Nothing AndAlso Request.Cookies("qiye_vip").Value <> "" Then %>
   <tr><td valign="top"><a name="bbs_reply_form"></a>回复：</td><td><asp:Label ID="bbs_reply_title" runat="server"></asp:Label><br />
       <asp:TextBox ID="bbs_reply_nr" runat="server" TextMode="MultiLine" Width="600" Rows="6"></asp:TextBox><br />
       验证码 <asp:TextBox ID="bbs_captcha" runat="server" Width="60"></asp:TextBox> <img src="web_aspx/web_captcha.aspx" alt="验证码" /><br />
       <asp:ImageButton ID="bbs_reply_ok" runat="server" AlternateText="发表回复" /> <asp:Label ID="bbs_reply_ts" runat="server"></asp:Label></td></tr>
+<% End If %>
 </table>

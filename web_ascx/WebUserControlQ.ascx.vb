@@ -36,7 +36,7 @@ Partial Class web_ascx_WebUserControlQ
                     url_str_sql_p = sql_string(Request.QueryString("new_lei"))
                 Else
                     url_str = ubb.tables("select * from wn_new_lei where new_lei_id=" & CLng(Request.QueryString("new_lei"))).rows(0).item("new_lei_pag").ToString.Remove(0, 1).Split("/")
-                    url_str_sql_p = sql_string(Request.QueryString(url_str(0)))
+                    url_str_sql_p = sql_string(url_str(0))
                 End If
             Catch ex As Exception
             End Try

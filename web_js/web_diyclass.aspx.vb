@@ -46,7 +46,7 @@ Partial Class web_js_web_diyclass
                 Else
                     replace_sing = replace_sing.Replace("[运费" & bqcount & "]", diyclass_table.Rows(count).Item("cp_yf"))
                 End If
-                If diyclass_table.Rows(count).Item("cp_tj") = "true" Then
+                If diyclass_table.Rows(count).Item("cp_tj") = "True" Then
                     replace_sing = replace_sing.Replace("[价格" & bqcount & "]", diyclass_table.Rows(count).Item("cp_tjjg"))
                 Else
                     replace_sing = replace_sing.Replace("[价格" & bqcount & "]", diyclass_table.Rows(count).Item("cp_jg"))
