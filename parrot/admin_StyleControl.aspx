@@ -8,8 +8,8 @@
 <form id="form1" runat="server">
 <p><a href="?path=index">index</a> <a href="?path=information">information</a> <a href="?path=newstable">news_tables</a>
  <a href="?path=newstext">news_text</a> <a href="?path=userform">UserForm</a> <a href="?path=shoptable">Shop_Tables</a>
- <a href="?path=shoptext">Shop_Text</a> <a href="?path=shoptrolley">shoptrolley</a> <a href="?path=shopgoods">Shop_Goods</a>
- <a href="?path=userlogin">User_Login</a> <a href="?path=BBS_Tables">BBS_Tables</a> <a href="?path=BBS_Text">BBS_Text</a>
+ <a href="?path=shoptext">Shop_Text</a> <a href="?path=shoptrolley">shoptrolley</a> <a href="?path=shopgoods">Shop_Goods</a> <a href="?path=shopgoodspay">Shop_Goods_Pay</a>
+ <a href="?path=userlogin">User_Login</a> <a href="?path=usercontrolpanel">usercontrolpanel</a> <a href="?path=BBS_Panel">BBS_Panel</a> <a href="?path=BBS_Tables">BBS_Tables</a> <a href="?path=BBS_Text">BBS_Text</a>
  <a href="?path=BBS_Publish">BBS_Publish</a> <a href="?path=BBS_Select">BBS_Select</a></p>
 <table border="0" cellpadding="3" cellspacing="0">
   <tr><td>模板</td><td><asp:Label ID="control_bt" runat="server"></asp:Label></td></tr>

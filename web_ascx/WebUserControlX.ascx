@@ -9,7 +9,7 @@
   <tr><td>成色: <%=r("cp_cs")%></td></tr>
   <tr><td>数量: <%=r("cp_ss")%></td></tr>
   <tr><td>上架时间: <%=r("cp_sj")%></td></tr>
-  <tr><td><a href="<%=ubb.url()%>Shop_Goods.aspx?cp_id=<%=r("cp_id")%>">立即购买</a></td></tr>
+  <tr><td><a href="<%=ubb.url()%>Shop_Goods.aspx?cp_id=<%=r("cp_id")%>">立即购买</a> <a href="<%=ubb.url()%>Shop_Text.aspx?cp_id=<%=r("cp_id")%>&amp;trolley=add">加入购物车</a></td></tr>
 </table>
 <div><%=r("cp_bz")%></div>
 <div><%=r("cp_nr")%></div>

@@ -11,6 +11,13 @@ Partial Class web_ascx_WebUserControlX
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         url = Request.QueryString("cp_id")
         urlint = url.ToString.Replace(".html", "")
+        ' 加入购物车: the product joins the shop_trolley cookie (cp_id|quantity, comma-separated) unless it is there; the cart opens
+        If Request.QueryString("trolley") = "add" Then
+            Dim trolley As String = "" & Request.Cookies("shop_trolley")?.Value
+            If Not ("," & trolley).Contains("," & Int(urlint) & "|") Then trolley = If(trolley = "", "", trolley & ",") & Int(urlint) & "|1"
+            Response.Cookies("shop_trolley").Value = trolley
+            Response.Redirect(ubb.url() & "shoptrolley.aspx")
+        End If
         cp_dt = ubb.tables("select cp_name,cp_image,cp_vipdz,cp_tj,cp_jg,cp_tjjg,cp_yf,cp_cs,cp_sj,cp_hh,cp_flei,cp_zlei,cp_bz,cp_nr,cp_id,cp_ss from wn_cp where cp_id=" & Int(urlint))
         For i As Integer = 0 To cp_dt.Rows.Count - 1
             Dim r As DataRow = cp_dt.Rows(i)

@@ -14,6 +14,7 @@
 </table>
 <% Else %>
 欢迎您，<%=Server.HtmlEncode(Server.UrlDecode(Request.Cookies("qiye_vip_name").Value))%>
+<a href="<%=ubb.url()%>usercontrolpanel.aspx" target="_top">会员中心</a>
 <asp:LinkButton ID="LinkButton1" runat="server">退出</asp:LinkButton>
 <% End If %>
 </form>
