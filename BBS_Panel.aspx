@@ -8,7 +8,8 @@
 </head>
 <body>
 <form id="form1" runat="server">
-<asp:PlaceHolder ID="Search1" runat="server"></asp:PlaceHolder>
+<asp:PlaceHolder ID="Navigation1" runat="server"></asp:PlaceHolder>
+<asp:PlaceHolder ID="Search3" runat="server"></asp:PlaceHolder>
 <h3>论坛</h3>
 </form>
 </body>

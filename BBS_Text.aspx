@@ -9,7 +9,8 @@
 <body>
 <form id="form1" runat="server">
 <asp:PlaceHolder ID="BbsControlC1" runat="server"></asp:PlaceHolder>
-<asp:PlaceHolder ID="Search3" runat="server"></asp:PlaceHolder>
+<asp:PlaceHolder ID="Navigation3" runat="server"></asp:PlaceHolder>
+<asp:PlaceHolder ID="Search5" runat="server"></asp:PlaceHolder>
 </form>
 </body>
 

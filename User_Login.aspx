@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="User_Login.aspx.vb" Inherits="User_Login" %>
+﻿<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="User_Login.aspx.vb" Inherits="User_Login" %>
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" runat="server">
 
@@ -9,6 +9,7 @@
 <body>
 <form id="form1" runat="server">
 <asp:PlaceHolder ID="UserLogin11" runat="server"></asp:PlaceHolder>
+<asp:PlaceHolder ID="Navigation3" runat="server"></asp:PlaceHolder>
 </form>
 </body>
 </html>

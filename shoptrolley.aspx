@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="shoptrolley.aspx.vb" Inherits="shoptrolley" %>
+﻿<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="shoptrolley.aspx.vb" Inherits="shoptrolley" %>
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" runat="server">
 
@@ -9,6 +9,7 @@
 <body>
 <form id="form1" runat="server">
 <asp:PlaceHolder ID="UserControlM1" runat="server"></asp:PlaceHolder>
+<asp:PlaceHolder ID="Navigation3" runat="server"></asp:PlaceHolder>
 </form>
 </body>
 </html>

@@ -192,6 +192,8 @@ Public Class functionubb
         Dim n As String = m.Groups(1).Value, f As String = ""
         If n = "Search" Then
             f = "WebUserControl_Search"
+        ElseIf n = "Navigation" Then
+            f = "WebUserControl_Navigation"
         ElseIf n = "NewsTable" Then
             f = "WebUserControlO"
         ElseIf n = "UserLogin" Then

@@ -1,0 +1,15 @@
+' 导航条: wn_nav top items (n_fid=0) in n_px order with their children, styled from web_css.xml css_nav_*/css_navs_*
+Partial Public Class web_ascx_WebUserControl_Navigation
+    Inherits System.Web.UI.UserControl
+    Public ubb As New functionubb
+    Public nav_tb As DataTable
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        nav_tb = ubb.tables("select n_id,n_bt,n_url,n_open from wn_nav where n_fid=0 order by n_px asc")
+    End Sub
+
+    ' a nav-style value as admin_peizhi_css_index1_1 saves it, encoded for the page
+    Public Function css(ByVal key As String) As String
+        Return Server.HtmlEncode(ubb.xml_tables("web_css.xml", "css_" & key))
+    End Function
+End Class
