@@ -238,8 +238,10 @@ Public Class OrderTests
         Dim s As New Site()
         Dim query = "alipay/return_url.aspx?" & String.Join("&", Signed("out_trade_no", "R100", "price", "13", "trade_status", "WAIT_SELLER_SEND_GOODS", "notify_id", "n").Select(Function(p) p.Key & "=" & Uri.EscapeDataString(p.Value)))
         Assert.Equal("验证失败", s.Get(query))
-        WithGenuineNotifyIds(Sub() s.Get(query), "n")
+        Dim paid = ""
+        WithGenuineNotifyIds(Sub() paid = s.Get(query), "n")
         Assert.Contains("Shop_Goods_Pay.aspx?Platform=支付宝担保交易&dd_uid=R100&dd_jg=13", WebUtility.UrlDecode(s.LastUrl))
+        Assert.Matches("R100[\s\S]*13元[\s\S]*支付宝担保交易", paid)
         Assert.Equal("验证失败", s.Get("alipay/return_url.aspx?out_trade_no=R100&price=13&sign=00"))
         Assert.Equal("无返回参数", s.Get("alipay/return_url.aspx"))
     End Sub
