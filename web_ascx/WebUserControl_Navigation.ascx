@@ -8,12 +8,12 @@
 </style>
 <table id="web_nav" width="100%" border="0" cellpadding="0" cellspacing="0">
   <tr>
-<% For Each r As System.Data.DataRow In nav_tb.Rows %>
+<% For Each r As System.Data.DataRow In items(0) %>
     <td valign="top"><div class="nav"><a href="<%= Server.HtmlEncode(r("n_url")) %>" target="<%= Server.HtmlEncode(r("n_open")) %>"><%= Server.HtmlEncode(r("n_bt")) %></a></div>
-<% Dim subs As System.Data.DataTable = ubb.tables("select n_bt,n_url,n_open from wn_nav where n_fid=@p0 order by n_px asc", r("n_id"))
-   If subs.Rows.Count > 0 Then %>
+<% Dim subs() As System.Data.DataRow = items(r("n_id"))
+   If subs.Length > 0 Then %>
       <ul>
-<% For Each c As System.Data.DataRow In subs.Rows %>
+<% For Each c As System.Data.DataRow In subs %>
         <li><a href="<%= Server.HtmlEncode(c("n_url")) %>" target="<%= Server.HtmlEncode(c("n_open")) %>"><%= Server.HtmlEncode(c("n_bt")) %></a></li>
 <% Next %>
       </ul>

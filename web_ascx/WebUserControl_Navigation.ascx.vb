@@ -5,8 +5,13 @@ Partial Public Class web_ascx_WebUserControl_Navigation
     Public nav_tb As DataTable
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        nav_tb = ubb.tables("select n_id,n_bt,n_url,n_open from wn_nav where n_fid=0 order by n_px asc")
+        nav_tb = ubb.tables("select n_id,n_bt,n_url,n_open,n_fid,n_px from wn_nav order by n_px asc")
     End Sub
+
+    ' the items under parent fid (0: the top items), in n_px order
+    Public Function items(ByVal fid As Object) As DataRow()
+        Return nav_tb.Select("n_fid=" & CLng(fid), "n_px asc")
+    End Function
 
     ' a nav-style value as admin_peizhi_css_index1_1 saves it, encoded for the page
     Public Function css(ByVal key As String) As String
