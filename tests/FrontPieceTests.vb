@@ -6,13 +6,6 @@ Imports Xunit
 Public Class FrontPieceTests
     Implements IClassFixture(Of FrontPieceTests.TaggedHome)
 
-    Private Shared Sub WaitFor(ok As Func(Of Boolean))
-        For i = 1 To 30
-            If ok() Then Return
-            Threading.Thread.Sleep(1000)
-        Next
-    End Sub
-
     ' The home page saved in the template editor with the four piece tags, for the tests of this class; the shipped files come back after.
     Public Class TaggedHome
         Implements IDisposable
@@ -24,10 +17,10 @@ Public Class FrontPieceTests
                 Dim s = Site.AdminLogin(), path = "parrot/admin_StyleControl.aspx?path=index"
                 Dim editor = s.Get(path)
                 Dim code = WebUtility.HtmlDecode(Regex.Match(editor, "value=""([^""]*)"" name=""server_code""").Groups(1).Value)
-                Dim template = Regex.Replace(WebUtility.HtmlDecode(Regex.Match(editor, "<textarea[^>]*id=""control_html""[^>]*>([\s\S]*?)</textarea>").Groups(1).Value), "^\r?\n", "")
+                Dim template = Site.TextArea(editor, "control_html")
                 s.PostForm(path, editor, "server_code", code, "control_html", template.Replace("[!--FormServer--]", "[!--FormServer--][!--QQ--][!--check--][!--shoptrolley--][!--ShopRandom--]"),
                            "ImageButton1.x", "1", "ImageButton1.y", "1")
-                WaitFor(Function() New Site().Get("index.aspx").Contains("web_shop_randomtable.aspx"))
+                Site.WaitFor(Function() New Site().Get("index.aspx").Contains("web_shop_randomtable.aspx"))
             Catch
                 Dispose()
                 Throw
@@ -37,30 +30,9 @@ Public Class FrontPieceTests
         Public Sub Dispose() Implements IDisposable.Dispose
             IO.File.WriteAllBytes(aspx, oldAspx)
             IO.File.WriteAllBytes(html, oldHtml)
-            WaitFor(Function() Not New Site().Get("index.aspx").Contains("web_shop_randomtable.aspx"))
+            Site.WaitFor(Function() Not New Site().Get("index.aspx").Contains("web_shop_randomtable.aspx"))
         End Sub
     End Class
-
-    ' Posts an admin settings form with every text box and text area as shown, and the given fields changed.
-    Private Shared Function SaveForm(s As Site, path As String, ParamArray changes() As String) As String
-        Dim page = s.Get(path), f As New Dictionary(Of String, String)
-        For Each m As Match In Regex.Matches(page, "<input type=""text""(?: value=""([^""]*)"")? name=""([^""]*)""|<textarea[^>]* name=""([^""]*)""[^>]*>\r?\n?([^<]*)</textarea>")
-            f(m.Groups(2).Value & m.Groups(3).Value) = WebUtility.HtmlDecode(m.Groups(1).Value & m.Groups(4).Value)
-        Next
-        For i = 0 To changes.Length - 1 Step 2
-            f(changes(i)) = changes(i + 1)
-        Next
-        Return s.PostForm(path, page, f.SelectMany(Function(p) {p.Key, p.Value}).ToArray())
-    End Function
-
-    Private Shared Sub KeepingFile(file As String, action As Action)
-        Dim path = IO.Path.Combine(Site.Root, file), before = IO.File.ReadAllBytes(path)
-        Try
-            action()
-        Finally
-            IO.File.WriteAllBytes(path, before)
-        End Try
-    End Sub
 
     Private Shared Sub AddNav(s As Site, bt As String, url As String, px As String, fid As String)
         Dim page = s.Post("parrot/admin_nav.aspx", "__EVENTTARGET", "n_lei", "n_lei", "外部导航连接")
@@ -75,9 +47,9 @@ Public Class FrontPieceTests
         Dim a = Site.Sql("select n_id from wn_nav where n_bt='甲" & t & "';"), b = Site.Sql("select n_id from wn_nav where n_bt='乙" & t & "';")
         AddNav(s, "丙" & t, "c" & t & ".aspx", "1", a)
         Try
-            KeepingFile("web_xml/web_css.xml",
+            Site.KeepingFile("web_xml/web_css.xml",
                 Sub()
-                    SaveForm(s, "parrot/admin_peizhi_css_index1_1.aspx", "nav_background_color", "#0A0B0C", "navs_text", "#0D0E0F", "up_nav_ok", "保存")
+                    s.Submit("parrot/admin_peizhi_css_index1_1.aspx", s.Get("parrot/admin_peizhi_css_index1_1.aspx"), "nav_background_color", "#0A0B0C", "navs_text", "#0D0E0F", "up_nav_ok", "保存")
                     Dim home = New Site().Get("index.aspx")
                     Assert.Matches(">乙" & t & "</a></div>\s*</td>\s*<td valign=""top""><div class=""nav""><a href=""a" & t & ".aspx"" target=""_self"">甲" & t & "</a></div>\s*<ul>\s*<li><a href=""c" & t & ".aspx"" target=""_self"">丙" & t & "</a></li>\s*</ul>", home)
                     Assert.Contains("background: #0A0B0C;", home)
@@ -91,9 +63,10 @@ Public Class FrontPieceTests
 
     <Fact>
     Public Sub QqBoxShowsTheSavedServiceAccounts()
-        KeepingFile("web_xml/web_config.xml",
+        Site.KeepingFile("web_xml/web_config.xml",
             Sub()
-                SaveForm(Site.AdminLogin(), "parrot/admin_peizhi_jb.aspx", "pz_bb", "在线客服", "pz_qq", "10086", "pz_ww", "ww_a&b", "up_ok", "保存")
+                Dim s = Site.AdminLogin()
+                s.Submit("parrot/admin_peizhi_jb.aspx", s.Get("parrot/admin_peizhi_jb.aspx"), "pz_bb", "在线客服", "pz_qq", "10086", "pz_ww", "ww_a&b", "up_ok", "保存")
                 Dim home = New Site().Get("index.aspx")
                 Assert.Contains("<b>在线客服</b>", home)
                 Assert.Contains("客服QQ：</td><td>10086</td>", home)
@@ -118,12 +91,7 @@ Public Class FrontPieceTests
     <Fact>
     Public Sub MiniCartCountsTheCartCookie()
         Assert.Contains("shoptrolley.aspx"">购物车</a> 0 件商品", New Site().Get("index.aspx"))
-        ' the cookie as a browser sends it (.NET's cookie container refuses commas in a value)
-        Using c As New Net.Http.HttpClient(New Net.Http.HttpClientHandler() With {.UseCookies = False})
-            Dim req As New Net.Http.HttpRequestMessage(Net.Http.HttpMethod.Get, Site.BaseUrl & "index.aspx")
-            req.Headers.Add("Cookie", "shop_trolley=5|2,7|1")
-            Assert.Contains("shoptrolley.aspx"">购物车</a> 2 件商品", c.SendAsync(req).Result.Content.ReadAsStringAsync().Result)
-        End Using
+        Assert.Contains("shoptrolley.aspx"">购物车</a> 2 件商品", New Site().WithCart("5|2,7|1", "index.aspx").Page)
     End Sub
 
     <Fact>

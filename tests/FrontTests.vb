@@ -4,19 +4,7 @@ Imports Xunit
 
 ' Home page and its controls, template editor, custom display blocks, embeddable script pages, image rotator.
 Public Class FrontTests
-    Private Shared Function TextArea(page As String, id As String) As String
-        Dim t = WebUtility.HtmlDecode(Regex.Match(page, "<textarea[^>]*id=""" & id & """[^>]*>([\s\S]*?)</textarea>").Groups(1).Value)
-        Return Regex.Replace(t, "^\r?\n", "")
-    End Function
-
     ' Runs f with web_xml/web_config.xml changed by edit, then puts the file back.
-    Private Shared Sub WaitFor(ok As Func(Of Boolean))
-        For i = 1 To 30
-            If ok() Then Return
-            Threading.Thread.Sleep(1000)
-        Next
-    End Sub
-
     Private Shared Sub WithConfig(edit As Func(Of String, String), f As Action)
         Dim path = IO.Path.Combine(Site.Root, "web_xml", "web_config.xml")
         Dim before = IO.File.ReadAllBytes(path)
@@ -74,12 +62,12 @@ Public Class FrontTests
             Assert.Contains("[!--|front_test|--]", editor)
             Dim code = WebUtility.HtmlDecode(Regex.Match(editor, "value=""([^""]*)"" name=""server_code""").Groups(1).Value)
             Assert.Equal("<%@ Page Language=""VB"" AutoEventWireup=""false"" CodeBehind=""index.aspx.vb"" Inherits=""index"" %>", code)
-            Dim template = TextArea(editor, "control_html")
+            Dim template = Site.TextArea(editor, "control_html")
             Assert.Contains("[!--UserControlC--]", template)
             s.PostForm(path, editor, "server_code", code, "control_html", template.Replace("[!--FormServer--]", "[!--FormServer--]新模板[!--UserLogin--][!--|front_test|--]"), "ImageButton1.x", "1", "ImageButton1.y", "1")
             Assert.Contains("新模板[!--UserLogin--]", IO.File.ReadAllText(html))
             Dim home = ""
-            WaitFor(Function()
+            Site.WaitFor(Function()
                         home = New Site().Get("index.aspx")
                         Return home.Contains("新模板")
                     End Function)
@@ -94,7 +82,7 @@ Public Class FrontTests
         Finally
             IO.File.WriteAllBytes(aspx, oldAspx)
             IO.File.WriteAllBytes(html, oldHtml)
-            WaitFor(Function() Not New Site().Get("index.aspx").Contains("新模板"))
+            Site.WaitFor(Function() Not New Site().Get("index.aspx").Contains("新模板"))
             IO.File.Delete(pj)
         End Try
     End Sub
@@ -178,7 +166,7 @@ Public Class FrontTests
         Assert.Contains("name=""flash_img1""", shown)
         Dim made = s.PostForm("parrot/admin_js_flash.aspx", shown, "flash_class", "class-1", "flash_width", "300", "flash_height", "200",
                               "flash_img1", "/a.jpg", "flash_url1", "http://a/", "flash_img3", "/c.jpg", "flash_url3", "http://c/", "Button1", "生成代码")
-        Dim code = TextArea(made, "TextBox4")
+        Dim code = Site.TextArea(made, "TextBox4")
         Assert.EndsWith("web_js/web_flash.aspx?width=300&height=200&class=class-1&pics=/a.jpg|/c.jpg&links=http://a/|http://c/""></script>", code)
         Dim js = New Site().Get(Regex.Match(code, "web_js/web_flash.aspx[^""]*").Value)
         Assert.Contains("""/a.jpg|/c.jpg"".split(""|"")", js)

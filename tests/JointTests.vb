@@ -1,24 +1,9 @@
 Imports System.Net
-Imports System.Net.Http
 Imports System.Text.RegularExpressions
 Imports Xunit
 
 ' Where first-commit code sends users on: add to cart, the member centre, the payment result page, the product print popup.
 Public Class JointTests
-    ' A request with the member's cookies and the cart cookie as a browser sends it (.NET's cookie container refuses commas
-    ' in a value); returns the page (or where it redirects) and the cart cookie that the site set (Nothing when none).
-    Private Shared Function Browse(s As Site, cart As String, path As String, Optional form As List(Of KeyValuePair(Of String, String)) = Nothing) As (Page As String, Cart As String)
-        Using c As New HttpClient(New HttpClientHandler() With {.UseCookies = False, .AllowAutoRedirect = False})
-            Dim req As New HttpRequestMessage(If(form Is Nothing, HttpMethod.Get, HttpMethod.Post), Site.BaseUrl & path)
-            If form IsNot Nothing Then req.Content = New FormUrlEncodedContent(form)
-            req.Headers.Add("Cookie", s.Cookies.GetCookieHeader(New Uri(Site.BaseUrl)) & "; shop_trolley=" & cart)
-            Dim r = c.SendAsync(req).Result
-            Dim sent = If(r.Headers.Contains("Set-Cookie"), r.Headers.GetValues("Set-Cookie"), {})
-            Return (If(r.Headers.Location?.ToString(), r.Content.ReadAsStringAsync().Result),
-                    sent.Select(Function(h) Regex.Match(h, "^shop_trolley=([^;]*)").Groups(1).Value).FirstOrDefault(Function(v) v <> ""))
-        End Using
-    End Function
-
     Private Shared Function NewProduct(name As String, Optional zlei As String = "") As String
         Dim lei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & name & "')")
         Return Site.NewRow("insert into wn_cp(cp_flei,cp_zlei,cp_name,cp_hh,cp_image,cp_jg,cp_ss) values('" & lei & "','" & zlei & "','" & name & "','HH" & name & "','" & ProductTests.Img() & "',10,7)")
@@ -31,11 +16,11 @@ Public Class JointTests
         Site.Sql("insert into wn_user(user_uid,user_mima,user_dh,user_dz) values('" & uid & "','pw','120','家');")
         Dim s = Site.MemberLogin(uid)
         Dim link = Function(cp As String) WebUtility.HtmlDecode(Regex.Match(s.Get("Shop_Text.aspx?cp_id=" & cp), "href=""/([^""]*)"">加入购物车</a>").Groups(1).Value)
-        Dim added = Browse(s, "", link(a))
+        Dim added = s.WithCart("", link(a))
         Assert.Equal(("/shoptrolley.aspx", a & "|1"), added)
-        Assert.Equal(a & "|3," & b & "|1", Browse(s, a & "|3", link(b)).Cart)
-        Assert.Equal(a & "|3," & b & "|1", Browse(s, a & "|3," & b & "|1", link(a)).Cart)
-        Dim cart = Browse(s, a & "|1," & b & "|1", "shoptrolley.aspx").Page
+        Assert.Equal(a & "|3," & b & "|1", s.WithCart(a & "|3", link(b)).Cart)
+        Assert.Equal(a & "|3," & b & "|1", s.WithCart(a & "|3," & b & "|1", link(a)).Cart)
+        Dim cart = s.WithCart(a & "|1," & b & "|1", "shoptrolley.aspx").Page
         Assert.Contains(">杯" & t & "</a>", cart)
         Assert.Contains(">壶" & t & "</a>", cart)
         Dim form = Regex.Matches(cart, "<input type=""hidden"" name=""([^""]*)"" id=""[^""]*"" value=""([^""]*)""").Select(
@@ -43,7 +28,7 @@ Public Class JointTests
         For Each f In {"dd_xm", uid, "dd_dh", "120", "dd_dz", "家", "trolley_ok.x", "1", "trolley_ok.y", "1"}.Chunk(2)
             form.Add(New KeyValuePair(Of String, String)("UserControlM1_ascx$" & f(0), f(1)))
         Next
-        Assert.Contains("document.location.href='usercontrolpanel.aspx?panel_url=True'", Browse(s, a & "|1," & b & "|1", "shoptrolley.aspx", form).Page)
+        Assert.Contains("document.location.href='usercontrolpanel.aspx?panel_url=True'", s.WithCart(a & "|1," & b & "|1", "shoptrolley.aspx", form).Page)
         Assert.Equal("购物车商品|" & a & "|1," & b & "|1|20", Site.Sql("select dd_name,dd_hh,dd_cp_jg from wn_cp_dd where dd_xm='" & uid & "';"))
     End Sub
 

@@ -27,26 +27,14 @@ Public Class OrderTests
         Return s
     End Function
 
-    ' GETs the cart page with the cart cookie sent as a browser sends it (.NET's cookie container refuses commas in a value);
-    ' returns the page and the cart cookie that the site set (Nothing when none).
-    Private Shared Function CartPage(query As String, value As String) As (Page As String, Cart As String)
-        Using c As New Net.Http.HttpClient(New Net.Http.HttpClientHandler() With {.UseCookies = False, .AllowAutoRedirect = False})
-            Dim req As New Net.Http.HttpRequestMessage(Net.Http.HttpMethod.Get, Site.BaseUrl & "shoptrolley.aspx" & query)
-            req.Headers.Add("Cookie", "shop_trolley=" & value)
-            Dim r = c.SendAsync(req).Result
-            Dim sent = If(r.Headers.Contains("Set-Cookie"), r.Headers.GetValues("Set-Cookie"), {})
-            Return (r.Content.ReadAsStringAsync().Result, sent.Select(Function(h) Regex.Match(h, "^shop_trolley=([^;]*)").Groups(1).Value).FirstOrDefault(Function(v) v <> ""))
-        End Using
-    End Function
-
     <Fact>
     Public Sub CartChangesQuantitiesRemovesLinesAndEmpties()
         Dim a = NewProduct("杯", 10, 3), b = NewProduct("壶", 25, 5)
-        Dim page = CartPage("", a & "|2," & b & "|1").Page
+        Dim page = New Site().WithCart(a & "|2," & b & "|1", "shoptrolley.aspx").Page
         Assert.Contains(">杯</a></td><td>10</td>", page)
         Assert.Contains("shoptrolley.aspx?delete=" & b & "%7c1", page)
-        Assert.Equal(a & "|3," & b & "|1", CartPage("?shop=" & a & "%7C2&shop_sl_up=" & a & "%7C3", a & "|2," & b & "|1").Cart)
-        Assert.Equal(a & "|3", CartPage("?delete=" & b & "%7C1", a & "|3," & b & "|1").Cart)
+        Assert.Equal(a & "|3," & b & "|1", New Site().WithCart(a & "|2," & b & "|1", "shoptrolley.aspx?shop=" & a & "%7C2&shop_sl_up=" & a & "%7C3").Cart)
+        Assert.Equal(a & "|3", New Site().WithCart(a & "|3," & b & "|1", "shoptrolley.aspx?delete=" & b & "%7C1").Cart)
         Dim s = Cart(New Site(), a & "|3")
         s.Post("shoptrolley.aspx", "__EVENTTARGET", "UserControlM1_ascx$trolley_delete_all")
         Assert.Null(s.Cookie("shop_trolley"))

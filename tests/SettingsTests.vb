@@ -5,40 +5,9 @@ Imports Xunit
 
 ' Site settings, navigation menu and information pages (issue 3).
 Public Class SettingsTests
-    ' Posts the page's form as a browser would: every text box, text area and selected option, with the given fields changed.
-    Private Shared Function Submit(s As Site, path As String, page As String, ParamArray changes() As String) As String
-        Dim f As New Dictionary(Of String, String)
-        For Each m As Match In Regex.Matches(page, "<input type=""text""(?: value=""([^""]*)"")? name=""([^""]*)""")
-            f(m.Groups(2).Value) = WebUtility.HtmlDecode(m.Groups(1).Value)
-        Next
-        For Each m As Match In Regex.Matches(page, "<textarea name=""([^""]*)""[^>]*>([^<]*)</textarea>")
-            f(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value).TrimStart(ControlChars.Cr, ControlChars.Lf)
-        Next
-        For Each m As Match In Regex.Matches(page, "<select name=""([^""]*)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
-            Dim o = Regex.Match(m.Groups(2).Value, "<option selected=""selected"" value=""([^""]*)""")
-            If Not o.Success Then o = Regex.Match(m.Groups(2).Value, "<option value=""([^""]*)""")
-            If o.Success Then f(m.Groups(1).Value) = WebUtility.HtmlDecode(o.Groups(1).Value)
-        Next
-        For i = 0 To changes.Length - 1 Step 2
-            f(changes(i)) = changes(i + 1)
-        Next
-        Return s.PostForm(path, page, f.SelectMany(Function(p) {p.Key, p.Value}).ToArray())
-    End Function
-
     Private Shared Function Message(page As String, id As String) As String
         Return Regex.Match(page, "id=""" & id & """>([^<]*)<").Groups(1).Value
     End Function
-
-    ' Runs the action, then puts the settings file back as it was.
-    Private Shared Sub KeepingFile(file As String, action As Action)
-        Dim path = IO.Path.Combine(Site.Root, file)
-        Dim before = IO.File.ReadAllText(path)
-        Try
-            action()
-        Finally
-            IO.File.WriteAllText(path, before)
-        End Try
-    End Sub
 
     Private Shared Function NavId(bt As String) As String
         Return Site.Sql("select max(n_id) from wn_nav where n_bt='" & bt & "';")
@@ -47,12 +16,12 @@ Public Class SettingsTests
     <Fact>
     Public Sub BasicSettingsShowAndSave()
         Dim before = Site.Sql("select pz_replace||'|'||pz_qqappid from wn_pz where pz_id=1;").Split("|"c)
-        KeepingFile("web_xml/web_config.xml",
+        Site.KeepingFile("web_xml/web_config.xml",
             Sub()
                 Dim s = Site.AdminLogin()
                 Dim page = s.Get("parrot/admin_peizhi_jb.aspx")
                 Assert.Contains("value=""127.0.0.1:2525""", page)
-                Dim saved = Submit(s, "parrot/admin_peizhi_jb.aspx", page, "pz_name", "A&B 站", "pz_qq", "10001", "pz_replace", "坏词", "pz_qqappid", "app9", "up_ok", "保存")
+                Dim saved = s.Submit("parrot/admin_peizhi_jb.aspx", page, "pz_name", "A&B 站", "pz_qq", "10001", "pz_replace", "坏词", "pz_qqappid", "app9", "up_ok", "保存")
                 Assert.Equal("修改成功", Message(saved, "pz_ts"))
                 Dim xml = File.ReadAllText(Path.Combine(Site.Root, "web_xml/web_config.xml"))
                 Assert.Contains("<pz_QQ>10001</pz_QQ>", xml)
@@ -65,28 +34,28 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub BasicSettingsLeaveTheQqGroupWhenItsSwitchIsOff()
-        KeepingFile("web_xml/web_config.xml",
-            Sub() KeepingFile("web_xml/red_parrot.xml",
+        Site.KeepingFile("web_xml/web_config.xml",
+            Sub() Site.KeepingFile("web_xml/red_parrot.xml",
                 Sub()
                     Dim flags = Path.Combine(Site.Root, "web_xml/red_parrot.xml")
                     File.WriteAllText(flags, File.ReadAllText(flags).Replace("<parrot_qqkefu>True<", "<parrot_qqkefu>False<"))
                     Dim s = Site.AdminLogin()
                     Dim page = s.Get("parrot/admin_peizhi_jb.aspx")
                     Assert.DoesNotContain("name=""pz_qq""", page)
-                    Assert.Equal("修改成功", Message(Submit(s, "parrot/admin_peizhi_jb.aspx", page, "pz_qq", "777", "up_ok", "保存"), "pz_ts"))
+                    Assert.Equal("修改成功", Message(s.Submit("parrot/admin_peizhi_jb.aspx", page, "pz_qq", "777", "up_ok", "保存"), "pz_ts"))
                     Assert.Contains("<pz_QQ />", File.ReadAllText(Path.Combine(Site.Root, "web_xml/web_config.xml")))
                 End Sub))
     End Sub
 
     <Fact>
     Public Sub NavBarStyleSavesAndRefusesAnEmptyHeight()
-        KeepingFile("web_xml/web_css.xml",
+        Site.KeepingFile("web_xml/web_css.xml",
             Sub()
                 Dim s = Site.AdminLogin()
                 Dim page = s.Get("parrot/admin_peizhi_css_index1_1.aspx")
                 Assert.Contains("value=""#BC2D09""", page)
-                Assert.Equal("导航条高度不能为空，请修正后重试。", Message(Submit(s, "parrot/admin_peizhi_css_index1_1.aspx", page, "nav_height", "", "up_nav_ok", "保存"), "pz_nav_ts"))
-                Assert.Equal("恭喜！文件写入成功，赶快去站点看效果吧！", Message(Submit(s, "parrot/admin_peizhi_css_index1_1.aspx", page, "nav_height", "42", "navs_text", "#123456", "up_nav_ok", "保存"), "pz_nav_ts"))
+                Assert.Equal("导航条高度不能为空，请修正后重试。", Message(s.Submit("parrot/admin_peizhi_css_index1_1.aspx", page, "nav_height", "", "up_nav_ok", "保存"), "pz_nav_ts"))
+                Assert.Equal("恭喜！文件写入成功，赶快去站点看效果吧！", Message(s.Submit("parrot/admin_peizhi_css_index1_1.aspx", page, "nav_height", "42", "navs_text", "#123456", "up_nav_ok", "保存"), "pz_nav_ts"))
                 Dim xml = File.ReadAllText(Path.Combine(Site.Root, "web_xml/web_css.xml"))
                 Assert.Contains("<css_nav_height>42</css_nav_height>", xml)
                 Assert.Contains("<css_navs_text>#123456</css_navs_text>", xml)
@@ -99,7 +68,7 @@ Public Class SettingsTests
         Dim s = Site.AdminLogin()
         Dim page = s.Get("parrot/admin_peizhi_qq.aspx")
         Try
-            Assert.Equal("修改成功", Message(Submit(s, "parrot/admin_peizhi_qq.aspx", page, "pz_qq_name", "shop@qq", "pz_qq_id", "1234", "pz_qq_mima", "k""y", "up_ok", "保存"), "pz_ts"))
+            Assert.Equal("修改成功", Message(s.Submit("parrot/admin_peizhi_qq.aspx", page, "pz_qq_name", "shop@qq", "pz_qq_id", "1234", "pz_qq_mima", "k""y", "up_ok", "保存"), "pz_ts"))
             Assert.Equal("shop@qq|1234|k""y", Site.Sql("select pz_qq_name||'|'||pz_qq_id||'|'||pz_qq_mima from wn_pz where pz_id=1;"))
             Dim asp = File.ReadAllText(Path.Combine(Site.Root, "Platform_caifutong/dim.asp"))
             Assert.Contains("key = ""k""""y""", asp)
@@ -118,14 +87,14 @@ Public Class SettingsTests
         Dim page = s.Get("parrot/admin_nav.aspx")
         Assert.Contains("ScriptResource.axd", page)
         ' The update panel answers the list change as a partial page.
-        Dim delta = Submit(s, "parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_lei", "n_lei", "内部导航连接", "ScriptManager1", "admin_nav_UpdatePanel|n_lei", "__ASYNCPOST", "true")
+        Dim delta = s.Submit("parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_lei", "n_lei", "内部导航连接", "ScriptManager1", "admin_nav_UpdatePanel|n_lei", "__ASYNCPOST", "true")
         Assert.Contains("|updatePanel|admin_nav_UpdatePanel|", delta)
         Assert.Contains("<option value=""wn_new_lei"">文章分类导航</option>", delta)
-        page = Submit(s, "parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_lei", "n_lei", "内部导航连接")
+        page = s.Submit("parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_lei", "n_lei", "内部导航连接")
         Assert.Contains("name=""n_alias""", page)
-        page = Submit(s, "parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_navs", "n_navs", "wn_new_lei")
+        page = s.Submit("parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_navs", "n_navs", "wn_new_lei")
         Assert.Contains("<option selected=""selected"" value=""-1"">请选择相应分类</option>", page)
-        Dim added = Submit(s, "parrot/admin_nav.aspx", page, "n_leia", lei, "n_alias", "新闻别名", "add_new_lei_ok", "添加")
+        Dim added = s.Submit("parrot/admin_nav.aspx", page, "n_leia", lei, "n_alias", "新闻别名", "add_new_lei_ok", "添加")
         Assert.Equal("恭喜你已经成功添加一个导航，你可以选择继续添加", Message(added, "add_nav_ts"))
         Assert.Equal("news_tables.aspx?new_lei=" & lei & "|0|_self", Site.Sql("select n_url||'|'||n_fid||'|'||n_open from wn_nav where n_id=" & NavId("新闻别名") & ";"))
         Assert.Contains("新闻别名", s.Get("parrot/admin_nav.aspx"))
@@ -139,14 +108,14 @@ Public Class SettingsTests
         Dim sub1 = Site.Sql("insert into wn_cp_lei(cp_lei_bt,cp_lei_fid) values('导航小类'," & top & "); select last_insert_rowid();")
         Try
             Dim s = Site.AdminLogin()
-            Dim page = Submit(s, "parrot/admin_nav.aspx", s.Get("parrot/admin_nav.aspx"), "__EVENTTARGET", "n_lei", "n_lei", "内部导航连接")
-            Dim other = Submit(s, "parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_navs", "n_navs", "other")
+            Dim page = s.Submit("parrot/admin_nav.aspx", s.Get("parrot/admin_nav.aspx"), "__EVENTTARGET", "n_lei", "n_lei", "内部导航连接")
+            Dim other = s.Submit("parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_navs", "n_navs", "other")
             Assert.Contains("<option value=""message.aspx"">留言本</option>", other)
             Assert.Contains("<option value=""html/navtest.html"">navtest</option>", other)
-            page = Submit(s, "parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_navs", "n_navs", "wn_cp_lei")
-            page = Submit(s, "parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_leia", "n_leia", top)
+            page = s.Submit("parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_navs", "n_navs", "wn_cp_lei")
+            page = s.Submit("parrot/admin_nav.aspx", page, "__EVENTTARGET", "n_leia", "n_leia", top)
             Assert.Contains("<option selected=""selected"" value=""-1""> 以大分类作为导航连接</option>", page)
-            Submit(s, "parrot/admin_nav.aspx", page, "n_leib", sub1, "add_new_lei_ok", "添加")
+            s.Submit("parrot/admin_nav.aspx", page, "n_leib", sub1, "add_new_lei_ok", "添加")
             Assert.Equal("shop_tables.aspx?cp_lei=" & sub1, Site.Sql("select n_url from wn_nav where n_id=" & NavId("导航小类") & ";"))
         Finally
             File.Delete(html)
@@ -156,12 +125,12 @@ Public Class SettingsTests
     <Fact>
     Public Sub NavMenuAddsAnExternalLinkAndRefusesMissingFields()
         Dim s = Site.AdminLogin()
-        Dim page = Submit(s, "parrot/admin_nav.aspx", s.Get("parrot/admin_nav.aspx"), "__EVENTTARGET", "n_lei", "n_lei", "外部导航连接")
+        Dim page = s.Submit("parrot/admin_nav.aspx", s.Get("parrot/admin_nav.aspx"), "__EVENTTARGET", "n_lei", "n_lei", "外部导航连接")
         Assert.Contains("导航名称：", page)
-        Assert.Equal("有必填项没填，请修正后重试", Message(Submit(s, "parrot/admin_nav.aspx", page, "n_bt", "", "n_url", "http://example.com/", "add_new_lei_ok", "添加"), "add_nav_ts"))
+        Assert.Equal("有必填项没填，请修正后重试", Message(s.Submit("parrot/admin_nav.aspx", page, "n_bt", "", "n_url", "http://example.com/", "add_new_lei_ok", "添加"), "add_nav_ts"))
         Dim fresh = s.Get("parrot/admin_nav.aspx")
-        Assert.Equal("有必填项没填，请修正后重试", Message(Submit(s, "parrot/admin_nav.aspx", fresh, "add_new_lei_ok", "添加"), "add_nav_ts"))
-        Submit(s, "parrot/admin_nav.aspx", page, "n_bt", "外部站点", "n_url", "http://example.com/", "n_open", "_blank", "add_new_lei_ok", "添加")
+        Assert.Equal("有必填项没填，请修正后重试", Message(s.Submit("parrot/admin_nav.aspx", fresh, "add_new_lei_ok", "添加"), "add_nav_ts"))
+        s.Submit("parrot/admin_nav.aspx", page, "n_bt", "外部站点", "n_url", "http://example.com/", "n_open", "_blank", "add_new_lei_ok", "添加")
         Assert.Equal("http://example.com/|_blank", Site.Sql("select n_url||'|'||n_open from wn_nav where n_id=" & NavId("外部站点") & ";"))
     End Sub
 
@@ -187,9 +156,9 @@ Public Class SettingsTests
         Dim page = s.Get(path)
         Assert.Contains("value=""编辑项""", page)
         Assert.Contains("<option selected=""selected"" value=""-1"">不修改隶属</option>", page)
-        Assert.Equal("有必填项没填，请修正后重试", Message(Submit(s, path, page, "n_url", "", "up_new_zlei_ok", "修改"), "up_nav_ts"))
-        Assert.Equal("隶属不能设成自己", Message(Submit(s, path, page, "n_fid", id, "up_new_zlei_ok", "修改"), "up_nav_ts"))
-        Assert.Equal("修改成功", Message(Submit(s, path, page, "n_bt", "已编辑", "n_open", "_blank", "up_new_zlei_ok", "修改"), "up_nav_ts"))
+        Assert.Equal("有必填项没填，请修正后重试", Message(s.Submit(path, page, "n_url", "", "up_new_zlei_ok", "修改"), "up_nav_ts"))
+        Assert.Equal("隶属不能设成自己", Message(s.Submit(path, page, "n_fid", id, "up_new_zlei_ok", "修改"), "up_nav_ts"))
+        Assert.Equal("修改成功", Message(s.Submit(path, page, "n_bt", "已编辑", "n_open", "_blank", "up_new_zlei_ok", "修改"), "up_nav_ts"))
         Assert.Equal("已编辑|c.aspx|0|_blank", Site.Sql("select n_bt||'|'||n_url||'|'||n_fid||'|'||n_open from wn_nav where n_id=" & id & ";"))
     End Sub
 

@@ -42,6 +42,32 @@ Public Class Site
         Return Send(path, form)
     End Function
 
+    ' Posts the page's form as a browser would: every text box, text area and selected option, with the given fields changed.
+    Public Function Submit(path As String, page As String, ParamArray changes() As String) As String
+        Dim f As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(page, "<input type=""text""(?: value=""([^""]*)"")? name=""([^""]*)""")
+            f(m.Groups(2).Value) = WebUtility.HtmlDecode(m.Groups(1).Value)
+        Next
+        For Each m As Match In Regex.Matches(page, "<textarea[^>]* name=""([^""]*)""[^>]*>([^<]*)</textarea>")
+            f(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value).TrimStart(ControlChars.Cr, ControlChars.Lf)
+        Next
+        For Each m As Match In Regex.Matches(page, "<select name=""([^""]*)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
+            Dim o = Regex.Match(m.Groups(2).Value, "<option selected=""selected"" value=""([^""]*)""")
+            If Not o.Success Then o = Regex.Match(m.Groups(2).Value, "<option value=""([^""]*)""")
+            If o.Success Then f(m.Groups(1).Value) = WebUtility.HtmlDecode(o.Groups(1).Value)
+        Next
+        For i = 0 To changes.Length - 1 Step 2
+            f(changes(i)) = changes(i + 1)
+        Next
+        Return PostForm(path, page, f.SelectMany(Function(p) {p.Key, p.Value}).ToArray())
+    End Function
+
+    ' A text area's text as the browser shows it (the newline after the opening tag dropped).
+    Public Shared Function TextArea(page As String, id As String) As String
+        Dim t = WebUtility.HtmlDecode(Regex.Match(page, "<textarea[^>]*id=""" & id & """[^>]*>([\s\S]*?)</textarea>").Groups(1).Value)
+        Return Regex.Replace(t, "^\r?\n", "")
+    End Function
+
     ' The page's hidden fields (view state, event validation) that are not given, then the given fields.
     Private Shared Function FormFields(page As String, fields() As String) As List(Of KeyValuePair(Of String, String))
         Dim form As New List(Of KeyValuePair(Of String, String))
@@ -62,6 +88,20 @@ Public Class Site
         Return r.Content.ReadAsStringAsync().GetAwaiter().GetResult()
     End Function
 
+    ' A request (GET, or POST of form) with this browser's cookies and the cart cookie as a browser sends it (.NET's cookie
+    ' container refuses commas in a value); returns the page (or where it redirects) and the cart cookie that the site set.
+    Public Function WithCart(cart As String, path As String, Optional form As List(Of KeyValuePair(Of String, String)) = Nothing) As (Page As String, Cart As String)
+        Using c As New HttpClient(New HttpClientHandler() With {.UseCookies = False, .AllowAutoRedirect = False})
+            Dim req As New HttpRequestMessage(If(form Is Nothing, HttpMethod.Get, HttpMethod.Post), BaseUrl & path)
+            If form IsNot Nothing Then req.Content = New FormUrlEncodedContent(form)
+            req.Headers.Add("Cookie", String.Join("; ", {Cookies.GetCookieHeader(New Uri(BaseUrl)), "shop_trolley=" & cart}.Where(Function(h) h <> "")))
+            Dim r = c.SendAsync(req).GetAwaiter().GetResult()
+            Dim sent = If(r.Headers.Contains("Set-Cookie"), r.Headers.GetValues("Set-Cookie"), {})
+            Return (If(r.Headers.Location?.ToString(), r.Content.ReadAsStringAsync().GetAwaiter().GetResult()),
+                    sent.Select(Function(h) Regex.Match(h, "^shop_trolley=([^;]*)").Groups(1).Value).FirstOrDefault(Function(v) v <> ""))
+        End Using
+    End Function
+
     Public Function Cookie(name As String) As String
         Dim c = Cookies.GetCookies(New Uri(BaseUrl))(name)
         Return If(c Is Nothing, Nothing, c.Value)
@@ -75,6 +115,24 @@ Public Class Site
 
     ' A 1x1 GIF: the pages read uploads back through System.Drawing.
     Public Shared ReadOnly Gif As Byte() = Convert.FromHexString("47494638396101000100800000000000ffffff21f90401000000002c00000000010001000002024401003b")
+
+    ' Runs the action, then puts the site file (relative to the root) back as it was, byte for byte.
+    Public Shared Sub KeepingFile(file As String, action As Action)
+        Dim path = IO.Path.Combine(Root, file), before = IO.File.ReadAllBytes(path)
+        Try
+            action()
+        Finally
+            IO.File.WriteAllBytes(path, before)
+        End Try
+    End Sub
+
+    ' Waits up to 30 s for ok, as for a page that Mono compiles anew after its file changed.
+    Public Shared Sub WaitFor(ok As Func(Of Boolean))
+        For i = 1 To 30
+            If ok() Then Return
+            Threading.Thread.Sleep(1000)
+        Next
+    End Sub
 
     ' A unique 8-character piece for the names a test makes.
     Public Shared Function Tag() As String
