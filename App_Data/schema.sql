@@ -407,6 +407,8 @@ CREATE TABLE wn_ly (
 INSERT INTO wn_pz (pz_id, pz_bt) VALUES (1, 20);
 INSERT INTO wn_admin (admin_id, admin_name, admin_mima) VALUES (1, 'admin', 'admin888');
 INSERT INTO wn_user_lei (user_lei_id, user_lei_name, user_lei_jiage, user_lei_grade, user_lei_grade_True) VALUES (1, '普通会员', 1, 0, 'False');
+INSERT INTO wn_user (user_id, user_uid, user_mima, user_lei) VALUES (1, 'member', 'member888', 1);
+INSERT INTO wn_wz (wz_id, wz_bt, wz_nr) VALUES (1, '关于我们', '<p>本站的简介。</p>');
 INSERT INTO wn_yq_lei (yq_lei_id, yq_lei_name) VALUES (1, '默认分类');
 
 COMMIT;

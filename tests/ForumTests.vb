@@ -195,6 +195,7 @@ Public Class ForumTests
         Assert.Contains("我的回复", page)
         Assert.DoesNotContain("别人的回复", page)
         Assert.Contains("共 1 条", page)
+        Assert.Contains("<a href=""../BBS_Text.aspx?text_id=" & id & """ target=""_blank"">查看原帖</a>", page)
         s.PostForm("user/bbs_reply.aspx", page, "bbs_int_id", mine, "bbs_int_id", theirs, "new_quantity_delete", "批量删除回复")
         Assert.Equal(theirs, Site.Sql("select group_concat(bbs_reply_id) from wn_bbs_reply where bbs_reply_text_id=" & id & ";"))
         Assert.Contains("你还没登陆无法访问，请登陆后重试", New Site().Get("user/bbs_reply.aspx"))

@@ -19,6 +19,16 @@ Public Class FoundationTests
     End Sub
 
     <Fact>
+    Public Sub SeededMemberLogsInAndSeededInformationPageOpens()
+        Dim s As New Site()
+        s.Post("web_aspx/web_user_login.aspx", "web_user_login_top_name", "member", "web_user_login_top_mima", "member888", "web_user_login_top_ok", "登录")
+        Assert.Contains("欢迎您，member", s.Get("web_aspx/web_user_login.aspx"))
+        Dim info = New Site().Get("information.aspx?wz_id=1")
+        Assert.Contains("<title>关于我们 - ", info)
+        Assert.Contains("本站的简介。", info)
+    End Sub
+
+    <Fact>
     Public Sub AdminLoginRefusesWrongAndEmptyInput()
         Dim s As New Site()
         Dim wrong = s.Post("parrot/index.aspx", "admin_name", "admin", "admin_mima", "nope", "admin_yl", "parrot", "admin_log_ok.x", "1", "admin_log_ok.y", "1")

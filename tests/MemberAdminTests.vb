@@ -83,7 +83,7 @@ Public Class MemberAdminTests
     End Sub
     ' the form field name of the list item whose value is v (CheckBoxList items post as List$n)
     Private Shared Function Box(page As String, v As String) As String
-        Return Regex.Match(page, "name=""([^""]+)"" value=""" & v & """").Groups(1).Value
+        Return Regex.Match(page, "type=""checkbox"" name=""([^""]+)"" value=""" & v & """").Groups(1).Value
     End Function
 
     <Fact>
@@ -98,7 +98,7 @@ Public Class MemberAdminTests
                                "user_sec", "女", "user_lei", "1", "user_pl_admin", "True", Box(page, cat), cat, "up_user_ok", "修改")
         Assert.Contains("会员信息修改成功", saved)
         Assert.Equal("张三|z@example.com|7|12.5|女|" & cat & "|True", Q("select user_name,user_mial,user_redB,user_jifen,user_sec,user_admingrade,user_pl_admin from wn_user where user_id=" & id & ";"))
-        Assert.Contains("checked=""checked""", Regex.Match(s.Get("parrot/admin_user_text.aspx?id=" & id), "<input[^>]*value=""" & cat & """[^>]*>").Value)
+        Assert.Contains("checked=""checked""", Regex.Match(s.Get("parrot/admin_user_text.aspx?id=" & id), "<input[^>]*type=""checkbox""[^>]*value=""" & cat & """[^>]*>").Value)
         ' points that are not a number: nothing is saved and no message shows
         Dim bad = s.Post("parrot/admin_user_text.aspx?id=" & id, "user_name", "李四", "user_redB", "7", "user_jifen", "x", "up_user_ok", "修改")
         Assert.DoesNotContain("会员信息修改成功", bad)

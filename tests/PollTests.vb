@@ -17,7 +17,7 @@ Public Class PollTests
         Dim ids = NewPoll(), path = "web_aspx/web_news_diaocha.aspx?dc_id=" & ids(0)
         Dim visitor As New Site()
         Dim page = visitor.Get(path)
-        Assert.Contains("value=""" & ids(1) & """", page)
+        Assert.Contains("name=""new_dc_radio"" value=""" & ids(1) & """", page)
         Assert.Contains("乙" & tag & "</td><td>4 票", page)
         Assert.Contains("请选择要投票的项", visitor.PostForm(path, page, "new_dc_ok", "投票"))
         Assert.Contains("甲" & tag & "</td><td>1 票", visitor.PostForm(path, page, "new_dc_radio", ids(1), "new_dc_ok", "投票"))

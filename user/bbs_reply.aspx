@@ -63,7 +63,7 @@
                                                 <td class="bg_1" style="text-align:center"><%#Container.ItemIndex+1%></td>
                                                 <td class="bg_1" style='text-align:left;text-indent:5px'><%#Container.DataItem("bbs_reply_text")%></td>
                                                 <td class="bg_1" style='text-align:center'><%#Container.DataItem("bbs_reply_time")%></td>
-                                                <td class="bg_1" style='text-align:center'><a href="ubb_bbs.aspx?id=<%#Container.DataItem("bbs_reply_text_id")%>">查看原帖</a></td>
+                                                <td class="bg_1" style='text-align:center'><a href="../BBS_Text.aspx?text_id=<%#Container.DataItem("bbs_reply_text_id")%>" target="_blank">查看原帖</a></td>
                                             </tr>
                                         </tbody>
                                     </ItemTemplate>
