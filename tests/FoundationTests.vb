@@ -20,8 +20,7 @@ Public Class FoundationTests
 
     <Fact>
     Public Sub SeededMemberLogsInAndSeededInformationPageOpens()
-        Dim s As New Site()
-        s.Post("web_aspx/web_user_login.aspx", "web_user_login_top_name", "member", "web_user_login_top_mima", "member888", "web_user_login_top_ok", "登录")
+        Dim s = Site.MemberLogin("member", "member888")
         Assert.Contains("欢迎您，member", s.Get("web_aspx/web_user_login.aspx"))
         Dim info = New Site().Get("information.aspx?wz_id=1")
         Assert.Contains("<title>关于我们 - ", info)

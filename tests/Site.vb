@@ -149,9 +149,9 @@ Public Class Site
         Return NewRow("insert into wn_user(user_uid,user_mima,user_lei) values('" & uid & "','pw',1)")
     End Function
 
-    Public Shared Function MemberLogin(uid As String) As Site
+    Public Shared Function MemberLogin(uid As String, Optional password As String = "pw") As Site
         Dim s As New Site()
-        s.Post("web_aspx/web_user_login.aspx", "web_user_login_top_name", uid, "web_user_login_top_mima", "pw", "web_user_login_top_ok", "登录")
+        s.Post("web_aspx/web_user_login.aspx", "web_user_login_top_name", uid, "web_user_login_top_mima", password, "web_user_login_top_ok", "登录")
         Return s
     End Function
 
