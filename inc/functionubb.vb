@@ -140,6 +140,17 @@ Public Class functionubb
         Return text(str).Replace("&#39;", "'").Replace("&quot;", """").Replace("&gt;", ">").Replace("&lt;", "<").Replace("&amp;", "&")
     End Function
 
+    ' 会员登录验证: the member cookies are those that a login wrote, the token that Application keeps
+    ' for login_user_id with that member's own name and class
+    Public Function user_login() As Boolean
+        Dim c As HttpCookieCollection = HttpContext.Current.Request.Cookies
+        If c("login_user_id") Is Nothing OrElse c("qiye_vip_name") Is Nothing OrElse c("qiye_vip_lei_id") Is Nothing Then Return False
+        Dim id As String = c("login_user_id").Value
+        Dim token As Object = HttpContext.Current.Application("user_login_app" & id)
+        If token Is Nothing OrElse c("user_login_app" & id) Is Nothing OrElse CStr(token) <> c("user_login_app" & id).Value Then Return False
+        Return tables("select user_id from wn_user where user_id=@p0 and user_uid=@p1 and user_lei=@p2", Val(id), HttpUtility.UrlDecode(c("qiye_vip_name").Value), Val(c("qiye_vip_lei_id").Value)).Rows.Count > 0
+    End Function
+
     ' 后台安全验证: admin cookies of this site, else the login page in the top window
     Public Sub cms_anquan()
         Dim req As HttpRequest = HttpContext.Current.Request
