@@ -50,8 +50,9 @@ Public Class MemberTests
         Dim lei = Site.Sql("insert into wn_user_lei(user_lei_name,user_lei_grade,user_lei_grade_True) values('金牌会员',900000,'True'); select last_insert_rowid();")
         Try
             Site.Sql("update wn_user set user_jifen=900000 where user_id=" & id & ";")
-            Site.MemberLogin(uid)
+            Dim s = Site.MemberLogin(uid)
             Assert.Equal(lei, Site.Sql("select user_lei from wn_user where user_id=" & id & ";"))
+            Assert.Equal(lei, s.Cookie("qiye_vip_lei_id"))
         Finally
             Site.Sql("delete from wn_user_lei where user_lei_id=" & lei & ";")
         End Try

@@ -21,10 +21,11 @@ Partial Class parrot_user_new_pl_hy
         '判断用户名是否为空，若为空使用IP
         Dim User_Name As String
         Try
+            If Not ubb.user_login() Then Throw New Exception()
             User_Name = Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)
         Catch ex As Exception
             User_Name = Request.UserHostAddress
-            User_Name = User_Name.Remove(User_Name.LastIndexOf("."), User_Name.Length - User_Name.LastIndexOf("."))
+            User_Name = User_Name.Remove(User_Name.LastIndexOfAny(".:".ToCharArray()), User_Name.Length - User_Name.LastIndexOfAny(".:".ToCharArray()))
             User_Name &= ".*"
         End Try
 
@@ -71,6 +72,7 @@ Partial Class parrot_user_new_pl_hy
             cmd.CommandText = "update wn_new_pl set pl_nr=pl_nr+'" + hy.Replace("'", "''") + "' where pl_id=" & pl_id
             cmd.ExecuteNonQuery()
             conn.Close()
+            Session.Remove("captcha_int")
             pl_hy_ts.Text = "回应评论成功!"
             Exit Sub
         End If

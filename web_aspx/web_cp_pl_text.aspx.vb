@@ -48,7 +48,7 @@ Partial Public Class web_aspx_web_cp_pl_text
             End Try
             Dim cp_id As Long
             Long.TryParse(Request.QueryString("cp_id"), cp_id)
-            If qiye_vip_names = "False" Then
+            If qiye_vip_names = "False" OrElse Not ubb.user_login() Then
                 Response.Write("<script>alert('评论提交失败!只有注册用户才能评论该商品');document.location.href='web_cp_pl_text.aspx?cp_id=" & cp_id.ToString() & "';</script>")
                 Response.End()
             ElseIf ubb.scalar("select count(*) from wn_cp_pl where pl_user_name='" & Replace(qiye_vip_names, "'", "''") & "' and pl_uid=" & cp_id) > 0 Then

@@ -17,6 +17,7 @@ Partial Class web_aspx_web_news_pl_text
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         If Request.QueryString("new_pl_delete") = "True" Then
+            ubb.cms_anquan()
             If ubb.tables("select new_Author from wn_new where new_id=" & ubb.tables("select pl_uid from wn_new_pl where pl_id=" & Val(Request.QueryString("new_pl_delete_id"))).rows(0).item("pl_uid")).rows(0).item("new_Author") <> "admin" Then
                 If ubb.scalar("select count(*) from wn_user where user_uid='" & sql_text(ubb.tables("select new_Author from wn_new where new_id=" & Val(Request.QueryString("new_id"))).rows(0).item("new_Author")) & "'") > 0 Then
                     conn.open
@@ -86,13 +87,13 @@ Partial Class web_aspx_web_news_pl_text
         If new_pl_nr.Text <> "" Then
             Dim str As String
             Try
-                str = Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)
+                str = If(ubb.user_login(), Server.UrlDecode(Request.Cookies("qiye_vip_name").Value), Request.UserHostAddress)
             Catch ex As Exception
                 str = Request.UserHostAddress
             End Try
             If ubb.scalar("select count(*) from wn_new_pl where pl_user_name='" & sql_text(str) & "' and pl_uid=" & Val(Request.QueryString("new_id"))) > 0 Then
                 '防止用户重复提交评论
-                Response.Write("<script>alert('你已经提交过评论，请不要重复提交！谢谢你的支持');document.location.href='web_news_pl_text.aspx?new_id=" & Request.QueryString("new_id") & "';</script>")
+                Response.Write("<script>alert('你已经提交过评论，请不要重复提交！谢谢你的支持');document.location.href='web_news_pl_text.aspx?new_id=" & Val(Request.QueryString("new_id")) & "';</script>")
                 Response.End()
             Else
                 Dim new_pl_ok As String = ubb.ubb(new_pl_nr.Text)
@@ -135,7 +136,7 @@ Partial Class web_aspx_web_news_pl_text
                 End Try
             End If
             If ubb.xml_tables("web_config.xml", "pz_pl_sh") = "未审" Then
-                Response.Write("<script>alert('评论已提交审核，请不要重复提交！谢谢你的支持');document.location.href='web_news_pl_text.aspx?new_id=" & Request.QueryString("new_id") & "';</script>")
+                Response.Write("<script>alert('评论已提交审核，请不要重复提交！谢谢你的支持');document.location.href='web_news_pl_text.aspx?new_id=" & Val(Request.QueryString("new_id")) & "';</script>")
                 Response.End()
             Else
                 Response.Redirect("web_news_pl_text.aspx?new_id=" & Request.QueryString("new_id"))

@@ -25,6 +25,7 @@ Partial Public Class web_aspx_web_user_login
                             login_cmd.CommandText = "update wn_user set user_lei='" & user_lei_just_db.Rows(0)("user_lei_id") & "' where user_id=" & user_tb.Rows(0)("user_id")
                             login_cmd.executenonquery()
                             login_conn.close()
+                            user_tb.Rows(0)("user_lei") = user_lei_just_db.Rows(0)("user_lei_id")
                         End If
                     End If
                 End If
