@@ -45,9 +45,9 @@ Partial Class web_js_web_shop_table
         End If
 
         If Request.QueryString("where") = "all" Then
-            whe = whe.Replace("all", "")
+            whe = whe.Remove(whe.Length - 3)
         Else
-            whe = whe.Replace("all", " and [" & Replace(Request.QueryString("where"), "]", "]]") & "]='True'")
+            whe = whe.Remove(whe.Length - 3) & " and [" & Replace(Request.QueryString("where"), "]", "]]") & "]='True'"
         End If
 
         Dim topCount As Integer
