@@ -25,7 +25,7 @@ Public Class UserForm
         ' Only an id that parses as Long reaches the SQL text; a missing, non-numeric or unknown
         ' id leaves the title unset and loads no controls.
         If Long.TryParse(Request.QueryString("id"), formId) AndAlso ubb.scalar("select count(*) from wn_form where form_id=" & formId.ToString()) > 0 Then
-            UserFormTitle = ubb.scalar("select count(*) from wn_form where form_id=" & formId.ToString())
+            UserFormTitle = ubb.scalar("select form_name from wn_form where form_id=" & formId.ToString())
             ubb.control_ascx()
         End If
     End Sub

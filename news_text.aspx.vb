@@ -24,7 +24,7 @@ Partial Class news_text
             new_id = ubb.tables("select * from wn_new where new_id=" & query_new_id()).rows(0).item("new_flei")
 
             If ubb.tables("select * from wn_new_lei where new_lei_id=" & new_id).rows(0).item("new_lei_look") <> "True" Then
-                If Request.Cookies("qiye_vip") Is Nothing = True Then
+                If Request.Cookies("qiye_vip") Is Nothing = True OrElse Not ubb.user_login() Then
                     Response.Write("<script>alert('对不起！此分类只对会员公开，请先登陆 ！如有疑问请联系管理员');document.location.href='User_Login.aspx';</script>")
                     Response.End()
                 ElseIf Request.Cookies("qiye_vip").Value.Length = 0 Then
@@ -34,7 +34,7 @@ Partial Class news_text
                     '用户所属分类权限
                     Dim qiye_vip_lei_id As String = Request.Cookies("qiye_vip_lei_id").Value
                     '文章所在分类下的用户权限
-                    If qiye_vip_lei_id < ubb.tables("select * from wn_new_lei where new_lei_id=" & new_id).rows(0).item("new_lei_look") Then
+                    If Val(qiye_vip_lei_id) < Val(ubb.tables("select * from wn_new_lei where new_lei_id=" & new_id).rows(0).item("new_lei_look")) Then
                         Response.Write("<script>alert('对不起！本类文章只对[" & ubb.tables("select * from wn_user_lei where user_lei_id=" & ubb.tables("select * from wn_new_lei where new_lei_id=" & new_id).rows(0).item("new_lei_look")).rows(0).item("user_lei_name") & "]以上会员公开。如有疑问请联系管理员');document.location.href='index.aspx';</script>")
                         Response.End()
                     End If
@@ -43,7 +43,7 @@ Partial Class news_text
                     Response.End()
                 End If
             End If
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is System.Threading.ThreadAbortException
             Response.Write("<script>alert('错误提示：对不起！您当前所浏览的信息已不存在！');top.location='" & ubb.url() & "index.aspx" & "';</script>")
             Response.End()
         End Try

@@ -211,6 +211,7 @@ Public Class ArticleTests
         Dim s As New Site()
         Assert.Contains("对不起！此分类只对会员公开，请先登陆", s.Get("news_tables.aspx?new_lei=" & c))
         Assert.Contains("对不起！此分类只对会员公开，请先登陆", s.Get("news_text.aspx?new_id=" & a))
+        Assert.DoesNotContain("已不存在", s.Get("news_tables.aspx?new_lei=" & c) & s.Get("news_text.aspx?new_id=" & a))
         Assert.Contains("错误提示：对不起！您当前所浏览的信息已不存在！", s.Get("news_text.aspx?new_id=999999"))
         Assert.Contains("错误提示：对不起！您当前所浏览的信息已不存在！", s.Get("news_tables.aspx?new_lei=999999"))
         Dim uid = "look" & Guid.NewGuid().ToString("N").Substring(0, 8)

@@ -81,6 +81,7 @@ Public Class FormTests
         Dim id = NewForm("姓名,文本单行,200,22|性别,拉下性别,0,0|说明,文本多行,300,80"), path = "UserForm.aspx?id=" & id
         Dim s As New Site()
         Dim page = s.Get(path)
+        Assert.Contains("<title>表单" & tag & " - ", page)
         Assert.Contains("name=""form_text_2""", page)
         Assert.Contains("src=""/web_aspx/web_captcha.aspx""", page)
         Dim captcha = Regex.Match(page, "name=""([^""]*from_captcha)""").Groups(1).Value, ok = captcha.Replace("from_captcha", "web_form_ok")
