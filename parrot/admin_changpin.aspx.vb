@@ -138,8 +138,10 @@ Partial Public Class qiye_admin_admin_changpin
             For i As Integer = 0 To Request.Form("cp_int_id").Split(",").Length - 1
                 Dim image_dt As New DataTable
                 image_dt = ubb.tables("select cp_image from wn_cp where cp_id=" & CLng(Val(Request.Form("cp_int_id").Split(",")(i))))
-                System.IO.File.Delete(Server.MapPath("../shop_file_pages/" & image_dt.Rows(0).Item("cp_image")))
-                System.IO.File.Delete(Server.MapPath("../shop_file_pages/sl/" & image_dt.Rows(0).Item("cp_image")))
+                If image_dt.Rows.Count > 0 AndAlso image_dt.Rows(0).Item("cp_image") & "" <> "" Then
+                    System.IO.File.Delete(Server.MapPath("../shop_file_pages/" & image_dt.Rows(0).Item("cp_image")))
+                    System.IO.File.Delete(Server.MapPath("../shop_file_pages/sl/" & image_dt.Rows(0).Item("cp_image")))
+                End If
 
                 conn.Open()
                 cmd.Connection = conn
@@ -265,7 +267,7 @@ Partial Public Class qiye_admin_admin_changpin
     Protected Sub cp_quantity_Print_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cp_quantity_Print.Click
         If Request.Form("cp_int_id") <> "" Then
             Print = "<script language=""javascript"" type=""text/javascript"">"
-            Print = Print & "ShowHtmlString(700,370,'admin_changpin_Print.aspx?cp_id=" & Request.Form("cp_int_id") & "','商品列表');"
+            Print = Print & "ShowHtmlString(700,370,'admin_changpin_Print.aspx?cp_id=" & HttpUtility.JavaScriptStringEncode(Request.Form("cp_int_id")) & "','商品列表');"
             Print = Print & "</script>"
         End If
     End Sub

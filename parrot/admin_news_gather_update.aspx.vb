@@ -175,7 +175,7 @@ Partial Public Class parrot_admin_news_gather_update
                     End If
                 Next
                 up_gather_ts.Text = text_title
-                gather_text_text.Text = text_content
+                gather_text_text.Text = Server.HtmlEncode(text_content)
                 gather_ok.Enabled = True
             Catch ex As Exception
                 up_gather_ts.Text = "自定义内容替换有误，请检查【查找正文字符】【替换自定字符】！"

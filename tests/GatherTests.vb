@@ -78,7 +78,7 @@ Public Class GatherTests
         Assert.Contains("web_news_gather_action.aspx?id=" & id, page)
         Dim tried = Submit(s, path, page, "up_gather_replacehtml$0", "</?a\b[^>]*>", "up_gather_tobe", "x")
         Assert.Contains("<span id=""up_gather_ts"">标题一" & tag & "</span>", tried)
-        Assert.Contains("正文一链接<img src=""p.gif"">AD", tried)
+        Assert.Contains("正文一链接&lt;img src=&quot;p.gif&quot;&gt;AD", tried)
         Assert.DoesNotContain("disabled", Regex.Match(tried, "<input[^>]*id=""gather_ok""[^>]*>").Value)
         Assert.Contains("恭喜！采集规则保存成功！", Submit(s, path, tried, "up_gather_name", "改名" & tag, "gather_ok", "x"))
         Assert.Equal("改名" & tag & "|True,False,False,False,False,False,False||</?a\b[^>]*>",

@@ -126,6 +126,8 @@ Public Class ProductTests
         Assert.DoesNotContain("甲" & t, s.Post(path, "cp_int_id", a, "cp_quantity_delete", "删除"))
         Assert.Equal("0|0", Site.Sql("select count(*),(select count(*) from wn_cp_pl where pl_uid=" & a & ") from wn_cp where cp_id=" & a & ";"))
         Assert.False(File.Exists(Shop(image)))
+        s.Post(path, "cp_int_id", b, "cp_quantity_delete", "删除")
+        Assert.Equal("0", Site.Sql("select count(*) from wn_cp where cp_id=" & b & ";"))
     End Sub
 
     <Fact>
