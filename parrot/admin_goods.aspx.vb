@@ -305,7 +305,11 @@ Partial Public Class parrot_admin_goods
             For i As Integer = 0 To Request.Form("checkbox_id").Split(",").Length - 1
                 If ubb.scalar("select count(*) from wn_goods where g_effective='有效' and g_id=" & CLng(Val(Request.Form("checkbox_id").Split(",")(i)))) > 0 Then
                     Dim table As DataTable = ubb.tables("select * from wn_goods where g_id=" & CLng(Val(Request.Form("checkbox_id").Split(",")(i))))
-                    cmd.commandtext = "insert into wn_goods(g_name,g_img_url,g_site,g_manner,g_equation,g_quantity,g_effective_time,g_user_id,g_outuser_time)values('" & table.Rows(0)("g_name") & "','" & table.Rows(0)("g_img_url") & "','" & table.Rows(0)("g_site") & "','" & table.Rows(0)("g_manner") & "','" & table.Rows(0)("g_equation") & "','" & table.Rows(0)("g_quantity") & "','" & table.Rows(0)("g_effective_time") & "','" & table.Rows(0)("g_user_id") & "','" & table.Rows(0)("g_outuser_time") & "')"
+                    cmd.commandtext = "insert into wn_goods(g_name,g_img_url,g_site,g_manner,g_equation,g_quantity,g_effective_time,g_user_id,g_outuser_time)values(@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8)"
+                    cmd.Parameters.Clear()
+                    For Each c As String In "g_name,g_img_url,g_site,g_manner,g_equation,g_quantity,g_effective_time,g_user_id,g_outuser_time".Split(",")
+                        cmd.Parameters.AddWithValue("@p" & cmd.Parameters.Count, table.Rows(0)(c))
+                    Next
                     cmd.executenonquery()
                 End If
             Next
