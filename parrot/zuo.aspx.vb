@@ -15,7 +15,8 @@ Public Class parrot_zuo
 
         ubb.cms_anquan()
         wz_zuo_tb = ubb.tables("select * from wn_wz order by wz_orderby asc")
-        If Request.QueryString("delete") = "wz" Then
+        If Application("zuo_key") Is Nothing Then Application("zuo_key") = Guid.NewGuid().ToString("N")
+        If Request.QueryString("delete") = "wz" AndAlso Request.QueryString("delete_key") = Application("zuo_key") Then
             conn.Open()
             zuo_cmd.Connection = conn
             zuo_cmd.CommandText = "delete from wn_wz where wz_id=" & CLng(Request.QueryString("delete_id"))
@@ -57,7 +58,7 @@ Public Class parrot_zuo
 
             Label1.Text += "<td height=""20"" class=""wuse12""><a href=""admin_wengzhang.aspx?update_id=" & wz_zuo_tb.Rows(n).Item("wz_id") & """ target=""mainFrame"" onmouseover=""wsug(event, '<table width=80 border=0 cellspacing=3 cellpadding=0><tr><td width=40 class=wuse12>ID号：</td><td>" & wz_zuo_tb.Rows(n).Item("wz_id") & "</td></tr><tr><td class=wuse12>类别：</td><td>" & wz_zuo_tb.Rows(n).Item("wz_category") & "</td></tr><tr><td class=wuse12>排序：</td><td>" & wz_zuo_tb.Rows(n).Item("wz_orderby") & "</td></tr><tr><td class=wuse12>转接：</td><td>" & wz_zuo_tb.Rows(n).Item("wz_urlid") & "</td></tr></table>')"" onmouseout=""wsug(event, 0)"">" & wz_zuo_tb.Rows(n).Item("wz_bt") & "</a></td>"
             If ubb.xml_tables("red_parrot.xml", "parrot_add_wz") = "True" Then
-                Label1.Text += "<td width=""5%"" class=""wuse12""> <a href=""?admin_url=" & Server.UrlEncode(Request.QueryString("admin_url")) & "&admin_url_2=" & Server.UrlEncode(Request.QueryString("admin_url_2")) & "&delete=wz&delete_id=" & wz_zuo_tb.Rows(n).Item("wz_id") & """ onclick=""javascrip:return confirm('你确认要删除此信息吗？');""><img src=""image/delete.gif"" width=""10"" height=""11"" border=""0""/></a></td>"
+                Label1.Text += "<td width=""5%"" class=""wuse12""> <a href=""?admin_url=" & Server.UrlEncode(Request.QueryString("admin_url")) & "&admin_url_2=" & Server.UrlEncode(Request.QueryString("admin_url_2")) & "&delete=wz&delete_key=" & Application("zuo_key") & "&delete_id=" & wz_zuo_tb.Rows(n).Item("wz_id") & """ onclick=""javascrip:return confirm('你确认要删除此信息吗？');""><img src=""image/delete.gif"" width=""10"" height=""11"" border=""0""/></a></td>"
             End If
             Label1.Text += "</tr>"
         Next

@@ -62,7 +62,7 @@ Public Class FoundationTests
         Dim menu = s.Get("parrot/zuo.aspx")
         Assert.Contains("菜单测试页", menu)
         Assert.Contains("admin_nav.aspx", menu)
-        s.Get("parrot/zuo.aspx?delete=wz&delete_id=" & id)
+        s.Get("parrot/zuo.aspx" & System.Text.RegularExpressions.Regex.Match(menu, "\?[^""]*&delete_id=" & id & "(?="")").Value)
         Assert.Equal("0", Site.Sql("select count(*) from wn_wz where wz_id=" & id & ";"))
         Assert.Contains("window.top.location.reload()", s.Get("parrot/zuo.aspx?admin=out"))
         Assert.Null(s.Cookie("admin_parrot"))
@@ -76,8 +76,12 @@ Public Class FoundationTests
         Try
             Assert.Contains("密码修改成功", s.Post("parrot/admin_admin.aspx", "up_admin_yname", "admin", "up_admin_ymima", "admin888", "up_admin_nname", "boss", "up_admin_nmima", "n3w", "up_admin_nmima2", "n3w", "up_admin_ok", "修改"))
             Assert.Equal("boss|n3w", Site.Sql("select admin_name,admin_mima from wn_admin where admin_id=1;"))
+            Site.Sql("insert into wn_admin(admin_name,admin_mima) values('other','o1');")
+            Assert.Contains("新密码不能为空", s.Post("parrot/admin_admin.aspx", "up_admin_yname", "boss", "up_admin_ymima", "n3w", "up_admin_nname", "", "up_admin_nmima", "", "up_admin_nmima2", "", "up_admin_ok", "修改"))
+            Assert.Contains("密码修改成功", s.Post("parrot/admin_admin.aspx", "up_admin_yname", "boss", "up_admin_ymima", "n3w", "up_admin_nname", "", "up_admin_nmima", "n4w", "up_admin_nmima2", "n4w", "up_admin_ok", "修改"))
+            Assert.Equal("boss|n4w" & vbLf & "other|o1", Site.Sql("select admin_name,admin_mima from wn_admin order by admin_id;"))
         Finally
-            Site.Sql("update wn_admin set admin_name='admin',admin_mima='admin888' where admin_id=1;")
+            Site.Sql("update wn_admin set admin_name='admin',admin_mima='admin888' where admin_id=1; delete from wn_admin where admin_id>1;")
         End Try
     End Sub
 End Class
