@@ -78,12 +78,12 @@ Partial Public Class parrot_admin_form_text
             End If
 
             form_text_from = ubb.tables("select form_from from wn_form where form_id=" & sql_form_id()).rows(0).item("form_from")
-            ' Removing the entry with its leading "|" first keeps the separators right when it
-            ' sits after another entry. The next two lines handle the first entry and a lone
-            ' entry.
-            form_text_from = form_text_from.Replace("|" & Server.UrlDecode(Request.QueryString("form_text")), "")
-            form_text_from = form_text_from.Replace(Server.UrlDecode(Request.QueryString("form_text")) & "|", "")
-            form_text_from = form_text_from.Replace(Server.UrlDecode(Request.QueryString("form_text")), "")
+            ' The list is wrapped in "|" so that only a whole entry, "|" on both sides, matches; the
+            ' wrapping "|" are then trimmed. This handles the first entry, a middle one and a lone
+            ' entry alike.
+            form_text_from = "|" & form_text_from & "|"
+            form_text_from = form_text_from.Replace("|" & Server.UrlDecode(Request.QueryString("form_text")) & "|", "|")
+            form_text_from = form_text_from.Trim("|"c)
             ' Collapses any doubled separator left behind, so the "|" list stays well-formed.
             form_text_from = form_text_from.Replace("||", "|")
             conn.open()
@@ -123,8 +123,8 @@ Partial Public Class parrot_admin_form_text
         cmd.connection = conn
         Dim form_text_from As String
         form_text_from = ubb.tables("select form_from from wn_form where form_id=" & sql_form_id()).rows(0).item("form_from")
-        ' Every occurrence of the old entry text is swapped for the rebuilt entry.
-        form_text_from = form_text_from.Replace(Server.UrlDecode(Request.QueryString("form_text")), ubb.nbb(add_form_form_1.Text) & "," & add_form_form_2.Text & "," & add_form_form_3.Text & "," & add_form_form_4.Text)
+        ' Every whole entry equal to the old entry text is swapped for the rebuilt entry.
+        form_text_from = ("|" & form_text_from & "|").Replace("|" & Server.UrlDecode(Request.QueryString("form_text")) & "|", "|" & ubb.nbb(add_form_form_1.Text) & "," & add_form_form_2.Text & "," & add_form_form_3.Text & "," & add_form_form_4.Text & "|").Trim("|"c)
         cmd.commandtext = "update wn_form set form_from='" & form_text_from.Replace("'", "''") & "' where form_id=" & sql_form_id()
         cmd.executenonquery()
         conn.close()

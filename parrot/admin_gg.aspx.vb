@@ -40,7 +40,7 @@ Partial Class qiye_admin_admin_gg
             End If
             If gg_sql = True Then
                 '===================================================== 幻灯片六图轮显
-                If ubb.tables("select * from wn_gg where gg_wz='幻灯片六图轮显'").rows.count <= 9 Then
+                If add_gg_wz.Text <> "幻灯片六图轮显" OrElse ubb.tables("select * from wn_gg where gg_wz='幻灯片六图轮显'").rows.count < 9 Then
                 Else
                     gg_sql = False
                     add_gg_ts.Text = "[幻灯片六图轮显]不能超过 9 个"

@@ -21,8 +21,8 @@ Partial Class parrot_admin_js_flash
                 End If
             Next i
             ' Each non-empty slot adds "|" plus its value to a seed of "|", so images a and b give
-            ' "||a|b", and removing "||" leaves "a|b". With no images the value stays "|".
-            tmp = tmp & "pics=" & picsc.Replace("||", "") & "&links=" & linkc.Replace("||", "")
+            ' "||a|b", and removing the first "||" leaves "a|b". With no images the value stays "|".
+            tmp = tmp & "pics=" & picsc.Replace("||", "") & "&links=" & Replace(linkc, "||", "", 1, 1)
         End If
 
         ' The script address takes the host and port from the current request, so the code points

@@ -36,15 +36,17 @@ Public Class AdminMiscTests
     End Sub
 
     <Fact>
-    Public Sub SlideshowTakesAtMostTenAds()
+    Public Sub SlideshowTakesAtMostNineAds()
         Dim p = "sl" & Site.Tag()
-        Site.Sql("with recursive n(i) as (select 1 union all select i+1 from n where i<10) insert into wn_gg(gg_wz,gg_sm) select '幻灯片六图轮显','" & p & "' from n;")
+        Site.Sql("with recursive n(i) as (select 1 union all select i+1 from n where i<9) insert into wn_gg(gg_wz,gg_sm) select '幻灯片六图轮显','" & p & "' from n;")
         Try
             Dim s = Site.AdminLogin()
             Dim page = s.Get("parrot/admin_gg.aspx")
             Assert.Contains("[幻灯片六图轮显]不能超过 9 个", Ad(s, "parrot/admin_gg.aspx", page, "add_gg_ok", "幻灯片六图轮显", "photo", "a.jpg", "http://x/", ""))
+            Site.Sql("insert into wn_gg(gg_wz,gg_sm) values('幻灯片六图轮显','" & p & "');")
+            Assert.Contains("恭喜!您已经成功增加一个广告", Ad(s, "parrot/admin_gg.aspx", page, "add_gg_ok", "首页L-1", "photo", "a.jpg", "http://x/" & p, ""))
         Finally
-            Site.Sql("delete from wn_gg where gg_sm='" & p & "';")
+            Site.Sql("delete from wn_gg where gg_sm='" & p & "' or gg_url='http://x/" & p & "';")
         End Try
     End Sub
 

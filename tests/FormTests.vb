@@ -56,22 +56,22 @@ Public Class FormTests
 
     <Fact>
     Public Sub AdminEditsAFormField()
-        Dim id = NewForm("姓名,文本单行,200,22|说明,文本多行,300,80")
+        Dim id = NewForm("姓名,文本单行,200,22|说明,文本多行,300,80|姓名,文本单行,200,220")
         Dim s = Site.AdminLogin()
         Dim link = WebUtility.HtmlDecode(Regex.Match(s.Get("parrot/admin_form_text.aspx?admin_form_id=" & id), "admin_form_text\.aspx\?[^""]*form_text_update=True[^""]*").Value)
         Dim page = s.Get("parrot/" & link)
         Assert.Contains("value=""姓名""", page)
         Assert.Contains("修改失败！有必填项未填，请修正后重试", s.PostForm("parrot/" & link, page, "add_form_form_1", "", "add_form_form_up", "修改表单项"))
         s.PostForm("parrot/" & link, page, "add_form_form_1", "名字", "add_form_form_2", "文本密码", "add_form_form_up", "修改表单项")
-        Assert.Equal("名字,文本密码,200,22|说明,文本多行,300,80", Fields(id))
+        Assert.Equal("名字,文本密码,200,22|说明,文本多行,300,80|姓名,文本单行,200,220", Fields(id))
     End Sub
 
     <Fact>
     Public Sub AdminDeletesAFormField()
-        Dim id = NewForm("甲,文本单行,1,1|乙,文本单行,2,2|丙,文本单行,3,3")
+        Dim id = NewForm("甲,文本单行,1,1|乙,文本单行,2,2|丙,文本单行,3,3|大乙,文本单行,2,2")
         Dim s = Site.AdminLogin()
         s.Get("parrot/admin_form_text.aspx?admin_form_id=" & id & "&form_text_delete=True&form_text=" & Uri.EscapeDataString("乙,文本单行,2,2"))
-        Assert.Equal("甲,文本单行,1,1|丙,文本单行,3,3", Fields(id))
+        Assert.Equal("甲,文本单行,1,1|丙,文本单行,3,3|大乙,文本单行,2,2", Fields(id))
         Site.Sql("insert into wn_form_text(form_text_uid,form_text_text) values(" & id & ",'a|');")
         Assert.Contains("删除表单项失败，请确认在此表单项下没有存在表", s.Get("parrot/admin_form_text.aspx?admin_form_id=" & id & "&form_text_delete=True&form_text=" & Uri.EscapeDataString("甲,文本单行,1,1")))
     End Sub

@@ -168,6 +168,8 @@ Public Class FrontTests
                               "flash_img1", "/a.jpg", "flash_url1", "http://a/", "flash_img3", "/c.jpg", "flash_url3", "http://c/", "Button1", "生成代码")
         Dim code = Site.TextArea(made, "TextBox4")
         Assert.EndsWith("web_js/web_flash.aspx?width=300&height=200&class=class-1&pics=/a.jpg|/c.jpg&links=http://a/|http://c/""></script>", code)
+        made = s.PostForm("parrot/admin_js_flash.aspx", shown, "flash_class", "class-1", "flash_img1", "/a.jpg", "flash_img2", "/b.jpg", "flash_img3", "/c.jpg", "flash_url3", "http://c/", "Button1", "生成代码")
+        Assert.EndsWith("&pics=/a.jpg|/b.jpg|/c.jpg&links=||http://c/""></script>", Site.TextArea(made, "TextBox4"))
         Dim js = New Site().Get(Regex.Match(code, "web_js/web_flash.aspx[^""]*").Value)
         Assert.Contains("""/a.jpg|/c.jpg"".split(""|"")", js)
         Assert.Contains("width=""300"" height=""200""", js)
