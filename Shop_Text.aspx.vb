@@ -16,6 +16,7 @@ Partial Class Shop_Text
         ' TryParse leaves cp_id at 0 when the query value is missing or not a number, so only a
         ' number is ever joined into the SQL below.
         Long.TryParse(Request.QueryString("cp_id"), cp_id)
+        If ubb.tables("select cp_name from wn_cp where cp_id=" & cp_id).Rows.Count = 0 Then Response.Write("<script>alert('错误提示：对不起！您当前所浏览的信息已不存在！');top.location='" & ubb.url() & "index.aspx';</script>") : Response.End()
         Slogan = ubb.tables("select cp_name from wn_cp where cp_id=" & cp_id).rows(0).item("cp_name")
         ' Empty product keywords fall back to the site default in web_config.xml.
         If ubb.tables("select cp_keywords from wn_cp where cp_id=" & cp_id).rows(0).item("cp_keywords") = "" Then

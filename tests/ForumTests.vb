@@ -89,6 +89,7 @@ Public Class ForumTests
         Assert.Contains("验证码不能为空，请修正后重试！", s.Post(path, C & "bbs_reply_nr", "r", C & "bbs_captcha", "", C & "bbs_reply_ok.x", "1", C & "bbs_reply_ok.y", "1"))
         s.Captcha()
         Assert.Contains("输入的验证码不正确,请修正后重试", s.Post(path, C & "bbs_reply_nr", "r", C & "bbs_captcha", "0", C & "bbs_reply_ok.x", "1", C & "bbs_reply_ok.y", "1"))
+        Assert.Contains("你还没登陆无法访问，请登陆后重试", PostWithCaptcha(New Site(), path, C, "bbs_reply_ok", C & "bbs_reply_nr", "r")) ' a visitor
         Assert.Equal("0", Site.Sql("select count(*) from wn_bbs_reply where bbs_reply_text_id=" & path.Split("="c)(1) & ";"))
         s.Get("BBS_Text.aspx")
         Assert.EndsWith("BBS_Panel.aspx", s.LastUrl)

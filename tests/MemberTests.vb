@@ -52,6 +52,10 @@ Public Class MemberTests
             Site.Sql("update wn_user set user_jifen=900000 where user_id=" & id & ";")
             Site.MemberLogin(uid)
             Assert.Equal(lei, Site.Sql("select user_lei from wn_user where user_id=" & id & ";"))
+            Dim box = NewUid(), s As New Site()
+            Site.Sql("update wn_user set user_jifen=900000 where user_id=" & Site.NewMember(box) & ";")
+            BoxLogin(s, box, "pw")
+            Assert.Equal(lei, s.Cookie("qiye_vip_lei_id")) ' the login box's cookies carry the raised class
         Finally
             Site.Sql("delete from wn_user_lei where user_lei_id=" & lei & ";")
         End Try

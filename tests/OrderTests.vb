@@ -35,6 +35,8 @@ Public Class OrderTests
         Assert.Contains("shoptrolley.aspx?delete=" & b & "%7c1", page)
         Assert.Equal(a & "|3," & b & "|1", New Site().WithCart(a & "|2," & b & "|1", "shoptrolley.aspx?shop=" & a & "%7C2&shop_sl_up=" & a & "%7C3").Cart)
         Assert.Equal(a & "|3", New Site().WithCart(a & "|3," & b & "|1", "shoptrolley.aspx?delete=" & b & "%7C1").Cart)
+        Assert.Equal("11|2", New Site().WithCart("1|2,11|2", "shoptrolley.aspx?delete=1%7C2").Cart) ' product 1 beside product 11
+        Assert.Equal("1|3,11|2", New Site().WithCart("1|2,11|2", "shoptrolley.aspx?shop=1%7C2&shop_sl_up=1%7C3").Cart)
         Dim s = Cart(New Site(), a & "|3")
         s.Post("shoptrolley.aspx", "__EVENTTARGET", "UserControlM1_ascx$trolley_delete_all")
         Assert.Null(s.Cookie("shop_trolley"))

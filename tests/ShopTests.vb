@@ -40,6 +40,8 @@ Public Class ShopTests
         Assert.Contains("content=""词" & t & """", page)
         Assert.Contains("价格: 80", page)
         Assert.Contains("web_aspx/web_cp_pl_text.aspx?cp_id=" & cp, page)
+        Assert.Contains("您当前所浏览的信息已不存在", New Site().Get("Shop_Text.aspx?cp_id=" & cp & "9"))
+        Assert.Contains("您当前所浏览的信息已不存在", New Site().Get("Shop_Text.aspx"))
         Dim wide = Site.Gif.ToArray()
         wide(6) = &H90 : wide(7) = 1 : wide(8) = 100 ' 400x100: fits in 330 wide
         IO.File.WriteAllBytes(IO.Path.Combine(Site.Root, "shop_file_pages", t & ".gif"), wide)

@@ -43,7 +43,7 @@ Public Class web_ascx_WebBbsControlC
     Public Function manage(ByVal name As String, ByVal sing As String) As String
         manage = "False"
         Dim manage_tb As String() = ubb.tables("select bbs_lei_manage from wn_bbs_lei where bbs_lei_id=" & ubb.tables("select * from wn_bbs_text where bbs_text_id=" & sql_id(Request.QueryString("text_id"))).Rows(0).Item("bbs_text_lei_uid")).rows(0).item("bbs_lei_manage").split("|")
-        If Request.Cookies("qiye_vip") Is Nothing Then
+        If Request.Cookies("qiye_vip") Is Nothing OrElse Not ubb.user_login() Then
         Else
             If Request.Cookies("qiye_vip").Value.Length Then
                 Select Case sing
@@ -136,13 +136,13 @@ Public Class web_ascx_WebBbsControlC
 
             End If
             '删除回复
-            If Request.QueryString("delete_reply_id") <> "" Then
+            If Request.QueryString("delete_reply_id") <> "" AndAlso manage(ubb.scalar("select bbs_reply_user_uid from wn_bbs_reply where bbs_reply_id=" & sql_id(Request.QueryString("delete_reply_id"))), "delete") = "True" Then
                 conn.open()
                 cmd.connection = conn
-                cmd.commandtext = "delete from wn_bbs_reply where bbs_reply_id=" & sql_id(Request.QueryString("delete_reply_id"))
+                cmd.commandtext = "delete from wn_bbs_reply where bbs_reply_id=" & sql_id(Request.QueryString("delete_reply_id")) & " and bbs_reply_text_id=" & sql_id(Request.QueryString("text_id"))
                 cmd.executenonquery()
                 conn.close()
-                Response.Write("<script>alert('删除成功！');document.location.href='BBS_Text.aspx?text_id=" & Request.QueryString("text_id") & "&page_ye=" & Request.QueryString("page_ye") & "';</script>")
+                Response.Write("<script>alert('删除成功！');document.location.href='BBS_Text.aspx?text_id=" & Val(Request.QueryString("text_id")) & "&page_ye=" & HttpUtility.JavaScriptStringEncode(Request.QueryString("page_ye")) & "';</script>")
             End If
         End If
 
@@ -156,6 +156,8 @@ Public Class web_ascx_WebBbsControlC
             bbs_reply_ts.Text = "验证码不能为空，请修正后重试！"
         ElseIf bbs_captcha.Text <> Session("captcha_int") Then
             bbs_reply_ts.Text = "输入的验证码不正确,请修正后重试"
+        ElseIf Request.Cookies("qiye_vip") Is Nothing OrElse Not ubb.user_login() Then
+            Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');</script>")
         Else
             If Request.QueryString("update_reply_id") = "" Then
                 conn.open()
@@ -163,15 +165,16 @@ Public Class web_ascx_WebBbsControlC
                 cmd.commandtext = "insert into wn_bbs_reply(bbs_reply_lei_id,bbs_reply_text_id,bbs_reply_user_uid,bbs_reply_text)values(" & sql_id(text_lei_id) & "," & sql_id(Request.QueryString("text_id")) & ",'" & sql_text(Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) & "','" & ubb.nbb(bbs_reply_nr.Text) & "')"
                 cmd.executenonquery()
                 conn.close()
-                Response.Write("<script>alert('回复成功！');document.location.href='BBS_Text.aspx?text_id=" & Request.QueryString("text_id") & "';</script>")
+                Response.Write("<script>alert('回复成功！');document.location.href='BBS_Text.aspx?text_id=" & Val(Request.QueryString("text_id")) & "';</script>")
             Else
                 '编辑回复
                 conn.open()
                 cmd.connection = conn
-                cmd.commandtext = "update wn_bbs_reply set bbs_reply_text='" & ubb.nbb(bbs_reply_nr.Text) & "' where bbs_reply_id=" & sql_id(Request.QueryString("update_reply_id"))
+                cmd.commandtext = "update wn_bbs_reply set bbs_reply_text='" & ubb.nbb(bbs_reply_nr.Text) & "' where bbs_reply_id=" & sql_id(Request.QueryString("update_reply_id")) & " and bbs_reply_user_uid=@p0"
+                cmd.Parameters.AddWithValue("@p0", Server.UrlDecode(Request.Cookies("qiye_vip_name").Value))
                 cmd.executenonquery()
                 conn.close()
-                Response.Write("<script>alert('编辑成功！');document.location.href='BBS_Text.aspx?text_id=" & Request.QueryString("text_id") & "&page_ye=" & Request.QueryString("page_ye") & "#bbs_reply_" & Request.QueryString("bbs_reply") & "';</script>")
+                Response.Write("<script>alert('编辑成功！');document.location.href='BBS_Text.aspx?text_id=" & Val(Request.QueryString("text_id")) & "&page_ye=" & HttpUtility.JavaScriptStringEncode(Request.QueryString("page_ye")) & "#bbs_reply_" & Val(Request.QueryString("bbs_reply")) & "';</script>")
             End If
         End If
     End Sub

@@ -32,12 +32,12 @@ Public Class web_ascx_WebBbsControlD
             Response.Redirect("BBS_Panel.aspx") : Exit Sub
         End If
         If Request.Cookies("qiye_vip") Is Nothing Then
-            Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');document.location.href='BBS_Tables.aspx?bbs_category_id=" + Request.QueryString("bbs_category_id") + "';</script>")
+            Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');document.location.href='BBS_Tables.aspx?bbs_category_id=" & Val(Request.QueryString("bbs_category_id")) & "';</script>")
             Response.End()
             Exit Sub
         End If
-        If Request.Cookies("qiye_vip").Value.Length = 0 Then
-            Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');document.location.href='BBS_Tables.aspx?bbs_category_id=" + Request.QueryString("bbs_category_id") + "';</script>")
+        If Request.Cookies("qiye_vip").Value.Length = 0 OrElse Not ubb.user_login() Then
+            Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');document.location.href='BBS_Tables.aspx?bbs_category_id=" & Val(Request.QueryString("bbs_category_id")) & "';</script>")
             Response.End()
             Exit Sub
         End If
@@ -102,12 +102,14 @@ Public Class web_ascx_WebBbsControlD
                 cmd.commandtext = "insert into wn_bbs_text(bbs_text_user_uid,bbs_text_lei_uid,bbs_text_title,bbs_text_color,bbs_text_nr,bbs_text_top,bbs_text_ip)" + "values('" + SqlText(Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) + "','" + SqlText(Request.QueryString("bbs_category_id")) + "','" & ubb.nbb(ubb.LoseHtml(bbs_text_title.Text)) & "','" & SqlText(bbs_text_color.Text) & "','" & ubb.nbb(bbs_text_nr.Text) & "','" & bbs_text_top.Checked & "','" & Request.UserHostAddress & "')"
                 cmd.executenonquery()
                 conn.close()
-                Response.Write("<script>alert('恭喜！主题发表成功！');document.location.href='BBS_Tables.aspx?bbs_category_id=" + Request.QueryString("bbs_category_id") + "';</script>")
+                Response.Write("<script>alert('恭喜！主题发表成功！');document.location.href='BBS_Tables.aspx?bbs_category_id=" & Val(Request.QueryString("bbs_category_id")) & "';</script>")
             End If
         Else
             conn.open()
             cmd.connection = conn
-            cmd.commandtext = "update wn_bbs_text set bbs_text_title='" & ubb.nbb(ubb.LoseHtml(bbs_text_title.Text)) & "',bbs_text_color='" & SqlText(bbs_text_color.Text) & "',bbs_text_nr='" & ubb.nbb(bbs_text_nr.Text) & "',bbs_text_top='" & bbs_text_top.Checked & "' where bbs_text_id=" & SqlNumber(Request.QueryString("update_text_id"))
+            cmd.commandtext = "update wn_bbs_text set bbs_text_title='" & ubb.nbb(ubb.LoseHtml(bbs_text_title.Text)) & "',bbs_text_color='" & SqlText(bbs_text_color.Text) & "',bbs_text_nr='" & ubb.nbb(bbs_text_nr.Text) & "',bbs_text_top='" & bbs_text_top.Checked & "' where bbs_text_id=" & SqlNumber(Request.QueryString("update_text_id")) & " and (bbs_text_user_uid=@p0 or @p1='True')"
+            cmd.Parameters.AddWithValue("@p0", Server.UrlDecode(Request.Cookies("qiye_vip_name").Value))
+            cmd.Parameters.AddWithValue("@p1", manage)
             cmd.executenonquery()
             conn.close()
             Response.Redirect("BBS_Text.aspx?text_id=" + Request.QueryString("update_text_id"))

@@ -14,7 +14,7 @@ Partial Class web_ascx_WebUserControlM
             Dim vip As String = "True"
             If Request.Cookies("qiye_vip") Is Nothing Then
                 vip = "False"
-            ElseIf Request.Cookies("qiye_vip").Value.Length = 0 Then
+            ElseIf Request.Cookies("qiye_vip").Value.Length = 0 OrElse Not ubb.user_login() Then
                 vip = "False"
             End If
             If vip = "False" Then
@@ -39,19 +39,19 @@ Partial Class web_ascx_WebUserControlM
         Else
             shop_trolley_string = Request.Cookies("shop_trolley").Value
             If Request.QueryString("delete") <> "" Then
-                shop_trolley_string = shop_trolley_string.Replace("," & Request.QueryString("delete"), "")
-                shop_trolley_string = shop_trolley_string.Replace(Request.QueryString("delete") & ",", "")
-                shop_trolley_string = shop_trolley_string.Replace(Request.QueryString("delete"), "")
+                shop_trolley_string = Regex.Replace(shop_trolley_string, "," & Regex.Escape(Request.QueryString("delete")) & "(?=,|$)", "")
+                shop_trolley_string = Regex.Replace(shop_trolley_string, "^" & Regex.Escape(Request.QueryString("delete")) & ",", "")
+                shop_trolley_string = Regex.Replace(shop_trolley_string, "^" & Regex.Escape(Request.QueryString("delete")) & "$", "")
                 Response.Cookies("shop_trolley").Value = shop_trolley_string
                 Response.Redirect("shoptrolley.aspx")
             End If
             If Not Request.QueryString("shop") = "" And Not Request.QueryString("shop_sl_up") = "" Then
-                shop_trolley_string = shop_trolley_string.Replace(Request.QueryString("shop"), Request.QueryString("shop_sl_up"))
+                shop_trolley_string = Regex.Replace(shop_trolley_string, "(?<=^|,)" & Regex.Escape(Request.QueryString("shop")) & "(?=,|$)", Request.QueryString("shop_sl_up"))
                 Response.Cookies("shop_trolley").Value = shop_trolley_string
                 Response.Redirect("shoptrolley.aspx")
             End If
             If Not Request.QueryString("shop") = "" And Not Request.QueryString("shop_sl_dow") = "" Then
-                shop_trolley_string = shop_trolley_string.Replace(Request.QueryString("shop"), Request.QueryString("shop_sl_dow"))
+                shop_trolley_string = Regex.Replace(shop_trolley_string, "(?<=^|,)" & Regex.Escape(Request.QueryString("shop")) & "(?=,|$)", Request.QueryString("shop_sl_dow"))
                 Response.Cookies("shop_trolley").Value = shop_trolley_string
                 Response.Redirect("shoptrolley.aspx")
             End If

@@ -98,7 +98,7 @@ Public Class web_ascx_WebUserControlR
     End Sub
 
     Protected Sub DownLoad_button_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles DownLoad_button.Click
-        If Not new_DownLoad.ToLower.Contains("http://") Then
+        If Not new_DownLoad.ToLower.Contains("://") Then
             new_DownLoad = "http://" & Request.Url.Authority & new_DownLoad
         End If
 
@@ -113,7 +113,7 @@ Public Class web_ascx_WebUserControlR
                 Exit Sub
             End If
         End If
-        If Application("user_login_app" & Request.Cookies("login_user_id").Value) <> Request.Cookies("user_login_app" & Request.Cookies("login_user_id").Value).Value Or Request.Cookies("user_url").Value <> ubb.url() Then
+        If Application("user_login_app" & Request.Cookies("login_user_id").Value) <> Request.Cookies("user_login_app" & Request.Cookies("login_user_id").Value).Value Or Request.Cookies("user_url").Value <> ubb.url() OrElse Not ubb.user_login() Then
             Response.Cookies("qiye_vip").Expires = DateTime.Now.AddSeconds(-1)
             Response.Cookies("qiye_vip_name").Expires = DateTime.Now.AddSeconds(-1)
             Response.Cookies("qiye_vip_id").Expires = DateTime.Now.AddSeconds(-1)

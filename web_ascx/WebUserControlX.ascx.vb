@@ -9,7 +9,7 @@ Partial Class web_ascx_WebUserControlX
     Public str As String
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        url = Request.QueryString("cp_id")
+        url = Request.QueryString("cp_id") & ""
         urlint = url.ToString.Replace(".html", "")
         ' 加入购物车: the product joins the shop_trolley cookie (cp_id|quantity, comma-separated) unless it is there; the cart opens
         If Request.QueryString("trolley") = "add" Then
@@ -18,7 +18,8 @@ Partial Class web_ascx_WebUserControlX
             Response.Cookies("shop_trolley").Value = trolley
             Response.Redirect(ubb.url() & "shoptrolley.aspx")
         End If
-        cp_dt = ubb.tables("select cp_name,cp_image,cp_vipdz,cp_tj,cp_jg,cp_tjjg,cp_yf,cp_cs,cp_sj,cp_hh,cp_flei,cp_zlei,cp_bz,cp_nr,cp_id,cp_ss from wn_cp where cp_id=" & Int(urlint))
+        cp_dt = ubb.tables("select cp_name,cp_image,cp_vipdz,cp_tj,cp_jg,cp_tjjg,cp_yf,cp_cs,cp_sj,cp_hh,cp_flei,cp_zlei,cp_bz,cp_nr,cp_id,cp_ss from wn_cp where cp_id=" & Val(urlint))
+        If cp_dt.Rows.Count = 0 Then Response.Write("<script>alert('错误提示：对不起！您当前所浏览的信息已不存在！');top.location='" & ubb.url() & "index.aspx';</script>") : Response.End()
         For i As Integer = 0 To cp_dt.Rows.Count - 1
             Dim r As DataRow = cp_dt.Rows(i)
             ' The adjusted price replaces cp_jg in the row, so later reads see the customer's

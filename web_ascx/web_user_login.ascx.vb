@@ -31,6 +31,7 @@ Public Class web_ascx_web_user_login
                         cmd.commandtext = "update wn_user set user_lei='" & tb_lei.Rows(0).Item("user_lei_id") & "' where user_id=" & tb.Rows(0).Item("user_id") & ""
                         cmd.executenonquery
                         conn.close
+                        tb.Rows(0).Item("user_lei") = tb_lei.Rows(0).Item("user_lei_id")
                     End If
                 End If
             End If
