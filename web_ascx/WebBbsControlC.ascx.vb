@@ -181,6 +181,7 @@ Public Class web_ascx_WebBbsControlC
 
     Protected Sub delete_bbs_text_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles delete_bbs_text.Click
         '删除主题
+        If manage(bbs_text_user_uid.Text, "delete") = "False" Then Exit Sub
         conn.open()
         cmd.connection = conn
         cmd.commandtext = "delete from wn_bbs_reply where bbs_reply_text_id=" & sql_id(Request.QueryString("text_id"))
@@ -193,6 +194,7 @@ Public Class web_ascx_WebBbsControlC
 
     Protected Sub bbs_text_top_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bbs_text_top.Click
         '置顶主题
+        If manage(bbs_text_user_uid.Text, "totop") = "False" Then Exit Sub
         Dim top_string As String = ubb.tables("select bbs_text_top from wn_bbs_text where bbs_text_id=" & sql_id(Request.QueryString("text_id"))).Rows(0).Item("bbs_text_top")
         conn.open()
         cmd.connection = conn
@@ -209,6 +211,7 @@ Public Class web_ascx_WebBbsControlC
     Protected Sub bbs_text_essence_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bbs_text_essence.Click
 
         '精华主题
+        If manage(bbs_text_user_uid.Text, "totop") = "False" Then Exit Sub
         Dim essence_string As String = ubb.tables("select bbs_text_essence from wn_bbs_text where bbs_text_id=" & sql_id(Request.QueryString("text_id"))).Rows(0).Item("bbs_text_essence")
         conn.open()
         cmd.connection = conn
