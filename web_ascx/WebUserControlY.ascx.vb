@@ -11,7 +11,7 @@ Partial Class web_ascx_WebUserControlY
             user_state = "False"
         Else
 
-            If Request.Cookies("qiye_vip").Value.Length = 0 Then
+            If Request.Cookies("qiye_vip").Value.Length = 0 OrElse Not ubb.user_login() Then
                 user_state = "False"
             End If
 
