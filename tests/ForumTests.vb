@@ -154,6 +154,9 @@ Public Class ForumTests
         PostWithCaptcha(s, path, D, "bbs_text_ok", D & "bbs_text_title", "新标题", D & "bbs_text_nr", "新内容", D & "bbs_text_top", "on")
         Assert.EndsWith("BBS_Text.aspx?text_id=" & id, s.LastUrl)
         Assert.Equal("新标题|新内容|True", Site.Sql("select bbs_text_title,bbs_text_nr,bbs_text_top from wn_bbs_text where bbs_text_id=" & id & ";"))
+        Dim a = Member(), t = Thread(Board(), Name(a), "置顶帖", "True") ' an author who is no moderator keeps the sticky mark
+        PostWithCaptcha(a, "BBS_Publish.aspx?update_text_id=" & t, D, "bbs_text_ok", D & "bbs_text_title", "改", D & "bbs_text_nr", "改")
+        Assert.Equal("改|True", Site.Sql("select bbs_text_title,bbs_text_top from wn_bbs_text where bbs_text_id=" & t & ";"))
     End Sub
 
     <Fact>

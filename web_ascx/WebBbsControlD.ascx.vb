@@ -107,7 +107,7 @@ Public Class web_ascx_WebBbsControlD
         Else
             conn.open()
             cmd.connection = conn
-            cmd.commandtext = "update wn_bbs_text set bbs_text_title='" & ubb.nbb(ubb.LoseHtml(bbs_text_title.Text)) & "',bbs_text_color='" & SqlText(bbs_text_color.Text) & "',bbs_text_nr='" & ubb.nbb(bbs_text_nr.Text) & "',bbs_text_top='" & bbs_text_top.Checked & "' where bbs_text_id=" & SqlNumber(Request.QueryString("update_text_id")) & " and (bbs_text_user_uid=@p0 or @p1='True')"
+            cmd.commandtext = "update wn_bbs_text set bbs_text_title='" & ubb.nbb(ubb.LoseHtml(bbs_text_title.Text)) & "',bbs_text_color='" & SqlText(bbs_text_color.Text) & "',bbs_text_nr='" & ubb.nbb(bbs_text_nr.Text) & "',bbs_text_top=" & If(manage = "True", "'" & bbs_text_top.Checked & "'", "bbs_text_top") & " where bbs_text_id=" & SqlNumber(Request.QueryString("update_text_id")) & " and (bbs_text_user_uid=@p0 or @p1='True')"
             cmd.Parameters.AddWithValue("@p0", Server.UrlDecode(Request.Cookies("qiye_vip_name").Value))
             cmd.Parameters.AddWithValue("@p1", manage)
             cmd.executenonquery()
