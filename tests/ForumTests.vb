@@ -89,6 +89,7 @@ Public Class ForumTests
         Assert.Contains("验证码不能为空，请修正后重试！", s.Post(path, C & "bbs_reply_nr", "r", C & "bbs_captcha", "", C & "bbs_reply_ok.x", "1", C & "bbs_reply_ok.y", "1"))
         s.Captcha()
         Assert.Contains("输入的验证码不正确,请修正后重试", s.Post(path, C & "bbs_reply_nr", "r", C & "bbs_captcha", "0", C & "bbs_reply_ok.x", "1", C & "bbs_reply_ok.y", "1"))
+        Assert.Contains("你还没登陆无法访问，请登陆后重试", PostWithCaptcha(New Site(), path, C, "bbs_reply_ok", C & "bbs_reply_nr", "r")) ' a visitor
         Assert.Equal("0", Site.Sql("select count(*) from wn_bbs_reply where bbs_reply_text_id=" & path.Split("="c)(1) & ";"))
         s.Get("BBS_Text.aspx")
         Assert.EndsWith("BBS_Panel.aspx", s.LastUrl)
@@ -153,6 +154,9 @@ Public Class ForumTests
         PostWithCaptcha(s, path, D, "bbs_text_ok", D & "bbs_text_title", "新标题", D & "bbs_text_nr", "新内容", D & "bbs_text_top", "on")
         Assert.EndsWith("BBS_Text.aspx?text_id=" & id, s.LastUrl)
         Assert.Equal("新标题|新内容|True", Site.Sql("select bbs_text_title,bbs_text_nr,bbs_text_top from wn_bbs_text where bbs_text_id=" & id & ";"))
+        Dim a = Member(), t = Thread(Board(), Name(a), "置顶帖", "True") ' an author who is no moderator keeps the sticky mark
+        PostWithCaptcha(a, "BBS_Publish.aspx?update_text_id=" & t, D, "bbs_text_ok", D & "bbs_text_title", "改", D & "bbs_text_nr", "改")
+        Assert.Equal("改|True", Site.Sql("select bbs_text_title,bbs_text_top from wn_bbs_text where bbs_text_id=" & t & ";"))
     End Sub
 
     <Fact>

@@ -53,6 +53,10 @@ Public Class MemberTests
             Dim s = Site.MemberLogin(uid)
             Assert.Equal(lei, Site.Sql("select user_lei from wn_user where user_id=" & id & ";"))
             Assert.Equal(lei, s.Cookie("qiye_vip_lei_id"))
+            Dim box = NewUid(), b As New Site()
+            Site.Sql("update wn_user set user_jifen=900000 where user_id=" & Site.NewMember(box) & ";")
+            BoxLogin(b, box, "pw")
+            Assert.Equal(lei, b.Cookie("qiye_vip_lei_id")) ' the login box's cookies carry the raised class
         Finally
             Site.Sql("delete from wn_user_lei where user_lei_id=" & lei & ";")
         End Try
