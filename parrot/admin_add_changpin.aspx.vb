@@ -140,9 +140,9 @@ Partial Class qiye_admin_admin_add_changpin
                     cmd.Parameters.AddWithValue("?", CStr(ubb.nbb(cp_nr)))
                     cmd.Parameters.AddWithValue("?", CStr(cp_id))
                     cmd.Parameters.AddWithValue("?", CStr(cp_image))
-                    ' Shipping must parse as a number, and CDbl throws on other text. The check
-                    ' above only rejects empty input.
-                    cmd.Parameters.AddWithValue("?", CDbl(add_cp_yf.Text))
+                    ' Shipping is read as a number by Val, as the edit page does, so other text
+                    ' gives 0. The check above only rejects empty input.
+                    cmd.Parameters.AddWithValue("?", Val(add_cp_yf.Text))
                     cmd.Parameters.AddWithValue("?", add_cp_zt.Checked.ToString())
                     cmd.Parameters.AddWithValue("?", add_cp_newzt.Checked.ToString())
                     cmd.Parameters.AddWithValue("?", add_cp_goodzt.Checked.ToString())

@@ -31,7 +31,7 @@ Partial Class qiye_admin_add_cp_dd
                 End If
             Case "3"
                 If dd_fkfs = "支付宝" Then
-                    tb_fkfs = "<a href=""javascript:ShowHtmlString(400,190,'admin_dd_ fahuo_zhifubao.aspx?queren_id=" & Platform_uid & "','确认发货信息 , 支付宝订单号 : " & Platform_uid & "');""><font color=#ff0000>已付款 去发货</font></a>"
+                    tb_fkfs = "<a href=""javascript:ShowHtmlString(400,190,'admin_dd_fahuo_zhifubao.aspx?queren_id=" & Platform_uid & "','确认发货信息 , 支付宝订单号 : " & Platform_uid & "');""><font color=#ff0000>已付款 去发货</font></a>"
                 ElseIf dd_fkfs = "财付通" Then
                     tb_fkfs = Server.HtmlDecode("<a href="" https://www.tenpay.com/med/consignment.shtml?trans_id=" & Platform_uid & "&window=new"" target=""_blank""><font color=#ff0000>已付款 去发货</font></a>")
                 Else

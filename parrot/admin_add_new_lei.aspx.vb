@@ -25,11 +25,15 @@ Partial Class qiye_admin_admin_add_lei
                 new_lei_tables.Text = new_lei_tables.Text & "会员分类不存在"
             End Try
             new_lei_tables.Text = new_lei_tables.Text & "</td></tr><tr><td>浏览权限：</td><td>"
-            If new_lei_stb.Rows(i)("new_lei_look") = "True" Then
-                new_lei_tables.Text = new_lei_tables.Text & "对所有人公开"
-            Else
-                new_lei_tables.Text = new_lei_tables.Text + ubb.tables("select user_lei_name from wn_user_lei where user_lei_id=" & new_lei_stb.Rows(i)("new_lei_look")).rows(0).item("user_lei_name")
-            End If
+            Try
+                If new_lei_stb.Rows(i)("new_lei_look") = "True" Then
+                    new_lei_tables.Text = new_lei_tables.Text & "对所有人公开"
+                Else
+                    new_lei_tables.Text = new_lei_tables.Text + ubb.tables("select user_lei_name from wn_user_lei where user_lei_id=" & new_lei_stb.Rows(i)("new_lei_look")).rows(0).item("user_lei_name")
+                End If
+            Catch ex As Exception
+                new_lei_tables.Text = new_lei_tables.Text & "会员分类不存在"
+            End Try
             new_lei_tables.Text += "</td></tr><tr><td>投稿审核：</td><td>" & new_lei_stb.Rows(i)("new_lei_tougao_sh") & "</td></tr><tr><td>显示位置：</td><td class=lanse12>" & new_lei_stb.Rows(i)("new_lei_wz") & "[" & new_lei_stb.Rows(i)("new_lei_px") & "]</td></tr></table>')"" onmouseout=""wsug(event, 0)"">" & new_lei_stb.Rows(i)("new_lei_bt") & "</a>"
             new_lei_tables.Text += "<span class=""chense12"">" & new_lei_stb.Rows(i)("new_lei_wz") & "[" & new_lei_stb.Rows(i)("new_lei_px") & "]</span>　<span class=""huise12"">[约显码：" & new_lei_stb.Rows(i)("new_lei_jsnumber") & "]</span><a name=""nameid" & new_lei_stb.Rows(i)("new_lei_id") & """ id=""nameid" & new_lei_stb.Rows(i)("new_lei_id") & """></a></td>"
             new_lei_tables.Text += "<td width=""25%"" align=""center"" class=""wuse12""><a href=""javascript:ShowHtmlString(570,290,'admin_new_lei.aspx?admin_url=add&fleiid=" & new_lei_stb.Rows(i)("new_lei_id") & "','添加下级分类');"" >添加下级分类</a>　|　<a href=""javascript:ShowHtmlString(570,260,'admin_new_lei.aspx?admin_url=upzlei&zleiid=" & new_lei_stb.Rows(i)("new_lei_id") & "','修改下级分类');"" >修改</a>　|　<a href=""?admin_url=lei_delete&leiid=" & new_lei_stb.Rows(i)("new_lei_id") & """ onclick=""javascrip:return confirm('删除二级分类后所有隶属此分类的文章都会被删除！你确认要删除此分类吗？');"">删除</a> </td> </tr><tr><td colspan=""4"" bgcolor=""#CCCCCC""><img src=""image/bj/gli.gif"" width=""22"" height=""1"" /></td></tr></table>"
@@ -60,11 +64,15 @@ Partial Class qiye_admin_admin_add_lei
                     new_lei_tables.Text = new_lei_tables.Text & "会员分类不存在"
                 End Try
                 new_lei_tables.Text = new_lei_tables.Text & "</td></tr><tr><td>浏览权限：</td><td>"
-                If tb.Rows(i)("new_lei_look") = "True" Then
-                    new_lei_tables.Text = new_lei_tables.Text & "对所有人公开"
-                Else
-                    new_lei_tables.Text = new_lei_tables.Text + ubb.tables("select user_lei_name from wn_user_lei where user_lei_id=" & tb.Rows(i)("new_lei_look")).rows(0).item("user_lei_name")
-                End If
+                Try
+                    If tb.Rows(i)("new_lei_look") = "True" Then
+                        new_lei_tables.Text = new_lei_tables.Text & "对所有人公开"
+                    Else
+                        new_lei_tables.Text = new_lei_tables.Text + ubb.tables("select user_lei_name from wn_user_lei where user_lei_id=" & tb.Rows(i)("new_lei_look")).rows(0).item("user_lei_name")
+                    End If
+                Catch ex As Exception
+                    new_lei_tables.Text = new_lei_tables.Text & "会员分类不存在"
+                End Try
                 new_lei_tables.Text += "</td></tr><tr><td>投稿审核：</td><td>" & tb.Rows(i)("new_lei_tougao_sh") & "</td></tr><tr><td>显示位置：</td><td class=lanse12>" & tb.Rows(i)("new_lei_wz") & "[" & tb.Rows(i)("new_lei_px") & "]</td></tr></table>')"" onmouseout=""wsug(event, 0)"">" & tb.Rows(i)("new_lei_bt") & "</a>"
 
                 new_lei_tables.Text += "<span class=""chense12"">" & tb.Rows(i)("new_lei_wz") & "[" & tb.Rows(i)("new_lei_px") & "]</span>　<span class=""huise12"">[约显码：" & tb.Rows(i)("new_lei_jsnumber") & "]</span><a name=""nameid" & tb.Rows(i)("new_lei_id") & """ id=""nameid" & tb.Rows(i)("new_lei_id") & """></a></td>"
@@ -87,7 +95,7 @@ Partial Class qiye_admin_admin_add_lei
         new_lei_tb = ubb.tables("select new_lei_photo,new_lei_tougao,new_lei_look,new_lei_tougao_sh,new_lei_wz,new_lei_px,new_lei_bt,new_lei_id,new_lei_jsnumber from wn_new_lei where new_lei_fid=0 order by new_lei_px asc")
         Dim leiid As Integer
         Integer.TryParse(Request.QueryString("leiid"), leiid)
-        If Request.QueryString("admin_url") = "lei_delete" Then
+        If Request.QueryString("admin_url") = "lei_delete" AndAlso leiid > 0 Then
             Dim tb_leiid As DataTable = ubb.tables("select new_lei_id from wn_new_lei where new_lei_id=" & leiid & " or (new_lei_pag like '%/" & leiid & "' or new_lei_pag like '%/" & leiid & "/%')")
             Dim where_leiid As String = ""
             For i = 0 To tb_leiid.Rows.Count - 1

@@ -35,7 +35,7 @@ Partial Class parrot_admin_email_add
             add_email_ts.Text = "信件发送成功，并已存到发件箱中，请注意查阅"
             Exit Sub
         End If
-        If add_email_your_name.Text = "Ever" Then
+        If add_email_your_name.Visible = True And add_email_your_name.Text = "Ever" Then
             conn.open()
             cmd.connection = conn
             For i As Integer = 0 To ubb.Scalar("select count(*) from wn_user where user_lei='" & Replace(add_email_user_lei.Text, "'", "''") & "'") - 1

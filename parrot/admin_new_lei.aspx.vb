@@ -167,7 +167,7 @@ Public Class qiye_admin_admin_new_lei
             cmd.Connection = conn
             ' The row itself is updated first. The statements below then push the settings down to
             ' its nested categories.
-            cmd.CommandText = "update wn_new_lei set new_lei_bt='" & ubb.nbb(up_new_zlei_bt.Text) & "',new_lei_px=" & CLng(up_new_zlei_px.Text) & ",new_lei_tougao='" & up_new_zlei_tougao.Text.Replace("'", "''") & "',new_lei_tougao_sh='" & up_new_zlei_tougao_sh.Text.Replace("'", "''") & "',new_lei_wz='" & up_new_zlei_wz.Text.Replace("'", "''") & "',new_lei_jsnumber='" & ubb.nbb(up_new_zlei_jsnumber.Text) & "',new_lei_keywords='" & ubb.nbb(up_new_zlei_keywords.Text) & "',new_lei_description='" & ubb.nbb(up_new_zlei_description.Text) & "' where new_lei_id=" & CLng(Request.QueryString("zleiid"))
+            cmd.CommandText = "update wn_new_lei set new_lei_bt='" & ubb.nbb(up_new_zlei_bt.Text) & "',new_lei_px=" & CLng(up_new_zlei_px.Text) & ",new_lei_photo='" & up_new_zlei_photo.Checked & "',new_lei_tougao='" & up_new_zlei_tougao.Text.Replace("'", "''") & "',new_lei_tougao_sh='" & up_new_zlei_tougao_sh.Text.Replace("'", "''") & "',new_lei_wz='" & up_new_zlei_wz.Text.Replace("'", "''") & "',new_lei_jsnumber='" & ubb.nbb(up_new_zlei_jsnumber.Text) & "',new_lei_keywords='" & ubb.nbb(up_new_zlei_keywords.Text) & "',new_lei_description='" & ubb.nbb(up_new_zlei_description.Text) & "' where new_lei_id=" & CLng(Request.QueryString("zleiid"))
             cmd.ExecuteNonQuery()
             ' The photo flag is pushed down only when it is checked. Unchecking it leaves nested
             ' categories unchanged.

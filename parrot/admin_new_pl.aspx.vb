@@ -45,7 +45,7 @@ Partial Public Class parrot_admin_new_pl
         Dim r As Integer
         For r = 0 To new_pl_dt.Rows.Count - 1
             Dim tr As DataRow = new_pl_dt.Rows(r)
-            ' A comment whose article no longer exists is deleted here. For a comment that
+            ' A comment whose article no longer exists is deleted here and left off the list. For a comment that
             ' remains, its article title replaces pl_nr in the bound row.
             If ubb.scalar("select count(*) from wn_new where new_id=" & tr("pl_uid")) > 0 Then
                 tr("pl_nr") = ubb.tables("select new_bt from wn_new where new_id=" & tr("pl_uid")).rows(0).item("new_bt")
@@ -55,6 +55,7 @@ Partial Public Class parrot_admin_new_pl
                 cmd.CommandText = "delete from wn_new_pl where pl_id=" & tr("pl_id")
                 cmd.ExecuteNonQuery()
                 conn.close()
+                tr.Delete()
             End If
         Next
         admin_new_pl.DataSource = new_pl_dt

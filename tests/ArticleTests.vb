@@ -129,9 +129,12 @@ Public Class ArticleTests
         Dim name = "顶级" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Assert.Contains("恭喜你已经成功创建一个顶级分类", s.Post("parrot/admin_add_new_lei.aspx", fields.Concat({"add_new_lei_bt", name}).ToArray()))
         Assert.Equal("/0|0|3|1|True|已审", Q("select new_lei_pag,new_lei_fid,new_lei_px,new_lei_tougao,new_lei_look,new_lei_tougao_sh from wn_new_lei where new_lei_bt='" & name & "'"))
+        Dim gone = Cat("看权类", ",new_lei_look", ",'999999'") ' its viewing class was deleted
         Dim list = s.Get("parrot/admin_add_new_lei.aspx")
+        Q("delete from wn_new_lei where new_lei_id=" & gone)
         Assert.Contains(name, list)
         Assert.DoesNotContain("所有会员", list)
+        Assert.Contains("会员分类不存在", list)
     End Sub
 
     <Fact>
@@ -154,6 +157,8 @@ Public Class ArticleTests
         Dim ch = Cat("删子类", ",new_lei_pag,new_lei_fid", ",'/" & p & "'," & p)
         Dim a = Art(ch, "删文")
         Site.Sql("insert into wn_new_pl(pl_uid,pl_nr) values(" & a & ",'x');")
+        Site.AdminLogin().Get("parrot/admin_add_new_lei.aspx?admin_url=lei_delete&leiid=") ' no id: nothing goes
+        Assert.Equal("1", Q("select count(*) from wn_new_lei where new_lei_id=" & p))
         Site.AdminLogin().Get("parrot/admin_add_new_lei.aspx?admin_url=lei_delete&leiid=" & p)
         Assert.Equal("0|0|0", Q("select (select count(*) from wn_new_lei where new_lei_id in (" & p & "," & ch & ")),(select count(*) from wn_new where new_id=" & a & "),(select count(*) from wn_new_pl where pl_uid=" & a & ")"))
     End Sub
@@ -178,8 +183,11 @@ Public Class ArticleTests
         Assert.Contains("旧子类", s.Get(path))
         Dim fields = {"up_new_zlei_px", "6", "up_new_zlei_tougao", "1", "up_new_zlei_tougao_sh", "已审", "up_new_zlei_wz", "", "up_new_zlei_ok", "x"}
         Assert.Contains("类名不能为空和排序", s.Post(path, fields.Concat({"up_new_zlei_bt", ""}).ToArray()))
+        Assert.Contains("修改成功", s.Post(path, fields.Concat({"up_new_zlei_bt", "新子名", "up_new_zlei_photo", "on"}).ToArray()))
+        Assert.Equal("新子名|6|1|已审|True", Q("select new_lei_bt,new_lei_px,new_lei_tougao,new_lei_tougao_sh,new_lei_photo from wn_new_lei where new_lei_id=" & ch))
+        Q("update wn_new_lei set new_lei_photo='True' where new_lei_id=" & p) ' a parent that forces photos keeps the child's ticked
         Assert.Contains("修改成功", s.Post(path, fields.Concat({"up_new_zlei_bt", "新子名"}).ToArray()))
-        Assert.Equal("新子名|6|1|已审", Q("select new_lei_bt,new_lei_px,new_lei_tougao,new_lei_tougao_sh from wn_new_lei where new_lei_id=" & ch))
+        Assert.Equal("True", Q("select new_lei_photo from wn_new_lei where new_lei_id=" & ch))
     End Sub
 
     ' ---------------- issue 6: front ----------------
@@ -343,7 +351,9 @@ Public Class ArticleTests
         Dim pl = Site.Sql("insert into wn_new_pl(pl_uid,pl_user_name,pl_nr) values(" & a & ",'" & uid & "','待审'); select last_insert_rowid();")
         Dim orphan = Site.Sql("insert into wn_new_pl(pl_uid,pl_nr) values(999999,'孤儿'); select last_insert_rowid();")
         Dim s = Site.AdminLogin()
-        Assert.Contains("审评文章", s.Get("parrot/admin_new_pl.aspx"))
+        Dim list = s.Get("parrot/admin_new_pl.aspx")
+        Assert.Contains("审评文章", list)
+        Assert.DoesNotContain("value=""" & orphan & """", list) ' deleted with its article gone, so not offered for ticking
         Assert.Contains("newpl_quantity_verify", s.Get("parrot/admin_new_pl.aspx?new_pl_zt=asc"))
         Assert.Equal("0", Q("select count(*) from wn_new_pl where pl_id=" & orphan))
         s.Post("parrot/admin_new_pl.aspx", "newspl_int_id", pl, "newpl_quantity_verify", "x")

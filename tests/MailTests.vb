@@ -25,6 +25,9 @@ Public Class MailTests
         Assert.Contains("信件发送成功，并已存到发件箱中，请注意查阅", sent)
         Assert.Equal("管理员|" & uid & "|True|已读" & vbLf & "管理员|" & uid & "|False|未读", Rows("email_bt='hi " & uid & "'"))
         Assert.Equal("a&lt;b&gt;", Site.Sql("select email_nr from wn_email where email_bt='hi " & uid & "' limit 1;"))
+        Dim typed = s.PostForm("parrot/admin_email_add.aspx", page, "__EVENTTARGET", "add_email_user_lei", "add_email_user_lei", "自定输入") ' class first, then typing
+        s.PostForm("parrot/admin_email_add.aspx", typed, "add_email_user_lei", "自定输入", "add_email_your_names", uid, "add_email_bt", "to " & uid, "add_email_nr", "x", "add_email_ok", "发送")
+        Assert.Equal("管理员|" & uid & "|True|已读" & vbLf & "管理员|" & uid & "|False|未读", Rows("email_bt='to " & uid & "'"))
     End Sub
 
     <Fact>

@@ -50,6 +50,8 @@ Public Class ProductTests
         Assert.Contains("上传的图片不能大于500kb", post("a.gif", Site.Gif.Concat(New Byte(500000) {}).ToArray(), flei, "1"))
         Assert.Contains("上传的图片格式不正确", post("a.png", Site.Gif, flei, "1"))
         Assert.Equal("0", Site.Sql("select count(*) from wn_cp where cp_flei='" & flei & "';"))
+        Assert.Contains("添加成功", post("a.gif", Site.Gif, flei, "包邮")) ' shipping that is no number is 0, as on the edit page
+        Assert.Equal("0", Site.Sql("select cp_yf from wn_cp where cp_flei='" & flei & "';"))
     End Sub
 
     <Fact>
