@@ -102,8 +102,8 @@ Public Class MailTests
 
     <Fact>
     Public Sub MailIsShownAndMarkedRead()
-        Dim id = Site.Sql("insert into wn_email(email_my_name,email_your_name,email_name,email_bt,email_nr) values('管理员','bob','False','读我','<p>正文</p>'); select last_insert_rowid();")
-        Dim page = New Site().Get("user/user_email_text.aspx?id=" & id)
+        Dim id = Site.Sql("insert into wn_email(email_my_name,email_your_name,email_name,email_bt,email_nr) values('bob','管理员','False','读我','<p>正文</p>'); select last_insert_rowid();")
+        Dim page = Site.AdminLogin().Get("user/user_email_text.aspx?id=" & id)
         Assert.Contains("<title>读我</title>", page)
         Assert.Contains("<p>正文</p>", page)
         Assert.Contains("管理员", page)

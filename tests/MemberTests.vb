@@ -204,6 +204,7 @@ Public Class MemberTests
         Dim page = s.Get(path)
         Assert.Contains("有必填项未填，请修正后重试", s.PostForm(path, page, "update_new_bt", "", "update_new_ok", "修改"))
         Assert.Contains("下载分数必须大于或等于0", s.PostForm(path, page, "up_new_DownLoad_jifen", "-1", "update_new_ok", "修改"))
+        Assert.Contains("下载分数必须大于或等于0", s.PostForm(path, page, "up_new_DownLoad_jifen", "abc", "update_new_ok", "修改"))
         path = "user/user_up_news.aspx?update_id=" & photo
         Assert.Contains("请选择正确的图片路径", s.Upload(path, s.Get(path), "up_new_image", "", New Byte() {}, "update_new_ok", "修改"))
         s.Get("user/user_up_news.aspx?update_id=" & others)
@@ -239,9 +240,10 @@ Public Class MemberTests
 
     <Fact>
     Public Sub ModeratorReviewsPinsAndDeletesArticles()
-        Dim uid = NewUid(), lei = NewCategory("False"), other = NewCategory("False")
+        Dim uid = NewUid(), lei = NewCategory("False"), other = NewCategory("False"), author = NewUid()
         Site.Sql("insert into wn_user(user_uid,user_mima,user_admingrade) values('" & uid & "','pw','" & lei & "');")
-        Dim id = NewArticle("someone", lei, "待审稿"), outside = NewArticle("someone", other, "别区稿")
+        Site.NewMember(author)
+        Dim id = NewArticle(author, lei, "待审稿"), outside = NewArticle("someone", other, "别区稿")
         Dim s = Site.MemberLogin(uid)
         Dim page = s.Get("user/user_adminnews.aspx")
         Assert.Contains("name=""adminnews_int_id"" value=""" & id & """", page)
@@ -251,6 +253,7 @@ Public Class MemberTests
         Assert.Equal("已审|True", Site.Sql("select new_verify,new_top from wn_new where new_id=" & id & ";"))
         s.PostForm("user/user_adminnews.aspx", page, "adminnews_int_id", id, "new_quantity_delete", "删除")
         Assert.Equal("0", Site.Sql("select count(*) from wn_new where new_id=" & id & ";"))
+        Assert.Equal("-5|1", Site.Sql("select (select user_jifen from wn_user where user_uid='" & author & "'),user_jifen from wn_user where user_uid='" & uid & "';"))
         Assert.Contains("注意：请不要越权使用本系统", s.Get("user/user_adminnews.aspx?sou_flei=" & other))
     End Sub
 

@@ -106,7 +106,7 @@ Public Class OrderTests
         Assert.Contains("name=""user_goods"" value=""" & g & """", s.Get("user/user_dindantext.aspx?dd_id=" & id))
         Assert.Contains("交易创建成功", Pay(s, id, "fkfs", "redb", "user_goods", g, "add_dd_ok", "提交订单并付款"))
         Assert.Equal("28|红币支付|3|减5券:No." & g, Site.Sql("select dd_cp_hj,dd_fkfs,dd_zhifu,dd_goods from wn_cp_dd where dd_id=" & id & ";"))
-        Assert.Equal("67|已使用", Site.Sql("select user_redB,(select g_effective from wn_goods where g_id=" & g & ") from wn_user where user_id=" & uidId & ";"))
+        Assert.Equal("72|已使用", Site.Sql("select user_redB,(select g_effective from wn_goods where g_id=" & g & ") from wn_user where user_id=" & uidId & ";"))
         Assert.True(MailFor(Site.Sql("select dd_uid from wn_cp_dd where dd_id=" & id & ";")))
     End Sub
 

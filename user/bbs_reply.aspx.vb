@@ -13,7 +13,7 @@ Partial Class user_user_bbs_reply
             Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url() & "User_Login.aspx';</script>")
             Response.End()
         Else
-            If Request.Cookies("qiye_vip").Value.Length = 0 Then
+            If Request.Cookies("qiye_vip").Value.Length = 0 OrElse Not ubb.user_login() Then
                 Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url() & "User_Login.aspx';</script>")
                 Response.End()
             End If

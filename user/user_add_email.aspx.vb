@@ -51,7 +51,7 @@ Partial Public Class user_user_add_email
             Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url() & "User_Login.aspx" & "';</script>")
             Response.End()
         Else
-            If Request.Cookies("qiye_vip").Value.Length = 0 Then
+            If Request.Cookies("qiye_vip").Value.Length = 0 OrElse Not ubb.user_login() Then
                 Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url() & "User_Login.aspx" & "';</script>")
                 Response.End()
             End If

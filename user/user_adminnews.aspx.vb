@@ -7,6 +7,7 @@ Partial Class user_user_adminnews
     Dim conn = ubb.system_conn
     Dim cmd = ubb.system_cmd
     Dim new_tb As New DataTable
+    Dim lei_sql As String '只对本人可管理分类下的文章操作
     Public function news_admingrade_sql(ByVal c As String, ByVal d As String, ByVal e As String) As String
         Dim sql_new As String = ubb.tables("select user_admingrade from wn_user where user_uid='" & Server.UrlDecode(Request.Cookies("qiye_vip_name").Value).Replace("'", "''") & "'").rows(0).item("user_admingrade").ToString
         Dim new_lei_list() As String = sql_new.Split(",")
@@ -24,7 +25,7 @@ Partial Class user_user_adminnews
             Me.Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url & "User_Login.aspx';</script>")
             Me.Response.End()
         Else
-            If Request.Cookies("qiye_vip").Value.Length = 0 Then
+            If Request.Cookies("qiye_vip").Value.Length = 0 OrElse Not ubb.user_login() Then
                 Me.Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url & "User_Login.aspx';</script>")
                 Me.Response.End()
             End If
@@ -39,6 +40,7 @@ Partial Class user_user_adminnews
         Dim pan_bool_int As Boolean = False '防止越权发布在未授权分类下的文章
         Dim sou_flei_id As String = ""
         Dim news_data_lei As DataTable = ubb.tables("select new_lei_bt,new_lei_id from wn_new_lei where " & news_class_int & " order by new_lei_px asc")
+        lei_sql = " and new_flei in (select new_lei_id from wn_new_lei where " & news_class_int & ")"
         If ubb.tables("select user_admingrade from wn_user where user_uid='" & Server.UrlDecode(Request.Cookies("qiye_vip_name").Value).Replace("'", "''") & "'").rows(0).item("user_admingrade") = "" Then
             Response.Redirect("user_news.aspx")
         Else
@@ -115,7 +117,8 @@ Partial Class user_user_adminnews
             Dim data_image As DataTable
             For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
                 data_image = New DataTable
-                data_image = ubb.tables("select new_image from wn_new where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)))
+                data_image = ubb.tables("select new_image,new_Author from wn_new where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql)
+                If data_image.Rows.Count = 0 Then Continue For
                 If Not data_image.Rows(0).Item("new_image") = "False" Then
                     System.IO.File.Delete(Server.MapPath("../news_file_pages/" & data_image.Rows(0).Item("new_image")))
                     System.IO.File.Delete(Server.MapPath("../news_file_pages/sl/" & data_image.Rows(0).Item("new_image")))
@@ -124,8 +127,10 @@ Partial Class user_user_adminnews
                 cmd.ExecuteNonQuery()
                 cmd.CommandText = "delete from wn_new_pl where pl_uid=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int))
                 cmd.ExecuteNonQuery()
-                cmd.commandtext = "update wn_user set user_jifen=user_jifen-" & ubb.xml_tables("web_config.xml", "pz_jifen_add_news") & " where user_uid='" & Server.UrlDecode(Request.Cookies("qiye_vip_name").Value).Replace("'", "''") & "'"
+                cmd.commandtext = "update wn_user set user_jifen=user_jifen-" & ubb.xml_tables("web_config.xml", "pz_jifen_add_news") & " where user_uid=@p0"
+                cmd.Parameters.AddWithValue("@p0", data_image.Rows(0).Item("new_Author"))
                 cmd.executenonquery()
+                cmd.Parameters.Clear()
             Next
             conn.close()
         End If
@@ -138,7 +143,7 @@ Partial Class user_user_adminnews
             cmd.Connection = conn
             Dim new_bug_bool_int As Integer
             For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
-                cmd.CommandText = "update wn_new set new_top='True' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int))
+                cmd.CommandText = "update wn_new set new_top='True' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql
                 cmd.ExecuteNonQuery()
             Next
             conn.Close()
@@ -151,7 +156,7 @@ Partial Class user_user_adminnews
             cmd.Connection = conn
             Dim new_bug_bool_int As Integer
             For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
-                cmd.CommandText = "update wn_new set new_top='False' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int))
+                cmd.CommandText = "update wn_new set new_top='False' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql
                 cmd.ExecuteNonQuery()
             Next
             conn.Close()
@@ -165,7 +170,7 @@ Partial Class user_user_adminnews
             cmd.Connection = conn
             Dim new_bug_bool_int As Integer
             For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
-                cmd.CommandText = "update wn_new set new_verify='已审' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int))
+                cmd.CommandText = "update wn_new set new_verify='已审' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql
                 cmd.ExecuteNonQuery()
             Next
             conn.Close()
@@ -179,7 +184,7 @@ Partial Class user_user_adminnews
             cmd.Connection = conn
             Dim new_bug_bool_int As Integer
             For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
-                cmd.CommandText = "update wn_new set new_verify='未审' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int))
+                cmd.CommandText = "update wn_new set new_verify='未审' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql
                 cmd.ExecuteNonQuery()
             Next
             conn.Close()

@@ -58,7 +58,7 @@ Partial Class user_user_dindan
             Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url() & "User_Login.aspx';</script>")
             Response.End()
         End If
-        If Application("user_login_app" & Request.Cookies("login_user_id").Value) <> Request.Cookies("user_login_app" & Request.Cookies("login_user_id").Value).Value Or Request.Cookies("user_url").Value <> ubb.url() Then
+        If Application("user_login_app" & Request.Cookies("login_user_id").Value) <> Request.Cookies("user_login_app" & Request.Cookies("login_user_id").Value).Value Or Request.Cookies("user_url").Value <> ubb.url() OrElse Not ubb.user_login() Then
             Response.Cookies("qiye_vip").Expires = DateTime.Now.AddSeconds(-1)
             Response.Cookies("qiye_vip_name").Expires = DateTime.Now.AddSeconds(-1)
             Response.Cookies("qiye_vip_id").Expires = DateTime.Now.AddSeconds(-1)

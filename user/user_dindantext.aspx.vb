@@ -67,7 +67,7 @@ Public Class qiye_user_user_dindantext
         End If
 
 
-        If Application("user_login_app" & Request.Cookies("login_user_id").Value) <> Request.Cookies("user_login_app" & Request.Cookies("login_user_id").Value).Value Or Request.Cookies("user_url").Value <> ubb.url() Then    '采用（">"）不等于非负整数（如果属上一个登陆的账号），则登陆状态都会变为失效，迫使重新登陆
+        If Application("user_login_app" & Request.Cookies("login_user_id").Value) <> Request.Cookies("user_login_app" & Request.Cookies("login_user_id").Value).Value Or Request.Cookies("user_url").Value <> ubb.url() OrElse Not ubb.user_login() Then    '采用（">"）不等于非负整数（如果属上一个登陆的账号），则登陆状态都会变为失效，迫使重新登陆
             Response.Cookies("qiye_vip").Expires = System.DateTime.Now.AddSeconds(-1)
             Response.Cookies("qiye_vip_name").Expires = System.DateTime.Now.AddSeconds(-1)
             Response.Cookies("qiye_vip_id").Expires = System.DateTime.Now.AddSeconds(-1)
@@ -77,7 +77,7 @@ Public Class qiye_user_user_dindantext
             Response.End()
         End If
 
-        userdd_dt = ubb.tables("select * from wn_cp_dd where dd_id=" & Val(Request.QueryString("dd_id")))
+        userdd_dt = ubb.tables("select * from wn_cp_dd where dd_id=@p0 and dd_xm=@p1", Val(Request.QueryString("dd_id")), Server.UrlDecode(Request.Cookies("qiye_vip_name").Value))
 
         shop_trolley = userdd_dt.Rows(0)("dd_hh").Split(",")
 
@@ -148,7 +148,7 @@ Public Class qiye_user_user_dindantext
                 '允许创建就处理
                 '判断前：优先于默认流程的物品运算处理（主要是优先处理使用了物品的订单或为处理的。）
                 If userdd_dt.Rows(0)("dd_goods") = "False" And Request.Form("user_goods") <> "notusegoods" And Request.Form("user_goods") <> "" Then  '使用物品
-                    Dim g_quantity As DataTable = ubb.tables("select g_id,g_name,g_manner,g_equation,g_quantity from wn_goods where g_effective='有效' and g_id=" & Val(Request.Form("user_goods")))
+                    Dim g_quantity As DataTable = ubb.tables("select g_id,g_name,g_manner,g_equation,g_quantity from wn_goods where g_effective='有效' and g_id=@p0 and g_user_id=@p1", Val(Request.Form("user_goods")), Request.Cookies("login_user_id").Value)
                     If g_quantity.Rows.Count > 0 Then
                         conn.open
                         cmd.connection = conn
@@ -169,6 +169,7 @@ Public Class qiye_user_user_dindantext
 
                         cmd.commandtext = "update wn_cp_dd set dd_cp_hj=round(" & goodsArray(1) & ",2) where dd_id=" & Val(Request.QueryString("dd_id"))
                         cmd.ExecuteNonQuery()
+                        userdd_dt = ubb.tables("select * from wn_cp_dd where dd_id=" & Val(Request.QueryString("dd_id")))
                         conn.close
                     End If
                 End If
@@ -178,7 +179,7 @@ Public Class qiye_user_user_dindantext
                 If Request.Form("fkfs") = "noweb" Then
                     goods = ",dd_fkfs='货到付',dd_zhifu=11"
                 ElseIf Request.Form("fkfs") = "redb" Then
-                    If ubb.tables("select * from wn_user where user_uid='" & Replace(dd_xm.Text, "'", "''") & "'").rows(0).item("user_redB") < userdd_dt.Rows(0)("dd_cp_hj") Then
+                    If ubb.tables("select * from wn_user where user_uid=@p0", Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)).rows(0).item("user_redB") < userdd_dt.Rows(0)("dd_cp_hj") Then
 
                         zfbs = "False"
                         Response.Write("<script>alert('你的 红币 不足于支付本次消费！请登录会员中心充值。');history.back();</script>")
@@ -186,7 +187,8 @@ Public Class qiye_user_user_dindantext
                     Else
                         conn.Open
                         cmd.Connection = conn
-                        cmd.CommandText = "update wn_user set user_redB=user_redB-" & userdd_dt.Rows(0)("dd_cp_hj") & " where user_uid='" & Replace(dd_xm.Text, "'", "''") & "'"
+                        cmd.CommandText = "update wn_user set user_redB=user_redB-" & userdd_dt.Rows(0)("dd_cp_hj") & " where user_uid=@p0"
+                        cmd.Parameters.AddWithValue("@p0", Server.UrlDecode(Request.Cookies("qiye_vip_name").Value))
                         cmd.executenonquery
                         conn.close
                         goods = ",dd_fkfs='红币支付',dd_zhifu=3"
@@ -251,7 +253,7 @@ Public Class qiye_user_user_dindantext
                 ElseIf Request.Form("fkfs") = "tenpay" Then
                     Response.Redirect("../Platform_caifutong/index.asp?dd_uid=" & dd_uid.Text & "&dd_cp_jg=" & order_total & "&dd_cp_id=" & dd_cp_id.Text)
                 Else
-                    Response.Write("<script>alert('交易创建成功，我们会尽快对订单进行处理！谢谢您的支持');document.location.href='user_dindantext.aspx?dd_id=" & Request.QueryString("dd_id") & "';</script>")
+                    Response.Write("<script>alert('交易创建成功，我们会尽快对订单进行处理！谢谢您的支持');document.location.href='user_dindantext.aspx?dd_id=" & Val(Request.QueryString("dd_id")) & "';</script>")
                 End If
             End If
         End If
@@ -284,11 +286,12 @@ Public Class qiye_user_user_dindantext
         cmd.commandtext = "update wn_cp_dd set dd_zhifu='5' where dd_id=" & Val(Request.QueryString("dd_id"))
         cmd.executenonquery
 
-        cmd.commandtext = ("update wn_user set user_jifen=user_jifen+" & jifen & " where user_uid='" & Replace(dd_xm.Text, "'", "''") & "'")
+        cmd.commandtext = ("update wn_user set user_jifen=user_jifen+" & jifen & " where user_uid=@p0")
+        cmd.Parameters.AddWithValue("@p0", Server.UrlDecode(Request.Cookies("qiye_vip_name").Value))
         cmd.executenonquery
 
         conn.close
 
-        Response.Write("<script>alert('交易完成，谢谢您对我们的信赖与支持');document.location.href='user_dindantext.aspx?dd_id=" & Request.QueryString("dd_id") & "';</script>")
+        Response.Write("<script>alert('交易完成，谢谢您对我们的信赖与支持');document.location.href='user_dindantext.aspx?dd_id=" & Val(Request.QueryString("dd_id")) & "';</script>")
     End Sub
 End Class

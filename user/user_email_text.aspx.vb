@@ -24,6 +24,9 @@ Public Class user_user_email_text
 
         Dim id As Long
         Long.TryParse(Request.QueryString("id"), id)
+        Dim owner As String = "管理员" '会员只看自己的信件，否则须是管理员
+        If ubb.user_login() Then owner = Server.UrlDecode(Request.Cookies("qiye_vip_name").Value) Else ubb.cms_anquan()
+        If ubb.tables("select email_id from wn_email where email_id=@p0 and (email_name='False' and email_your_name=@p1 or email_name='True' and email_my_name=@p2)", id, owner, owner).Rows.Count = 0 Then id = 0
 
 conn.open()
 cmd.connection=conn

@@ -16,7 +16,7 @@ Partial Class user_user_mygoods
                 Response.End()
             End If
         End If
-        If Application("user_login_app" & Request.Cookies("login_user_id").Value) <> Request.Cookies("user_login_app" & Request.Cookies("login_user_id").Value).Value Or Request.Cookies("user_url").Value <> ubb.url Then
+        If Application("user_login_app" & Request.Cookies("login_user_id").Value) <> Request.Cookies("user_login_app" & Request.Cookies("login_user_id").Value).Value Or Request.Cookies("user_url").Value <> ubb.url OrElse Not ubb.user_login() Then
             Response.Cookies("qiye_vip").Expires = DateTime.Now.AddSeconds(-1)
             Response.Cookies("qiye_vip_name").Expires = DateTime.Now.AddSeconds(-1)
             Response.Cookies("qiye_vip_id").Expires = DateTime.Now.AddSeconds(-1)

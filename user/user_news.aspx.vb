@@ -25,7 +25,7 @@ Public Class user_user_news
             Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url & "User_Login.aspx';</script>")
             Response.End()
 
-        ElseIf Request.Cookies("qiye_vip").Value.Length = 0 Then
+        ElseIf Request.Cookies("qiye_vip").Value.Length = 0 OrElse Not ubb.user_login() Then
             Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url & "User_Login.aspx';</script>")
             Response.End()
         End If

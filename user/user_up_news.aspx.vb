@@ -36,7 +36,7 @@ Partial Class user_user_up_news
             Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url & "User_Login.aspx';</script>")
             Response.End()
         Else
-            If Request.Cookies("qiye_vip").Value.Length = 0 Then
+            If Request.Cookies("qiye_vip").Value.Length = 0 OrElse Not ubb.user_login() Then
                 Response.Write("<script>alert('你还没登陆无法访问，请登陆后重试');top.location='" & ubb.url & "User_Login.aspx';</script>")
                 Response.End()
             End If
@@ -138,7 +138,7 @@ Partial Class user_user_up_news
             tmp_ok = False
         End If
         If tmp_ok = True Then
-            If up_new_DownLoad_jifen.Text = "" Or up_new_DownLoad_jifen.Text < 0 Then
+            If up_new_DownLoad_jifen.Text = "" OrElse Not IsNumeric(up_new_DownLoad_jifen.Text) OrElse up_new_DownLoad_jifen.Text < 0 Then
                 update_new_ts.Text = "下载分数必须大于或等于0"
                 tmp_ok = False
             End If
