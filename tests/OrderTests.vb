@@ -101,6 +101,7 @@ Public Class OrderTests
         Dim id = NewOrder(uid, 13)
         Dim s = Site.MemberLogin(uid)
         Assert.Contains("数量至少为1", Pay(s, id, "__EVENTTARGET", "dd_sl", "dd_sl", "0"))
+        Assert.Contains("数量至少为1", Pay(s, id, "__EVENTTARGET", "dd_sl", "dd_sl", "abc"))
         Pay(s, id, "__EVENTTARGET", "dd_sl", "dd_sl", "3")
         Assert.Equal("3|33", Site.Sql("select dd_sl,dd_cp_hj from wn_cp_dd where dd_id=" & id & ";"))
         Assert.Contains("name=""user_goods"" value=""" & g & """", s.Get("user/user_dindantext.aspx?dd_id=" & id))

@@ -261,7 +261,7 @@ Public Class qiye_user_user_dindantext
     End Sub
 
     Protected Sub dd_sl_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles dd_sl.TextChanged
-        If dd_sl.Text = "" Or dd_sl.Text = "0" Then
+        If Not IsNumeric(dd_sl.Text) OrElse dd_sl.Text < 1 Then
             Response.Write("<script>alert('数量至少为1');history.back();</script>")
             Response.End()
         Else
