@@ -101,7 +101,7 @@ Partial Public Class parrot_admin_goods
                     g_equation.Items.Add("累加")
                     g_equation.Items.Add("递减")
                     g_equation.Items.Add("乘以")
-                    g_vip_uid.Text = table.Rows(0)("g_quantity")
+                    If g_vip_uid.Items.FindByValue(table.Rows(0)("g_quantity")) IsNot Nothing Then g_vip_uid.Text = table.Rows(0)("g_quantity")
                     g_quantity.Text = table.Rows(0)("g_quantity")
 
                     g_vip_uid.Visible = False
