@@ -148,7 +148,9 @@ Public Class functionubb
         Dim id As String = c("login_user_id").Value
         Dim token As Object = HttpContext.Current.Application("user_login_app" & id)
         If token Is Nothing OrElse c("user_login_app" & id) Is Nothing OrElse CStr(token) <> c("user_login_app" & id).Value Then Return False
-        Return tables("select user_id from wn_user where user_id=@p0 and user_uid=@p1 and user_lei=@p2", Val(id), HttpUtility.UrlDecode(c("qiye_vip_name").Value), Val(c("qiye_vip_lei_id").Value)).Rows.Count > 0
+        ' the row is looked up once a request: the forum asks for every reply's links
+        If HttpContext.Current.Items("user_login") Is Nothing Then HttpContext.Current.Items("user_login") = tables("select user_id from wn_user where user_id=@p0 and user_uid=@p1 and user_lei=@p2", Val(id), HttpUtility.UrlDecode(c("qiye_vip_name").Value), Val(c("qiye_vip_lei_id").Value)).Rows.Count > 0
+        Return HttpContext.Current.Items("user_login")
     End Function
 
     ' 后台安全验证: admin cookies of this site, else the login page in the top window
