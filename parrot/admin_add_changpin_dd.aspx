@@ -4,6 +4,9 @@
 <head>
 <meta http-equiv="Content-Type" content="text/html; charset=utf-8">
 <title>商品订单管理</title>
+<script type="text/javascript">
+function ShowHtmlString(w, h, url, title) { window.open(url, '', 'width=' + w + ',height=' + h); }
+</script>
 </head>
 <body>
 <form id="form1" runat="server">
