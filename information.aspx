@@ -4,7 +4,7 @@
 
 <head>
 <meta http-equiv="Content-Type" content="text/html; charset=utf-8" />
-<title><%=InformationtiTle%> - <%=ubb.xml_tables("web_config.xml", "pz_name")%></title>
+<title><%=InformationTitle%> - <%=ubb.xml_tables("web_config.xml", "pz_name")%></title>
 <meta name="keywords" content="<%=Keywords%>" />
 <meta name="description" content="<%=Description%>" />
 </head>
@@ -14,7 +14,7 @@
   <tr><td colspan="2"><b><%=ubb.xml_tables("web_config.xml", "pz_name")%></b> <%=Slogan%></td></tr>
   <tr><td colspan="2"><asp:PlaceHolder ID="Navigation1" runat="server"></asp:PlaceHolder></td></tr>
   <tr><td colspan="2"><asp:PlaceHolder ID="Search3" runat="server"></asp:PlaceHolder></td></tr>
-  <tr><td width="200" valign="top"><asp:PlaceHolder ID="UserControlE5" runat="server"></asp:PlaceHolder></td><td valign="top"><h1><%=InformationtiTle%></h1><%=InformationText%></td></tr>
+  <tr><td width="200" valign="top"><asp:PlaceHolder ID="UserControlE5" runat="server"></asp:PlaceHolder></td><td valign="top"><h1><%=InformationTitle%></h1><%=InformationText%></td></tr>
   <tr><td colspan="2"><asp:PlaceHolder ID="UserControlK7" runat="server"></asp:PlaceHolder></td></tr>
 </table>
 </form>

@@ -74,7 +74,7 @@ Public Class information
                     ' page_ye is 1-based. Zero, a value past the page count or a non-number throws
                     ' and reaches the Catch.
                     informationText = pageList(NewPage - 1) '赋值当前页的内容
-                    informationText &= ubb.web_page(1, pageList.ToArray().Length)  '输出分页
+                    informationText &= ubb.web_page(1, pageList.Count)  '输出分页
                 End If
             Else
                 ' Raw HTML articles replace the whole page template.

@@ -53,8 +53,8 @@ Partial Public Class news_tables
                         Response.Write("<script>alert('对不起！此分类只对会员公开，请先登陆 ！如有疑问请联系管理员');document.location.href='User_Login.aspx';</script>")
                         Response.End()
                     Else
-                        Dim xyh As String = Request.Cookies("qiye_vip_lei_id").Value
-                        If Val(xyh) < Val(ubb.tables("select new_lei_look from wn_new_lei where new_lei_id=" & NewLeiId()).rows(0).item("new_lei_look")) Then
+                        Dim qiye_vip_lei_id As String = Request.Cookies("qiye_vip_lei_id").Value
+                        If Val(qiye_vip_lei_id) < Val(ubb.tables("select new_lei_look from wn_new_lei where new_lei_id=" & NewLeiId()).rows(0).item("new_lei_look")) Then
                             Response.Write("<script>alert('对不起！本类文章只对[" & ubb.tables("select user_lei_name from wn_user_lei where user_lei_id=" & ubb.tables("select new_lei_look from wn_new_lei where new_lei_id=" & NewLeiId()).rows(0).item("new_lei_look")).rows(0).item("user_lei_name") & "]以上会员公开。如有疑问请联系管理员');document.location.href='index.aspx';</script>")
                             Response.End()
                         End If
