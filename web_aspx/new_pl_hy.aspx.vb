@@ -30,7 +30,7 @@ Partial Class parrot_user_new_pl_hy
         End Try
 
 
-        Dim edr_hy = ubb.ubb(pl_hy.Text).ToString.ToLower
+        Dim edr_hy = ubb.ubb(pl_hy.Text).ToLower
 
 
         '排除链接，防止广告

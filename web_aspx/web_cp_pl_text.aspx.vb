@@ -18,7 +18,7 @@ Partial Public Class web_aspx_web_cp_pl_text
             ye = CType(Request.QueryString("pl_ye"), Integer)
         End If
         Dim prt As PagedDataSource
-        Dim tp_t As New DataTable
+        Dim tp_t As DataTable
         Dim cp_id As Long
         Long.TryParse(Request.QueryString("cp_id"), cp_id)
         tp_t = ubb.tables("select pl_hf,pl_user_name,pl_shijian,pl_nr from wn_cp_pl where pl_uid=" & cp_id & " and pl_verify='已审' order by pl_id desc")

@@ -51,7 +51,6 @@ Partial Class web_aspx_web_news_pl_text
         '===================系统数字结束=====================
         '↓↓↓↓↓↓↓↓分页参数↓↓↓↓↓↓↓↓
         Dim dt As DataTable
-        dt = New DataTable()
         '↑↑↑↑↑↑↑↑分页参数↑↑↑↑↑↑↑↑
         dt = ubb.tables("select pl_hf,pl_shijian,pl_nr,pl_user_name,pl_id from wn_new_pl where pl_uid=" & Val(Request.QueryString("new_id")) & " and pl_verify='已审' order by pl_id desc")
         For i = 0 To dt.Rows.Count - 1
@@ -61,11 +60,11 @@ Partial Class web_aspx_web_news_pl_text
             End If
         Next
         For i = 0 To dt.Rows.Count - 1
-            Dim rows = dt.Rows(i)
+            Dim row = dt.Rows(i)
             Try
-                rows("pl_user_name") = rows("pl_user_name").Substring(0, rows("pl_user_name").LastIndexOf(".")) & ".*"
+                row("pl_user_name") = row("pl_user_name").Substring(0, row("pl_user_name").LastIndexOf(".")) & ".*"
             Catch ex As Exception
-                rows("pl_user_name") = rows("pl_user_name")
+                row("pl_user_name") = row("pl_user_name")
             End Try
         Next
         Dim PagedDataSource1 As New PagedDataSource()
@@ -85,36 +84,36 @@ Partial Class web_aspx_web_news_pl_text
 
     Protected Sub new_pl_ok_Click(sender As Object, e As EventArgs) Handles new_pl_ok.Click
         If new_pl_nr.Text <> "" Then
-            Dim str As String
+            Dim pl_user_name As String
             Try
-                str = If(ubb.user_login(), Server.UrlDecode(Request.Cookies("qiye_vip_name").Value), Request.UserHostAddress)
+                pl_user_name = If(ubb.user_login(), Server.UrlDecode(Request.Cookies("qiye_vip_name").Value), Request.UserHostAddress)
             Catch ex As Exception
-                str = Request.UserHostAddress
+                pl_user_name = Request.UserHostAddress
             End Try
-            If ubb.scalar("select count(*) from wn_new_pl where pl_user_name='" & sql_text(str) & "' and pl_uid=" & Val(Request.QueryString("new_id"))) > 0 Then
+            If ubb.scalar("select count(*) from wn_new_pl where pl_user_name='" & sql_text(pl_user_name) & "' and pl_uid=" & Val(Request.QueryString("new_id"))) > 0 Then
                 '防止用户重复提交评论
                 Response.Write("<script>alert('你已经提交过评论，请不要重复提交！谢谢你的支持');document.location.href='web_news_pl_text.aspx?new_id=" & Val(Request.QueryString("new_id")) & "';</script>")
                 Response.End()
             Else
-                Dim new_pl_ok As String = ubb.ubb(new_pl_nr.Text)
+                Dim pl_nrs As String = ubb.ubb(new_pl_nr.Text)
                 '过滤外链网址开始
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.com", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.net", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.org", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.cn", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.cc", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.info", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.mobi", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.tel", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.hk", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.biz", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.me", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.aisa", "外链网址被屏蔽", RegexOptions.IgnoreCase)
-                new_pl_ok = Regex.Replace(new_pl_ok, "http\:\/\/([\s\S]*?)\.tv", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.com", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.net", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.org", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.cn", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.cc", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.info", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.mobi", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.tel", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.hk", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.biz", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.me", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.aisa", "外链网址被屏蔽", RegexOptions.IgnoreCase)
+                pl_nrs = Regex.Replace(pl_nrs, "http\:\/\/([\s\S]*?)\.tv", "外链网址被屏蔽", RegexOptions.IgnoreCase)
                 '过滤外链网址结束
                 conn.Open()
                 cmd.Connection = conn
-                cmd.CommandText = "insert into wn_new_pl(pl_uid,pl_user_name,pl_nr,pl_verify)values(" & Val(Request.QueryString("new_id")) & ",'" & sql_text(str) & "','" & sql_text(new_pl_ok) & "','" & ubb.xml_tables("web_config.xml", "pz_pl_sh") & "')"
+                cmd.CommandText = "insert into wn_new_pl(pl_uid,pl_user_name,pl_nr,pl_verify)values(" & Val(Request.QueryString("new_id")) & ",'" & sql_text(pl_user_name) & "','" & sql_text(pl_nrs) & "','" & ubb.xml_tables("web_config.xml", "pz_pl_sh") & "')"
                 cmd.ExecuteNonQuery()
                 conn.Close()
                 If ubb.tables("select new_Author from wn_new where new_id=" & Val(Request.QueryString("new_id"))).rows(0).item("new_Author") <> "admin" Then
@@ -125,7 +124,7 @@ Partial Class web_aspx_web_news_pl_text
                     conn.close
                 End If
                 Try
-                    If str = Server.UrlDecode(Request.Cookies("qiye_vip_name").Value) Then
+                    If pl_user_name = Server.UrlDecode(Request.Cookies("qiye_vip_name").Value) Then
                         conn.open
                         cmd.connection = conn
                         cmd.commandtext = "update wn_user set user_jifen=user_jifen+" & ubb.xml_tables("web_config.xml", "pz_jifen_pl") & " where user_uid='" & sql_text(Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) & "'"

@@ -29,7 +29,7 @@ Partial Public Class web_aspx_web_user_login
                         End If
                     End If
                 End If
-                Dim user_lei_false_db As New DataTable
+                Dim user_lei_false_db As DataTable
                 user_lei_false_db = ubb.tables("select user_lei_id,user_lei_name from wn_user_lei where user_lei_id=" & user_tb.Rows(0)("user_lei"))
                 Dim rng As System.Security.Cryptography.RandomNumberGenerator = System.Security.Cryptography.RandomNumberGenerator.Create()
                 Dim rnd_bytes(3) As Byte

@@ -30,7 +30,7 @@ Partial Class web_js_web_news_table
         Else
             news_jsno_fource = Request.QueryString("news_id")
         End If
-        news_js_tb = ubb.tables("select top " & Int(CObj(Request.QueryString("news_top"))) & " new_id,new_bt,new_bt_color,new_shijian,new_paihang,new_Author,new_url,new_image from wn_new where new_verify='已审' and (" & ubb.select_newssql(news_jsno_fource) & ") order by new_top desc,new_top_time desc ,new_id desc")
+        news_js_tb = ubb.tables("select top " & Int(Request.QueryString("news_top")) & " new_id,new_bt,new_bt_color,new_shijian,new_paihang,new_Author,new_url,new_image from wn_new where new_verify='已审' and (" & ubb.select_newssql(news_jsno_fource) & ") order by new_top desc,new_top_time desc ,new_id desc")
 
     End Sub
 
