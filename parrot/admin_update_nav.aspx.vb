@@ -66,10 +66,10 @@ Partial Class b2b_parrot_admin_update_nav
             cmd.Connection = conn
             cmd.CommandText = "update wn_nav set n_bt=@n_bt,n_url=@n_url,n_px=@n_px,n_sm=@n_sm,n_open=@n_open" & fid & " where n_id=" & navid
             cmd.Parameters.Clear()
-            cmd.Parameters.AddWithValue("@n_bt", CStr(ubb.nbb(n_bt.Text)))
-            cmd.Parameters.AddWithValue("@n_url", CStr(ubb.nbb(n_url.Text)))
+            cmd.Parameters.AddWithValue("@n_bt", ubb.nbb(n_bt.Text))
+            cmd.Parameters.AddWithValue("@n_url", ubb.nbb(n_url.Text))
             cmd.Parameters.AddWithValue("@n_px", n_px.Text)
-            cmd.Parameters.AddWithValue("@n_sm", CStr(ubb.nbb(n_sm.Text)))
+            cmd.Parameters.AddWithValue("@n_sm", ubb.nbb(n_sm.Text))
             cmd.Parameters.AddWithValue("@n_open", n_open.Text)
             If fid <> "" Then
                 cmd.Parameters.AddWithValue("@n_fid", n_fid.Text)
