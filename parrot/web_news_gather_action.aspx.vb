@@ -66,14 +66,14 @@ Partial Class parrot_web_news_gather_action
         ' The markers are regex fragments. The lazy group takes the text between the first top
         ' marker and the next foot marker.
         Dim gcollection As Match = Regex.Match(a, gather_table.rows(0).item("new_caiji_newtablestop") & "([\s\S]*?)" & gather_table.rows(0).item("new_caiji_newtablesfoot"), RegexOptions.IgnoreCase)
-        Dim fun
-        fun = Regex.Matches(gcollection.Groups(1).Value, "href=""" & gather_table.rows(0).item("new_caiji_newtexturl") & """", RegexOptions.IgnoreCase)
+        Dim links
+        links = Regex.Matches(gcollection.Groups(1).Value, "href=""" & gather_table.rows(0).item("new_caiji_newtexturl") & """", RegexOptions.IgnoreCase)
         conn.open()
         cmd.connection = conn
         Dim link_index
-        For link_index = 0 To fun.count - 1
+        For link_index = 0 To links.count - 1
             Try
-                b = Regex.Replace(fun.item(link_index).value, "href=", "", RegexOptions.IgnoreCase).Replace("""", "")
+                b = Regex.Replace(links.item(link_index).value, "href=", "", RegexOptions.IgnoreCase).Replace("""", "")
                 If b.Contains(gather_table.rows(0).item("new_caiji_com")) = False Then
                     ' A link starting with '/' is joined straight to the site root. Other relative
                     ' links get a '/' in between.
@@ -88,17 +88,17 @@ Partial Class parrot_web_news_gather_action
                 c = ubb.LoseHtml(bt.Groups(1).Value)
                 Dim nr = Regex.Match(a, gather_table.rows(0).item("new_caiji_newnrtop") & "([\s\S]*?)" & gather_table.rows(0).item("new_caiji_newnrfoot"), RegexOptions.IgnoreCase)
                 b = nr.Groups(1).Value
-                Dim a1() As String = gather_table.rows(0).item("new_caiji_newnrold").Split("|")
-                For i = 0 To a1.Length - 1
-                    b = Regex.Replace(b, a1(i), gather_table.rows(0).item("new_caiji_newnrnew"), RegexOptions.IgnoreCase)
+                Dim old_patterns() As String = gather_table.rows(0).item("new_caiji_newnrold").Split("|")
+                For i = 0 To old_patterns.Length - 1
+                    b = Regex.Replace(b, old_patterns(i), gather_table.rows(0).item("new_caiji_newnrnew"), RegexOptions.IgnoreCase)
                 Next
                 If gather_table.rows(0).item("new_caiji_newnrdelete") <> "" Then
                     ' "||" is passed where a Char is expected, so this splits on a single '|'.
                     ' Only the second segment is used, as a comma list of patterns to delete. If
                     ' the value has no '|', the index fails and the Catch skips this article.
-                    Dim a2() As String = gather_table.rows(0).item("new_caiji_newnrdelete").Split("||")
-                    For i = 0 To a2(1).Split(",").Length - 1
-                        b = Regex.Replace(b, a2(1).Split(",")(i), "", RegexOptions.IgnoreCase)
+                    Dim delete_parts() As String = gather_table.rows(0).item("new_caiji_newnrdelete").Split("||")
+                    For i = 0 To delete_parts(1).Split(",").Length - 1
+                        b = Regex.Replace(b, delete_parts(1).Split(",")(i), "", RegexOptions.IgnoreCase)
                     Next
                 End If
                 ' Duplicates are judged by title only.
