@@ -64,16 +64,14 @@ Public Class parrot_admin_user_grade
                 Next
 
                 If ubb.tables("select user_grade from wn_user where user_id=" & Val(Request.QueryString("id"))).Rows(0).Item("user_grade") <> "" Then
-                    Dim arrUserPost As String = ubb.tables("select user_grade from wn_user where user_id=" & Val(Request.QueryString("id"))).rows(0).Item("user_grade").ToString
-                    Dim arr As String
-                    Dim temp As String
-                    arr = arrUserPost
+                    Dim user_grade_ids As String = ubb.tables("select user_grade from wn_user where user_id=" & Val(Request.QueryString("id"))).rows(0).Item("user_grade").ToString
+                    Dim grade_id As String
 
-                    For Each temp In arr.Split(CChar(","))
+                    For Each grade_id In user_grade_ids.Split(","c)
                         Try
                             ' FindByValue returns Nothing for a granted id no longer in the list,
                             ' and the empty Catch skips it.
-                            user_grade.Items.FindByValue(temp).Selected = True
+                            user_grade.Items.FindByValue(grade_id).Selected = True
                         Catch ex As Exception
                         End Try
 
