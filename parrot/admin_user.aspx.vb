@@ -11,7 +11,7 @@ Partial Class qiye_parrot_admin_user
     Dim conn = ubb.system_conn
     Dim cmd = ubb.system_cmd
     Dim user_dt As New DataTable
-    Dim querystring As String
+    Dim user_filter_sql As String
     Public r1 As New Random() '生成随机数
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -36,27 +36,27 @@ Partial Class qiye_parrot_admin_user
         End If
 
         '设置好每页的条数
-        Dim bbs_page As Integer
-        bbs_page = CInt(ubb.tables("select pz_bt from wn_pz").rows(0).item("pz_bt"))
+        Dim page_size As Integer
+        page_size = CInt(ubb.tables("select pz_bt from wn_pz").rows(0).item("pz_bt"))
 
         If Request.QueryString("select_user_lei") <> "" Then
-            querystring = "and user_lei='" & Replace(Request.QueryString("select_user_lei"), "'", "''") & "'"
+            user_filter_sql = "and user_lei='" & Replace(Request.QueryString("select_user_lei"), "'", "''") & "'"
         End If
 
         If Request.QueryString("select_user_item") <> "" AndAlso Regex.IsMatch(Request.QueryString("select_user_item"), "^[A-Za-z_][A-Za-z0-9_]*$") Then
-            querystring = "and " & Request.QueryString("select_user_item") & " like '%" & Replace(Request.QueryString("select_user_sing"), "'", "''") & "%'"
+            user_filter_sql = "and " & Request.QueryString("select_user_item") & " like '%" & Replace(Request.QueryString("select_user_sing"), "'", "''") & "%'"
         End If
 
 
         If page_ye = 1 Then
-            user_dt = ubb.tables("select top " & bbs_page & " user_id,user_uid,user_lei,user_name,user_redB,user_jifen,user_sec,user_login_time from wn_user where user_id>0 " & querystring & " order by user_id desc")
+            user_dt = ubb.tables("select top " & page_size & " user_id,user_uid,user_lei,user_name,user_redB,user_jifen,user_sec,user_login_time from wn_user where user_id>0 " & user_filter_sql & " order by user_id desc")
         Else
-            user_dt = ubb.tables("SELECT TOP " & bbs_page & "  user_id,user_uid,user_lei,user_name,user_redB,user_jifen,user_sec,user_login_time from wn_user WHERE user_id <(SELECT min(user_id) FROM (SELECT TOP " & bbs_page * (page_ye - 1) & " user_id FROM wn_user where user_id>0 " & querystring & " order by user_id desc) A) " & querystring & " order by user_id desc")
+            user_dt = ubb.tables("SELECT TOP " & page_size & "  user_id,user_uid,user_lei,user_name,user_redB,user_jifen,user_sec,user_login_time from wn_user WHERE user_id <(SELECT min(user_id) FROM (SELECT TOP " & page_size * (page_ye - 1) & " user_id FROM wn_user where user_id>0 " & user_filter_sql & " order by user_id desc) A) " & user_filter_sql & " order by user_id desc")
         End If
         data_user.DataSource = user_dt
         data_user.DataBind()
 
-        user_page_sing.Text = ubb.web_page(ubb.scalar("select count(*) from wn_user where user_id>0 " & querystring), (ubb.scalar("select count(*) from wn_user where user_id>0 " & querystring) + (bbs_page - 1)) \ bbs_page)
+        user_page_sing.Text = ubb.web_page(ubb.scalar("select count(*) from wn_user where user_id>0 " & user_filter_sql), (ubb.scalar("select count(*) from wn_user where user_id>0 " & user_filter_sql) + (page_size - 1)) \ page_size)
 
 
         If IsPostBack = False Then
