@@ -30,21 +30,21 @@ Public Class qiye_admin_admin_new
 
 
     Sub new_class(ByVal tin As Integer)
-        Dim new_lei_id As New DataTable
-        new_lei_id = ubb.tables("select new_lei_pag,new_lei_bt,new_lei_id from wn_new_lei where new_lei_fid=" & tin & " order by new_lei_px asc")
+        Dim new_lei_dt As New DataTable
+        new_lei_dt = ubb.tables("select new_lei_pag,new_lei_bt,new_lei_id from wn_new_lei where new_lei_fid=" & tin & " order by new_lei_px asc")
         Dim tj As Integer
-        For tj = 0 To new_lei_id.Rows.Count - 1
-            If ubb.tables("select * from wn_new_lei where new_lei_fid=" & new_lei_id.Rows(tj).Item("new_lei_id")).rows.count > 0 Then
-                new_class(new_lei_id.Rows(tj).Item("new_lei_id"))
+        For tj = 0 To new_lei_dt.Rows.Count - 1
+            If ubb.tables("select * from wn_new_lei where new_lei_fid=" & new_lei_dt.Rows(tj).Item("new_lei_id")).rows.count > 0 Then
+                new_class(new_lei_dt.Rows(tj).Item("new_lei_id"))
             Else
                 Dim me_lei_pat As String = ""
                 Dim tj10 As Integer, class_pag() As String
-                class_pag = new_lei_id.Rows(tj).Item("new_lei_pag").ToString.Remove(0, 1).Split("/")
+                class_pag = new_lei_dt.Rows(tj).Item("new_lei_pag").ToString.Remove(0, 1).Split("/")
                 For tj10 = 0 To class_pag.Length - 1
                     If class_pag(tj10) <> "0" Then me_lei_pat &= "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" + class_pag(tj10)).rows(0).item("new_lei_bt")
                 Next
-                new_quantity_lei.Items.Add((me_lei_pat & "/" & new_lei_id.Rows(tj).Item("new_lei_bt")).Remove(0, 1))
-                new_quantity_lei.Items.Item(new_quantity_lei.Items.Count - 1).Value = new_lei_id.Rows(tj).Item("new_lei_id")
+                new_quantity_lei.Items.Add((me_lei_pat & "/" & new_lei_dt.Rows(tj).Item("new_lei_bt")).Remove(0, 1))
+                new_quantity_lei.Items.Item(new_quantity_lei.Items.Count - 1).Value = new_lei_dt.Rows(tj).Item("new_lei_id")
             End If
         Next
     End Sub
