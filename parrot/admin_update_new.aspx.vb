@@ -93,8 +93,8 @@ Partial Class qiye_admin_admin_update_new
 
         Dim sql As String = "select new_image from wn_new where new_id=" & CLng(Val(Request.QueryString("update_id")))
 
-        Dim sq As String
-        Dim ostr As String
+        Dim file_name As String
+        Dim ext As String
         Dim yz As Boolean = True
         Dim mypic As String
         Dim filesize As Integer
@@ -110,12 +110,12 @@ Partial Class qiye_admin_admin_update_new
             End Try
         End If
         If yz = True And up_new_tw.Checked Then
-            sq = up_new_image.FileName
+            file_name = up_new_image.FileName
 
-            ostr = System.IO.Path.GetExtension(sq)
+            ext = System.IO.Path.GetExtension(file_name)
 
             filesize = up_new_image.PostedFile.ContentLength
-            mypic = Replace(System.DateTime.Now.ToString("MM-dd-HH-mm-ss-yyyy-") & Rnd().ToString.Substring(2) & "_" & sq, " ", "")
+            mypic = Replace(System.DateTime.Now.ToString("MM-dd-HH-mm-ss-yyyy-") & Rnd().ToString.Substring(2) & "_" & file_name, " ", "")
         End If
 
         If yz = True And up_new_tw.Checked Then
@@ -125,7 +125,7 @@ Partial Class qiye_admin_admin_update_new
         If yz = True And up_new_tw.Checked = True And filesize > 0 And filesize > 500000 Then update_new_ts.Text = "图片文件不能大于500KB" : yz = False
 
         If yz = True And up_new_tw.Checked = True And filesize > 0 Then
-            Select Case ostr
+            Select Case ext
                 Case ".jpg", ".JPG", ".gif", ".GIF"
                 Case Else
                     update_new_ts.Text = "上传的图片格式不正确，必须是 jpg,gif 格式的图片" : yz = False
@@ -236,12 +236,12 @@ Partial Class qiye_admin_admin_update_new
 
 
         If yz = True Then
-            Dim pic As String
+            Dim new_url As String
             Dim nr As String
             If update_new_url.Text = "" Then
-                pic = "False"
+                new_url = "False"
             Else
-                pic = update_new_url.Text
+                new_url = update_new_url.Text
             End If
             nr = update_new_nr.Text
             If loadwebfile.Checked Then
@@ -255,7 +255,7 @@ Partial Class qiye_admin_admin_update_new
             conn.Open()
             cmd.Connection = conn
 
-            cmd.CommandText = "update wn_new set new_flei='" & up_new_lei.Text.Replace("'", "''") & "',new_diaocha='" & new_diaocha.Text.Replace("'", "''") & "',new_url='" & ubb.nbb(pic) & "',new_bt='" & ubb.ubb(update_new_bt.Text) & "',new_bt_color='" & update_new_bt_color.Text.Replace("'", "''") & "',new_tw='" & up_new_tw.Checked & "',new_ghost='" & up_new_ghost.Checked & "',new_top='" & up_new_top.Checked & "',new_pl='" & up_new_pl.Checked & "'," & sq_image & "new_nr='" & ubb.nbb(nr) & "',new_jsplay='" & up_new_js.Checked & "',new_jspage='" & up_new_jspage.Checked & "',new_paihang=" & CInt(up_new_paihang.Text) & ",new_DownLoad_lei='" & up_new_DownLoad_lei.Text.Replace("'", "''") & "',new_DownLoad='" & File_DownLoad.Replace("'", "''") & "',new_DownLoad_jifen='" & up_new_DownLoad_jifen.Text.Replace("'", "''") & "',new_keywords = '" & ubb.nbb(up_new_keywords.Text) & "',new_description='" & ubb.nbb(up_new_description.Text) & "' where new_id=" & CLng(Val(Request.QueryString("update_id")))
+            cmd.CommandText = "update wn_new set new_flei='" & up_new_lei.Text.Replace("'", "''") & "',new_diaocha='" & new_diaocha.Text.Replace("'", "''") & "',new_url='" & ubb.nbb(new_url) & "',new_bt='" & ubb.ubb(update_new_bt.Text) & "',new_bt_color='" & update_new_bt_color.Text.Replace("'", "''") & "',new_tw='" & up_new_tw.Checked & "',new_ghost='" & up_new_ghost.Checked & "',new_top='" & up_new_top.Checked & "',new_pl='" & up_new_pl.Checked & "'," & sq_image & "new_nr='" & ubb.nbb(nr) & "',new_jsplay='" & up_new_js.Checked & "',new_jspage='" & up_new_jspage.Checked & "',new_paihang=" & CInt(up_new_paihang.Text) & ",new_DownLoad_lei='" & up_new_DownLoad_lei.Text.Replace("'", "''") & "',new_DownLoad='" & File_DownLoad.Replace("'", "''") & "',new_DownLoad_jifen='" & up_new_DownLoad_jifen.Text.Replace("'", "''") & "',new_keywords = '" & ubb.nbb(up_new_keywords.Text) & "',new_description='" & ubb.nbb(up_new_description.Text) & "' where new_id=" & CLng(Val(Request.QueryString("update_id")))
             cmd.ExecuteNonQuery()
 
             conn.Close()
