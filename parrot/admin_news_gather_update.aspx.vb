@@ -44,19 +44,19 @@ Partial Public Class parrot_admin_news_gather_update
     End Function
 
     Sub new_class(ByVal tin As Integer)
-        Dim tar1 As New DataTable
-        tar1 = ubb.tables("select new_lei_pag,new_lei_bt,new_lei_id from wn_new_lei where new_lei_fid=" & tin & " order by new_lei_px asc")
-        For i = 0 To tar1.Rows.Count - 1
-            If ubb.tables("select * from wn_new_lei where new_lei_fid=" & tar1.Rows(i)("new_lei_id")).rows.count > 0 Then
-                new_class(tar1.Rows(i)("new_lei_id"))
+        Dim new_lei_dt As New DataTable
+        new_lei_dt = ubb.tables("select new_lei_pag,new_lei_bt,new_lei_id from wn_new_lei where new_lei_fid=" & tin & " order by new_lei_px asc")
+        For i = 0 To new_lei_dt.Rows.Count - 1
+            If ubb.tables("select * from wn_new_lei where new_lei_fid=" & new_lei_dt.Rows(i)("new_lei_id")).rows.count > 0 Then
+                new_class(new_lei_dt.Rows(i)("new_lei_id"))
             Else
                 Dim pagstr As String = ""
-                Dim listPath() As String = tar1.Rows(i)("new_lei_pag").ToString.Remove(0, 1).Split("/")
+                Dim listPath() As String = new_lei_dt.Rows(i)("new_lei_pag").ToString.Remove(0, 1).Split("/")
                 For it = 0 To listPath.Length - 1
                     If listPath(it) <> "0" Then pagstr = pagstr & "/" & ubb.tables("select * from wn_new_lei where new_lei_id=" & listPath(it)).rows(0).item("new_lei_bt")
                 Next
-                up_gather_category.Items.Add((pagstr & "/" & tar1.Rows(i)("new_lei_bt")).Remove(0, 1))
-                up_gather_category.Items(up_gather_category.Items.Count - 1).Value = tar1.Rows(i)("new_lei_id")
+                up_gather_category.Items.Add((pagstr & "/" & new_lei_dt.Rows(i)("new_lei_bt")).Remove(0, 1))
+                up_gather_category.Items(up_gather_category.Items.Count - 1).Value = new_lei_dt.Rows(i)("new_lei_id")
             End If
         Next
     End Sub
@@ -92,10 +92,10 @@ Partial Public Class parrot_admin_news_gather_update
             up_gather_replacestring.Text = gather_table.Rows(0)("new_caiji_newnrold")
             up_gather_replacesdiytring.Text = gather_table.Rows(0)("new_caiji_newnrnew")
             If gather_table.Rows(0)("new_caiji_newnrdelete") <> "" Then
-                Dim innerhtml() As String = gather_table.Rows(0)("new_caiji_newnrdelete").Split("|")
-                Dim number() As String = innerhtml(0).Split(",")
-                For i = 0 To number.Length - 1
-                    up_gather_replacehtml.Items(i).Selected = number(i)
+                Dim delete_parts() As String = gather_table.Rows(0)("new_caiji_newnrdelete").Split("|")
+                Dim selected_flags() As String = delete_parts(0).Split(",")
+                For i = 0 To selected_flags.Length - 1
+                    up_gather_replacehtml.Items(i).Selected = selected_flags(i)
                 Next
             End If
         End If
