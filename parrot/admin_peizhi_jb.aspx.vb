@@ -64,8 +64,8 @@ Public Class b2b_parrot_admin_peizhi_jb
         ubb.cms_anquan()
         ' Boxes fill only on first request, so typed values survive the postback into up_ok_Click.
         If Not IsPostBack Then
-            Dim MyrsPlat = New DataTable()
-            MyrsPlat = ubb.tables("select pz_replace,pz_qqappid,pz_qqappkey from wn_pz")
+            Dim pz_dt = New DataTable()
+            pz_dt = ubb.tables("select pz_replace,pz_qqappid,pz_qqappkey from wn_pz")
 
             pz_name.Text = ubb.xml_fbb(ubb.xml_tables("web_config.xml", "pz_name"))
             pz_by.Text = ubb.xml_fbb(ubb.xml_tables("web_config.xml", "pz_by"))
@@ -84,10 +84,10 @@ Public Class b2b_parrot_admin_peizhi_jb
             pz_mailuser.Text = ubb.xml_fbb(ubb.xml_tables("web_config.xml", "pz_mailuser"))
             pz_mailmima.Text = ubb.xml_fbb(ubb.xml_tables("web_config.xml", "pz_mailmima"))
 
-            pz_replace.Text = ubb.fnbb(MyrsPlat.Rows(0).Item("pz_replace"))
-            pz_qqappid.Text = MyrsPlat.Rows(0).Item("pz_qqappid")
-            pz_qqappkey.Text = MyrsPlat.Rows(0).Item("pz_qqappkey")
-            MyrsPlat.Dispose()
+            pz_replace.Text = ubb.fnbb(pz_dt.Rows(0).Item("pz_replace"))
+            pz_qqappid.Text = pz_dt.Rows(0).Item("pz_qqappid")
+            pz_qqappkey.Text = pz_dt.Rows(0).Item("pz_qqappkey")
+            pz_dt.Dispose()
         End If
     End Sub
 End Class
