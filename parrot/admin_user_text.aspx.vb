@@ -5,7 +5,6 @@ Partial Class qiye_parrot_admin_user_text
     Dim conn = ubb.system_conn()
     Dim cmd = ubb.system_cmd()
     Public user_dt As New DataTable
-    Dim new_lei_id As String = ""
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ubb.cms_anquan()
@@ -39,22 +38,22 @@ Partial Class qiye_parrot_admin_user_text
             user_admingrade.DataBind()
 
 
-            Dim dh As New DataTable
-            dh = ubb.tables("select user_lei_name,user_lei_id from wn_user_lei")
-            user_lei.DataSource = dh
+            Dim user_lei_dt As New DataTable
+            user_lei_dt = ubb.tables("select user_lei_name,user_lei_id from wn_user_lei")
+            user_lei.DataSource = user_lei_dt
             user_lei.DataTextField = "user_lei_name"
             user_lei.DataValueField = "user_lei_id"
             user_lei.DataBind()
             user_lei.Text = user_dt.Rows(0)("user_lei")
 
             If user_dt.Rows(0)("user_admingrade") <> "" Then
-                Dim S As String = user_dt.Rows(0)("user_admingrade").ToString()
-                Dim objarray() As String
-                objarray = S.Split(",")
+                Dim admingrade As String = user_dt.Rows(0)("user_admingrade").ToString()
+                Dim admingrade_ids() As String
+                admingrade_ids = admingrade.Split(",")
                 Dim i As Integer
-                For i = 0 To objarray.Length - 1
+                For i = 0 To admingrade_ids.Length - 1
                     Try
-                        user_admingrade.Items.FindByValue(objarray(i)).Selected = True
+                        user_admingrade.Items.FindByValue(admingrade_ids(i)).Selected = True
                     Catch ex As Exception
                     End Try
                 Next i
