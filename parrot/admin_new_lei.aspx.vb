@@ -143,18 +143,18 @@ Public Class qiye_admin_admin_new_lei
                     Me.up_new_zlei_tougao.Items.Add(ubb.tables("select user_lei_name from wn_user_lei where user_lei_id=" & CLng(ubb.tables("select new_lei_tougao from wn_new_lei where new_lei_id=" & CLng(ubb.tables("select new_lei_fid from wn_new_lei where new_lei_id=" & CLng(Request.QueryString("zleiid"))).rows(0).item("new_lei_fid"))).rows(0).item("new_lei_tougao"))).rows(0).item("user_lei_name"))
                     Me.up_new_zlei_tougao.Items(Me.up_new_zlei_tougao.Items.Count - 1).Value = ubb.tables("select new_lei_tougao from wn_new_lei where new_lei_id=" & ubb.tables("select new_lei_fid from wn_new_lei where new_lei_id=" & CLng(Request.QueryString("zleiid"))).rows(0).item("new_lei_fid")).rows(0).item("new_lei_tougao")
                 End If
-                Dim fulei As DataTable
-                fulei = ubb.tables("select new_lei_bt,new_lei_id,new_lei_fid,new_lei_tougao,new_lei_tougao_sh,new_lei_wz,new_lei_px,new_lei_jsnumber,new_lei_keywords,new_lei_description from wn_new_lei where new_lei_id=" & CLng(Request.QueryString("zleiid")))
+                Dim zlei_dt As DataTable
+                zlei_dt = ubb.tables("select new_lei_bt,new_lei_id,new_lei_fid,new_lei_tougao,new_lei_tougao_sh,new_lei_wz,new_lei_px,new_lei_jsnumber,new_lei_keywords,new_lei_description from wn_new_lei where new_lei_id=" & CLng(Request.QueryString("zleiid")))
                 ' The child's stored value is matched against the items built above, so it has to
                 ' be one of them.
-                Me.up_new_zlei_tougao.SelectedValue = fulei.Rows(0).Item("new_lei_tougao")
-                Me.up_new_zlei_tougao_sh.SelectedValue = fulei.Rows(0).Item("new_lei_tougao_sh")
-                Me.up_new_zlei_bt.Text = ubb.fnbb(fulei.Rows(0).Item("new_lei_bt"))
-                Me.up_new_zlei_wz.Text = fulei.Rows(0).Item("new_lei_wz")
-                Me.up_new_zlei_px.Text = fulei.Rows(0).Item("new_lei_px")
-                Me.up_new_zlei_jsnumber.Text = fulei.Rows(0).Item("new_lei_jsnumber")
-                Me.up_new_zlei_keywords.Text = ubb.fnbb(fulei.Rows(0).Item("new_lei_keywords"))
-                Me.up_new_zlei_description.Text = ubb.fnbb(fulei.Rows(0).Item("new_lei_description"))
+                Me.up_new_zlei_tougao.SelectedValue = zlei_dt.Rows(0).Item("new_lei_tougao")
+                Me.up_new_zlei_tougao_sh.SelectedValue = zlei_dt.Rows(0).Item("new_lei_tougao_sh")
+                Me.up_new_zlei_bt.Text = ubb.fnbb(zlei_dt.Rows(0).Item("new_lei_bt"))
+                Me.up_new_zlei_wz.Text = zlei_dt.Rows(0).Item("new_lei_wz")
+                Me.up_new_zlei_px.Text = zlei_dt.Rows(0).Item("new_lei_px")
+                Me.up_new_zlei_jsnumber.Text = zlei_dt.Rows(0).Item("new_lei_jsnumber")
+                Me.up_new_zlei_keywords.Text = ubb.fnbb(zlei_dt.Rows(0).Item("new_lei_keywords"))
+                Me.up_new_zlei_description.Text = ubb.fnbb(zlei_dt.Rows(0).Item("new_lei_description"))
             End If
         End If
     End Sub
