@@ -5,7 +5,7 @@ Partial Class parrot_admin_js_flash
         TextBox4.Text = ""
         ' Width and height come from plain form fields named flash_width and flash_height, not
         ' server controls, so those names must stay in the page markup.
-        Dim tmp As String = "?width=" & Request.Form("flash_width") & "&height=" & Request.Form("flash_height") & "&class=" & flash_class.Text & "&"
+        Dim flash_query As String = "?width=" & Request.Form("flash_width") & "&height=" & Request.Form("flash_height") & "&class=" & flash_class.Text & "&"
         If flash_class.Text = "class-1" Then
             Dim picsc As String = "|"
             Dim linkc As String = "|"
@@ -22,12 +22,12 @@ Partial Class parrot_admin_js_flash
             Next i
             ' Each non-empty slot adds "|" plus its value to a seed of "|", so images a and b give
             ' "||a|b", and removing the first "||" leaves "a|b". With no images the value stays "|".
-            tmp = tmp & "pics=" & picsc.Replace("||", "") & "&links=" & Replace(linkc, "||", "", 1, 1)
+            flash_query = flash_query & "pics=" & picsc.Replace("||", "") & "&links=" & Replace(linkc, "||", "", 1, 1)
         End If
 
         ' The script address takes the host and port from the current request, so the code points
         ' at whichever site generated it.
-        TextBox4.Text = "<script type=text/javascript src=""http://" & Request.Url.Authority & ubb.url() & "web_js/web_flash.aspx" & tmp & """></script>"
+        TextBox4.Text = "<script type=text/javascript src=""http://" & Request.Url.Authority & ubb.url() & "web_js/web_flash.aspx" & flash_query & """></script>"
 
     End Sub
 
