@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Articles: admin list, edit and categories (issue 5); front list, article page, comments (issue 6).
+' Articles: admin list, edit and categories; front list, article page, comments.
 Public Class ArticleTests
     ' A category row (top level unless pag/fid given); returns its id.
     Private Shared Function Cat(bt As String, Optional cols As String = "", Optional vals As String = "") As String
@@ -28,7 +28,7 @@ Public Class ArticleTests
         Return f.ToArray()
     End Function
 
-    ' ---------------- issue 5: admin ----------------
+    ' ---------------- admin ----------------
 
     <Fact>
     Public Sub AdminListsSearchesAndFiltersArticles()
@@ -190,7 +190,7 @@ Public Class ArticleTests
         Assert.Equal("True", Q("select new_lei_photo from wn_new_lei where new_lei_id=" & ch))
     End Sub
 
-    ' ---------------- issue 6: front ----------------
+    ' ---------------- front ----------------
 
     <Fact>
     Public Sub CategoryPageListsArticlesSubCategoriesAndSearches()

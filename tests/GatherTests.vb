@@ -44,7 +44,7 @@ Public Class GatherTests
         listener.Stop()
     End Sub
 
-    ' A rule row (no page of the first commit makes one) pointing at the served list; returns its id.
+    ' A rule row (no page of the site makes one) pointing at the served list; returns its id.
     Private Function NewRule() As String
         Dim lei = Site.Sql("insert into wn_new_lei(new_lei_bt) values('采集类" & tag & "'); select last_insert_rowid();")
         Return Site.Sql("insert into wn_new_caiji(new_caiji_name,new_caiji_flei,new_caiji_paihang,new_caiji_Author,new_caiji_charset,new_caiji_com,new_caiji_newtablesurl," &

@@ -2,7 +2,7 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Where first-commit code sends users on: add to cart, the member centre, the payment result page, the product print popup.
+' Where the site's pages send users on: add to cart, the member centre, the payment result page, the product print popup.
 Public Class JointTests
     Private Shared Function NewProduct(name As String, Optional zlei As String = "") As String
         Dim lei = Site.NewRow("insert into wn_cp_lei(cp_lei_bt) values('类" & name & "')")

@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Site settings, navigation menu and information pages (issue 3).
+' Site settings, navigation menu and information pages.
 Public Class SettingsTests
     Private Shared Function Message(page As String, id As String) As String
         Return Regex.Match(page, "id=""" & id & """>([^<]*)<").Groups(1).Value
