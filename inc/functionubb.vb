@@ -212,17 +212,17 @@ Public Class functionubb
     Private Function ascx_file(ByVal id As String) As String
         Dim m As Match = Regex.Match(id, "^([A-Za-z_]+?)\d+$")
         If Not m.Success Then Return ""
-        Dim n As String = m.Groups(1).Value, f As String = ""
-        If n = "Search" Then
+        Dim name As String = m.Groups(1).Value, f As String = ""
+        If name = "Search" Then
             f = "WebUserControl_Search"
-        ElseIf n = "Navigation" Then
+        ElseIf name = "Navigation" Then
             f = "WebUserControl_Navigation"
-        ElseIf n = "NewsTable" Then
+        ElseIf name = "NewsTable" Then
             f = "WebUserControlO"
-        ElseIf n = "UserLogin" Then
+        ElseIf name = "UserLogin" Then
             f = "web_user_login"
-        ElseIf (n.StartsWith("UserControl") AndAlso n.Length > 11) OrElse (n.StartsWith("BbsControl") AndAlso n.Length > 10) Then
-            f = "Web" & n
+        ElseIf (name.StartsWith("UserControl") AndAlso name.Length > 11) OrElse (name.StartsWith("BbsControl") AndAlso name.Length > 10) Then
+            f = "Web" & name
         End If
         If f = "" Then Return ""
         Return url() & "web_ascx/" & f & ".ascx"
@@ -277,9 +277,9 @@ Public Class functionubb
             Dim uid As String = HttpUtility.UrlDecode(c("qiye_vip_name").Value)
             Dim user_id As Object = run(True, "select user_id from wn_user where user_uid=@p0", nbb(uid))
             If user_id Is Nothing OrElse IsDBNull(user_id) Then Return jg
-            Dim k As Object = run(True, "select user_lei_jiage from wn_user_lei where user_lei_id=(select user_lei from wn_user where user_id=@p0)", user_id)
-            If Not IsNumeric(k) OrElse CDec(k) <= 0 Then Return jg
-            Return Math.Round(CDec(jg) * CDec(k), 2)
+            Dim rate As Object = run(True, "select user_lei_jiage from wn_user_lei where user_lei_id=(select user_lei from wn_user where user_id=@p0)", user_id)
+            If Not IsNumeric(rate) OrElse CDec(rate) <= 0 Then Return jg
+            Return Math.Round(CDec(jg) * CDec(rate), 2)
         Catch ex As Exception
             Return jg
         End Try
