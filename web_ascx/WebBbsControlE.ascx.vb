@@ -29,38 +29,38 @@ Partial Class web_ascx_WebBbsControlE
             sql = "SELECT TOP 35 " & xuanx & " FROM wn_bbs_text where bbs_text_id not in (select top " & (page_ye - 1) * 35 & " bbs_text_id from wn_bbs_text where " & tj & " " & px & ") and " & tj & " " & px
         End If
         bbs_texttb = ubb.tables(sql)
-        Dim bbsi, klick, texttitle, lei, lastt, lastid As String
+        Dim text_id, text_click, reply_count, text_color, text_time, text_user_uid As String
         Dim replytb As DataTable
         For i As Integer = 0 To bbs_texttb.Rows.Count - 1
-            bbsi = bbs_texttb.Rows(i)("bbs_text_id")
-            lastid = bbs_texttb.Rows(i)("bbs_text_user_uid")
-            lei = bbs_texttb.Rows(i)("bbs_text_color")
-            lastt = bbs_texttb.Rows(i)("bbs_text_time")
-            klick = bbs_texttb.Rows(i)("bbs_text_click")
-            texttitle = ubb.scalar("select count(*) from wn_bbs_reply where bbs_reply_text_id=" & bbsi)
-            replytb = ubb.tables("select top 1 bbs_reply_user_uid,bbs_reply_time from wn_bbs_reply where bbs_reply_text_id=" & bbsi & " order by bbs_reply_id desc")
-            Dim lastrl, lastrt As String
-            lastrl = bbs_texttb.Rows(i)("bbs_text_user_uid")
-            lastrt = bbs_texttb.Rows(i)("bbs_text_time")
+            text_id = bbs_texttb.Rows(i)("bbs_text_id")
+            text_user_uid = bbs_texttb.Rows(i)("bbs_text_user_uid")
+            text_color = bbs_texttb.Rows(i)("bbs_text_color")
+            text_time = bbs_texttb.Rows(i)("bbs_text_time")
+            text_click = bbs_texttb.Rows(i)("bbs_text_click")
+            reply_count = ubb.scalar("select count(*) from wn_bbs_reply where bbs_reply_text_id=" & text_id)
+            replytb = ubb.tables("select top 1 bbs_reply_user_uid,bbs_reply_time from wn_bbs_reply where bbs_reply_text_id=" & text_id & " order by bbs_reply_id desc")
+            Dim lastread_user, lastread_time As String
+            lastread_user = bbs_texttb.Rows(i)("bbs_text_user_uid")
+            lastread_time = bbs_texttb.Rows(i)("bbs_text_time")
             If replytb.Rows.Count > 0 Then
-                lastrl = replytb.Rows(0)("bbs_reply_user_uid")
-                lastrt = replytb.Rows(0)("bbs_reply_time")
+                lastread_user = replytb.Rows(0)("bbs_reply_user_uid")
+                lastread_time = replytb.Rows(0)("bbs_reply_time")
             End If
             bbs_textdate = bbs_textdate & "<tr><td background=""images/img-16.GIF""><table width=""980"" border=""0"" cellspacing=""0"" cellpadding=""0""><tr>"
-            Dim tit As String
+            Dim text_title As String
             If bbs_texttb.Rows(i)("bbs_text_top") = "True" Then
                 bbs_textdate = bbs_textdate & "<td width=""30"" height=""42"" align=""center""><img src=""images/img-34.GIF"" width=""20"" height=""24"" /></td>"
-                tit = "<strong>" & bbs_texttb.Rows(i)("bbs_text_title") & "</strong>"
+                text_title = "<strong>" & bbs_texttb.Rows(i)("bbs_text_title") & "</strong>"
             Else
                 bbs_textdate = bbs_textdate & "<td width=""30"" height=""42"" align=""center""><img src=""images/img-17.GIF"" width=""20"" height=""24"" /></td>"
-                tit = bbs_texttb.Rows(i)("bbs_text_title")
+                text_title = bbs_texttb.Rows(i)("bbs_text_title")
             End If
-            bbs_textdate = bbs_textdate & "<td width=""140"" align=""center"" class=""string_12"" style=""line-height:16px;""><span class=""string_12_6595f7"">" & lastid & "</span><br />"
-            bbs_textdate = bbs_textdate & "<span style=""font-size:10px;"" class=""string_12_999999"">" & lastt & "</span></td>"
-            bbs_textdate = bbs_textdate & "<td width=""568"" class=""string_14""><a href=""BBS_Text.aspx?text_id=" & bbsi & """ target=""_blank""><font color=""" & lei & """>" & tit & "</font></a></td>"
-            bbs_textdate = bbs_textdate & "<td width=""142"" class=""string_12"" style=""line-height:16px;""><span class=""string_12_6595f7"">" & lastrl & "</span><br />"
-            bbs_textdate = bbs_textdate & "<span style=""font-size:10px;"" class=""string_12_999999"">" & lastrt & "</span></td>"
-            bbs_textdate = bbs_textdate & "<td width=""100"" align=""right"" class=""string_12"">" & texttitle & "<strong>&nbsp;&nbsp;/&nbsp;&nbsp;</strong><span class=""string_12_666666"">" & klick & "</span>&nbsp;&nbsp;</td></tr></table></td></tr>"
+            bbs_textdate = bbs_textdate & "<td width=""140"" align=""center"" class=""string_12"" style=""line-height:16px;""><span class=""string_12_6595f7"">" & text_user_uid & "</span><br />"
+            bbs_textdate = bbs_textdate & "<span style=""font-size:10px;"" class=""string_12_999999"">" & text_time & "</span></td>"
+            bbs_textdate = bbs_textdate & "<td width=""568"" class=""string_14""><a href=""BBS_Text.aspx?text_id=" & text_id & """ target=""_blank""><font color=""" & text_color & """>" & text_title & "</font></a></td>"
+            bbs_textdate = bbs_textdate & "<td width=""142"" class=""string_12"" style=""line-height:16px;""><span class=""string_12_6595f7"">" & lastread_user & "</span><br />"
+            bbs_textdate = bbs_textdate & "<span style=""font-size:10px;"" class=""string_12_999999"">" & lastread_time & "</span></td>"
+            bbs_textdate = bbs_textdate & "<td width=""100"" align=""right"" class=""string_12"">" & reply_count & "<strong>&nbsp;&nbsp;/&nbsp;&nbsp;</strong><span class=""string_12_666666"">" & text_click & "</span>&nbsp;&nbsp;</td></tr></table></td></tr>"
         Next
 
         web_page.Text = ubb.web_page(ubb.scalar("select count(*) from wn_bbs_text where " & tj), (ubb.scalar("select count(*) from wn_bbs_text where " & tj) + 34) \ 35)
