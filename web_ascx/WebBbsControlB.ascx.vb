@@ -41,7 +41,7 @@ Partial Class web_ascx_WebBbsControlB
         End If
         bbs_texttb = ubb.tables(tsql)
         Dim KK As Integer
-        Dim text_id, reply_id, lastread_user, lastread_time, text_title, text_user_uid, text_time, text_click, text_color As String
+        Dim text_id, reply_count, lastread_user, lastread_time, text_title, text_user_uid, text_time, text_click, text_color As String
         ' bbs_textdate starts as Nothing, which VB concatenation treats as an empty string, so the
         ' rows simply accumulate.
         For KK = 0 To bbs_texttb.Rows.Count - 1
@@ -51,7 +51,7 @@ Partial Class web_ascx_WebBbsControlB
             text_time = bbs_texttb.Rows(KK)("bbs_text_time")
             text_click = bbs_texttb.Rows(KK)("bbs_text_click")
             ' Each thread costs two more queries, so a full page runs 70 extra queries.
-            reply_id = ubb.scalar("select count(*) from wn_bbs_reply where bbs_reply_text_id=" & text_id)
+            reply_count = ubb.scalar("select count(*) from wn_bbs_reply where bbs_reply_text_id=" & text_id)
             Dim bbs_reply As DataTable
             ' The highest reply id is taken as the latest reply.
             bbs_reply = ubb.tables("select top 1 bbs_reply_user_uid,bbs_reply_time from wn_bbs_reply where bbs_reply_text_id=" & text_id & " order by bbs_reply_id desc")
@@ -84,7 +84,7 @@ Partial Class web_ascx_WebBbsControlB
             bbs_textdate = bbs_textdate & "<td width=""142"" class=""string_12"" style=""line-height:16px;"">" & _
               "<span class=""string_12_6595f7"">" & Server.HtmlEncode(lastread_user) & "</span><br />" '讨论的最后读者
             bbs_textdate = bbs_textdate & "<span style=""font-size:10px;"" class=""string_12_999999"">" & lastread_time & "</span></td>" '讨论的最后读者的时间
-            bbs_textdate = bbs_textdate & "<td width=""100"" align=""right"" class=""string_12"">" & reply_id & "<strong>&nbsp;&nbsp;/&nbsp;&nbsp;</strong>" & _
+            bbs_textdate = bbs_textdate & "<td width=""100"" align=""right"" class=""string_12"">" & reply_count & "<strong>&nbsp;&nbsp;/&nbsp;&nbsp;</strong>" & _
               "<span class=""string_12_666666"">" & text_click & "</span>&nbsp;&nbsp;</td></tr></table></td></tr>" '----讨论中的回复数，点击数
         Next
 
