@@ -35,62 +35,62 @@ Public Class web_ascx_WebUserControlR
         new_DownLoad = tb.Rows(0)("new_DownLoad")
         new_DownLoad_jifen = tb.Rows(0)("new_DownLoad_jifen")
 
-        Dim nn As String = ubb.fnbb(tb.Rows(0)("new_nr"))
+        Dim news_content As String = ubb.fnbb(tb.Rows(0)("new_nr"))
 
         If tb.Rows(0)("new_jsplay") = "True" Then
             newsnr_jspagetop = "<p align=""center""><textarea name=""CodeText33084"" id=""CodeText33084"" style=""width: 550px; height: 300px;"">"
             newsnr_jspagefoot = "</textarea></p><p align=""center""> <input onclick=""runEx('CodeText33084')""  type=""button"" value=""运行代码""/> <input onclick=""doCopy('CodeText33084')""  type=""button"" value=""复制代码""/> <input onclick=""saveCode('CodeText33084')""  type=""button"" value=""另存代码""/></p><p  align=""center""><span class=""string_12_008000_bold"">提示：您可以先修改部分代码再运行，复制代码和保存代码功能在Firefox下无效。</span></p>"
-            nn = newsnr_jspagetop + nn
+            news_content = newsnr_jspagetop + news_content
         ElseIf tb.Rows(0)("new_jspage") = "True" Then
-            Dim newsnehpage() As String = Regex.Split(nn, "(<hr.*?page-break-after:always;.*?>)", RegexOptions.IgnoreCase)
+            Dim news_pages() As String = Regex.Split(news_content, "(<hr.*?page-break-after:always;.*?>)", RegexOptions.IgnoreCase)
             Dim list As New ArrayList
-            For dssdsd = 0 To newsnehpage.Length - 1
-                If newsnehpage(dssdsd) = "<hr style=""page-break-after:always;"" class=""ke-pagebreak"" />" Then
+            For i = 0 To news_pages.Length - 1
+                If news_pages(i) = "<hr style=""page-break-after:always;"" class=""ke-pagebreak"" />" Then
                 Else
-                    list.Add(newsnehpage(dssdsd))
+                    list.Add(news_pages(i))
                 End If
             Next
-            Dim news_page_listage As String
+            Dim page_ye As String
             If Request.QueryString("page_ye") = "" Then
-                news_page_listage = 1
+                page_ye = 1
             Else
-                news_page_listage = Request.QueryString("page_ye")
+                page_ye = Request.QueryString("page_ye")
             End If
-            nn = list(news_page_listage - 1)
+            news_content = list(page_ye - 1)
             newsnr_jspagefoot = ubb.web_page(1, list.ToArray.Length)
 
         End If
 
         If tb.Rows(0)("new_tw") = True Then
             news_nr.Text = "<div align=center><IMG src=""" & ubb.url & "news_file_pages/" & tb.Rows(0)("new_image") & """ onload=""javascript:resizeimg(this,650,650)""></div>"
-            news_nr.Text += Regex.Replace(nn, "<img", "<img onload=""javascript:resizeimg(this,650,650)""", RegexOptions.IgnoreCase) + newsnr_jspagefoot
+            news_nr.Text += Regex.Replace(news_content, "<img", "<img onload=""javascript:resizeimg(this,650,650)""", RegexOptions.IgnoreCase) + newsnr_jspagefoot
         Else
-            news_nr.Text = Regex.Replace(nn, "<img", "<img onload=""javascript:resizeimg(this,650,650)""", RegexOptions.IgnoreCase) + newsnr_jspagefoot
+            news_nr.Text = Regex.Replace(news_content, "<img", "<img onload=""javascript:resizeimg(this,650,650)""", RegexOptions.IgnoreCase) + newsnr_jspagefoot
         End If
         If tb.Rows(0)("new_pl") = True Then
             news_text_pl.Text = "<tr><td bgcolor=#FFFFFF><iframe src=""" & ubb.url() & "web_aspx/web_news_pl_text.aspx?new_id=" + Server.UrlEncode(Request.QueryString("new_id")) & """ width=""100%"" scrolling=""No"" frameborder=""0"" id=""newspliframe"" onload=""this.height=newspliframe.document.body.scrollHeight;""></iframe></td></tr>"
         End If
-        Dim tb11 As DataTable = ubb.tables("select top 1 new_url,new_id,new_bt from wn_new where new_id>" & tb.Rows(0)("new_id") & " and new_flei='" & tb.Rows(0)("new_flei").ToString.Replace("'", "''") & "' and new_zlei='" & tb.Rows(0)("new_zlei").ToString.Replace("'", "''") & "' order by new_id asc")
-        If (tb11.Rows.Count > 0) Then
-            Dim nrdddasasas As String = ""
-            If tb11.Rows(0)("new_url") <> "False" Then
-                nrdddasasas = "<a href=" & tb11.Rows(0)("new_url") & " target=_blank>" & tb11.Rows(0)("new_bt") & "</a>"
+        Dim up_tb As DataTable = ubb.tables("select top 1 new_url,new_id,new_bt from wn_new where new_id>" & tb.Rows(0)("new_id") & " and new_flei='" & tb.Rows(0)("new_flei").ToString.Replace("'", "''") & "' and new_zlei='" & tb.Rows(0)("new_zlei").ToString.Replace("'", "''") & "' order by new_id asc")
+        If (up_tb.Rows.Count > 0) Then
+            Dim up_link As String = ""
+            If up_tb.Rows(0)("new_url") <> "False" Then
+                up_link = "<a href=" & up_tb.Rows(0)("new_url") & " target=_blank>" & up_tb.Rows(0)("new_bt") & "</a>"
             Else
-                nrdddasasas = "<a href=news_text.aspx?new_id=" & tb11.Rows(0)("new_id") & ">" & tb11.Rows(0)("new_bt") & "</a>"
+                up_link = "<a href=news_text.aspx?new_id=" & up_tb.Rows(0)("new_id") & ">" & up_tb.Rows(0)("new_bt") & "</a>"
             End If
-            news_up_text.Text = nrdddasasas
+            news_up_text.Text = up_link
         Else
             news_up_text.Text = "没有了"
         End If
-        Dim tb12 As DataTable = ubb.tables("select top 1 new_url,new_id,new_bt from wn_new where new_id<" & tb.Rows(0)("new_id") & " and new_flei='" & tb.Rows(0)("new_flei").ToString.Replace("'", "''") & "' and new_zlei='" & tb.Rows(0)("new_zlei").ToString.Replace("'", "''") & "' order by new_id desc")
-        If (tb12.Rows.Count > 0) Then
-            Dim nrdddash As String = ""
-            If tb12.Rows(0)("new_url") <> "False" Then
-                nrdddash = "<a href=" & tb12.Rows(0)("new_url") & " target=_blank>" & tb12.Rows(0)("new_bt") & "</a>"
+        Dim down_tb As DataTable = ubb.tables("select top 1 new_url,new_id,new_bt from wn_new where new_id<" & tb.Rows(0)("new_id") & " and new_flei='" & tb.Rows(0)("new_flei").ToString.Replace("'", "''") & "' and new_zlei='" & tb.Rows(0)("new_zlei").ToString.Replace("'", "''") & "' order by new_id desc")
+        If (down_tb.Rows.Count > 0) Then
+            Dim down_link As String = ""
+            If down_tb.Rows(0)("new_url") <> "False" Then
+                down_link = "<a href=" & down_tb.Rows(0)("new_url") & " target=_blank>" & down_tb.Rows(0)("new_bt") & "</a>"
             Else
-                nrdddash = "<a href=news_text.aspx?new_id=" & tb12.Rows(0)("new_id") & ">" & tb12.Rows(0)("new_bt") & "</a>"
+                down_link = "<a href=news_text.aspx?new_id=" & down_tb.Rows(0)("new_id") & ">" & down_tb.Rows(0)("new_bt") & "</a>"
             End If
-            news_down_text.Text = nrdddash
+            news_down_text.Text = down_link
         Else
             news_down_text.Text = "没有了"
         End If
