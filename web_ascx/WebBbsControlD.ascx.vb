@@ -45,14 +45,14 @@ Public Class web_ascx_WebBbsControlD
         Dim bbs_lei_id_uid As String
 
         If Request.QueryString("update_text_id") <> "" Then
-            Dim dv As DataTable = CType(ubb.tables("select bbs_text_lei_uid,bbs_text_title,bbs_text_nr,bbs_text_color,bbs_text_top from wn_bbs_text where bbs_text_id=" + SqlNumber(Request.QueryString("update_text_id"))), DataTable)
+            Dim bbs_text_tb As DataTable = ubb.tables("select bbs_text_lei_uid,bbs_text_title,bbs_text_nr,bbs_text_color,bbs_text_top from wn_bbs_text where bbs_text_id=" + SqlNumber(Request.QueryString("update_text_id")))
             If IsPostBack = False Then
-                bbs_text_title.Text = dv.Rows(0)("bbs_text_title")
-                bbs_text_nr.Text = dv.Rows(0)("bbs_text_nr")
-                bbs_text_color.Text = dv.Rows(0)("bbs_text_color")
-                bbs_text_top.Checked = dv.Rows(0)("bbs_text_top")
+                bbs_text_title.Text = bbs_text_tb.Rows(0)("bbs_text_title")
+                bbs_text_nr.Text = bbs_text_tb.Rows(0)("bbs_text_nr")
+                bbs_text_color.Text = bbs_text_tb.Rows(0)("bbs_text_color")
+                bbs_text_top.Checked = bbs_text_tb.Rows(0)("bbs_text_top")
             End If
-            bbs_lei_id_uid = dv.Rows(0)("bbs_text_lei_uid")
+            bbs_lei_id_uid = bbs_text_tb.Rows(0)("bbs_text_lei_uid")
         Else
             bbs_lei_id_uid = Request.QueryString("bbs_category_id")
         End If
