@@ -29,8 +29,7 @@ Partial Class web_ascx_WebUserControlX
         pz_cp_dt = ubb.tables("select pz_cn,pz_zhifu from wn_pz")
 
         Dim Im As System.Drawing.Image
-        Dim r2 As DataRow = cp_dt.Rows(0)
-        Im = System.Drawing.Image.FromFile(Server.MapPath(ubb.url() & "shop_file_pages/" & r2("cp_image")))
+        Im = System.Drawing.Image.FromFile(Server.MapPath(ubb.url() & "shop_file_pages/" & cp_dt.Rows(0)("cp_image")))
         width = Im.Width
         height = Im.Height
         ' Pictures within 330 on both sides leave str unset. Square pictures take the Else branch.
