@@ -60,7 +60,7 @@ public class web_ascx_WebUserControlN : System.Web.UI.UserControl
             int.TryParse(Request.QueryString["new_lei"], out new_lei_fid);
             tb_sql = "select new_lei_id,new_lei_bt,new_lei_photo from wn_new_lei where new_lei_fid=" + new_lei_fid + " order by new_lei_px asc";
         }
-        news_tb = (System.Data.DataTable)ubb.tables(tb_sql);
+        news_tb = ubb.tables(tb_sql);
         //-------css样式
         //文字颜色
         if (Convert.ToString(xml_tables.Tables["item"].Rows[0]["css_news_tables_text"]) != "")
