@@ -87,17 +87,17 @@ Partial Class web_ascx_WebUserControlY
                 End If
             End If
 
-            Dim data As Object = ubb.system_conn
+            Dim conn As Object = ubb.system_conn
             Dim cmd As Object = ubb.system_cmd
-            data.Open()
-            cmd.Connection = data
+            conn.Open()
+            cmd.Connection = conn
             cmd.CommandText = "insert into wn_cp_dd(dd_uid,dd_name,dd_hh,dd_sl,dd_dh,dd_email,dd_dz,dd_yp,dd_xm,dd_sgname,dd_nr,dd_qq,dd_cp_id,dd_cp_jg,dd_cp_yf,dd_cp_hj" & fkfs(0) & ")values('" & userxx(12) & "','" & Replace(userxx(6) & "", "'", "''") & "','" & Replace(userxx(7) & "", "'", "''") & "','" & Replace(userxx8.Text, "'", "''") & "','" & ubb.ubb(dd_dh.Text) & "','" & ubb.ubb(dd_email.Text) & "','" & ubb.ubb(dd_dz.Text) & "','" & ubb.ubb(dd_yp.Text) & "','" & ubb.ubb(dd_xm.Text) & "','" & ubb.ubb(dd_sgname.Text) & "','" & ubb.ubb(dd_nr.Text) & "','" & ubb.ubb(dd_qq.Text) & "','" & CLng(Val(Request.QueryString("cp_id"))) & "'," & userxx(9) & "," & userxx(10) & "," & (userxx(9) * userxx8.Text) + userxx(10) & fkfs(1) & ")"
             cmd.ExecuteNonQuery()
-            data.Close()
+            conn.Close()
 
 
 
-            Dim user_xm As String = "重要！来自[http://" & Request.Url.Authority & "]在线订单[" & userxx(12) & "]的消息，请注意查收！"
+            Dim mail_title As String = "重要！来自[http://" & Request.Url.Authority & "]在线订单[" & userxx(12) & "]的消息，请注意查收！"
             Dim user_bb As String = ""
             user_bb &= "<DIV>====================订单产品信息-发生于：" & Now() & "====================</DIV>"
             user_bb += "<DIV>订单编号：" & userxx(12) & "</DIV>"
@@ -116,7 +116,7 @@ Partial Class web_ascx_WebUserControlY
             user_bb += "<DIV>联系地址：" & ubb.nbb(dd_dz.Text) & "</DIV>"
             user_bb += "<DIV>备　　注：" & ubb.ubb(dd_nr.Text) & "</DIV>"
             user_bb += "<DIV>进入管理后台查阅订单详细信息：http://" & Request.Url.Authority & "</DIV>"
-            ubb.email_form(ubb.xml_tables("web_config.xml", "pz_mailuser"), user_xm, user_bb)
+            ubb.email_form(ubb.xml_tables("web_config.xml", "pz_mailuser"), mail_title, user_bb)
             Response.Write("<script>alert('订单提交成功，请到会员中心完成支付,谢谢对我们的支持与信赖。');document.location.href='usercontrolpanel.aspx?panel_url=True';</script>")
             Response.End()
         End If
