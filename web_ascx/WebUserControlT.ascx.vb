@@ -60,11 +60,11 @@ Public Class web_ascx_WebUserControlT
             cmd.executenonquery()
             conn.close()
 
-            Dim mail_key As String = "来自[http://" & Request.Url.Authority & "]自定义表单[" & form_tables.Rows(0)("form_name") & "]的消息，请注意查收！"
+            Dim mail_title As String = "来自[http://" & Request.Url.Authority & "]自定义表单[" & form_tables.Rows(0)("form_name") & "]的消息，请注意查收！"
             Dim mail_body As String = ""
             mail_body += "<DIV>提交时间：" & Now & "</DIV>"
             mail_body += "<DIV>进入管理后台查阅详细信息：http://" & Request.Url.Authority & "</DIV>"
-            ubb.email_form(ubb.xml_tables("web_config.xml", "pz_mailuser"), mail_key, mail_body)
+            ubb.email_form(ubb.xml_tables("web_config.xml", "pz_mailuser"), mail_title, mail_body)
             web_form_ts.Text = "提交成功，谢谢你对我们的支持"
 
         End If
