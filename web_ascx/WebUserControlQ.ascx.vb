@@ -6,16 +6,16 @@ Partial Class web_ascx_WebUserControlQ
     Inherits System.Web.UI.UserControl
     Public ubb As New functionubb
     Public web_right_tb As DataTable
-    Public Function sql_string(ByVal string_ As String) As String
+    Public Function sql_string(ByVal lei_id As String) As String
         Dim web_right_tb As DataTable
         Dim url_str_sql As String
         Dim i As Integer
         ' Round-trip through CLng so only a whole number reaches the SQL; non-numeric input
         ' throws.
-        string_ = CLng(string_).ToString()
+        lei_id = CLng(lei_id).ToString()
         ' Matches the category plus any whose new_lei_pag holds it as a path segment, e.g. id 5
         ' matches "/1/5" and "/5/9" but not "/15".
-        web_right_tb = ubb.tables("select new_lei_id from wn_new_lei where new_lei_id=" & string_ & " or new_lei_pag like '%/" & string_ & "' or new_lei_pag like '%/" & string_ & "/%'")
+        web_right_tb = ubb.tables("select new_lei_id from wn_new_lei where new_lei_id=" & lei_id & " or new_lei_pag like '%/" & lei_id & "' or new_lei_pag like '%/" & lei_id & "/%'")
 
         For i = 0 To web_right_tb.Rows.Count - 1
             url_str_sql = url_str_sql & "or new_verify='已审' and new_flei='" & web_right_tb.Rows(i)("new_lei_id") & "' "
