@@ -52,9 +52,9 @@ Partial Public Class web_ascx_WebUserControlV
         End If
         shop_tables = ubb.tables(sql_cp)
         For j As Integer = 0 To shop_tables.Rows.Count - 1
-            Dim rows1 As DataRow = shop_tables.Rows(j)
-            rows1.Item("cp_bz") = Regex.Replace(rows1.Item("cp_bz"), "[\f\n\r\t\v]", "")
-            rows1.Item("cp_jg") = ubb.user_shop_jg(rows1.Item("cp_jg"), rows1.Item("cp_tj"), rows1.Item("cp_vipdz"))
+            Dim row As DataRow = shop_tables.Rows(j)
+            row.Item("cp_bz") = Regex.Replace(row.Item("cp_bz"), "[\f\n\r\t\v]", "")
+            row.Item("cp_jg") = ubb.user_shop_jg(row.Item("cp_jg"), row.Item("cp_tj"), row.Item("cp_vipdz"))
         Next
         web_shop_tables.DataSource = shop_tables
         web_shop_tables.DataBind()
