@@ -42,13 +42,13 @@ Public Class web_ascx_WebBbsControlC
 
     Public Function manage(ByVal name As String, ByVal sing As String) As String
         manage = "False"
-        Dim manage_tb As String() = ubb.tables("select bbs_lei_manage from wn_bbs_lei where bbs_lei_id=" & ubb.tables("select * from wn_bbs_text where bbs_text_id=" & sql_id(Request.QueryString("text_id"))).Rows(0).Item("bbs_text_lei_uid")).rows(0).item("bbs_lei_manage").split("|")
+        Dim bbs_lei_manage As String() = ubb.tables("select bbs_lei_manage from wn_bbs_lei where bbs_lei_id=" & ubb.tables("select * from wn_bbs_text where bbs_text_id=" & sql_id(Request.QueryString("text_id"))).Rows(0).Item("bbs_text_lei_uid")).rows(0).item("bbs_lei_manage").split("|")
         If Request.Cookies("qiye_vip") Is Nothing OrElse Not ubb.user_login() Then
         Else
             If Request.Cookies("qiye_vip").Value.Length Then
                 Select Case sing
                     Case "delete"
-                        If Array.IndexOf(manage_tb, Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) <> -1 Then
+                        If Array.IndexOf(bbs_lei_manage, Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) <> -1 Then
                             manage = "True"
                         Else
                             If name = Server.UrlDecode(Request.Cookies("qiye_vip_name").Value) Then
@@ -58,7 +58,7 @@ Public Class web_ascx_WebBbsControlC
                             End If
                         End If
                     Case "totop"
-                        If Array.IndexOf(manage_tb, Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) <> -1 Then
+                        If Array.IndexOf(bbs_lei_manage, Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) <> -1 Then
                             manage = "True"
                         Else
                             manage = "False"
