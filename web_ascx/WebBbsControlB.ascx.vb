@@ -18,7 +18,7 @@ Partial Class web_ascx_WebBbsControlB
             page_ye = Request.QueryString("page_ye")
         End If
 
-        Dim strsql, tsql, ord, fid_str, ff As String
+        Dim tsql, ord, fid_str, ff As String
 
         Dim lei_id As Long
         ' A missing or non-numeric category id leaves lei_id at 0, so every query below still gets
