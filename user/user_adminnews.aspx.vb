@@ -15,8 +15,7 @@ Partial Class user_user_adminnews
         For i = 0 To new_lei_list.Length - 1
             news_class = news_class & " " & c & d & new_lei_list(i) & e
         Next
-        Dim new_action_int_id As String = news_class.Remove(news_class.Length - 2, 2)
-        Return new_action_int_id
+        Return news_class.Remove(news_class.Length - 2, 2)
     End function
     Public url_string As String
     Dim pds As New PagedDataSource
@@ -61,9 +60,7 @@ Partial Class user_user_adminnews
         url_string = "sou=" & Server.UrlEncode(Request.QueryString("sou")) & "&sou_flei=" & Request.QueryString("sou_flei")
         If Page.IsPostBack = False Then
             new_sou_bt.Text = Request.QueryString("sou")
-            Dim tables_user_admin As New DataTable
-            tables_user_admin = news_data_lei
-            new_sou_lei.DataSource = tables_user_admin
+            new_sou_lei.DataSource = news_data_lei
             new_sou_lei.DataTextField = "new_lei_bt"
             new_sou_lei.DataValueField = "new_lei_id"
             new_sou_lei.DataBind()
@@ -76,7 +73,7 @@ Partial Class user_user_adminnews
             End If
             new_sou_lei.SelectedIndex = new_sou_lei.Items.Count - 1
             new_sou_lei.Items(new_sou_lei.Items.Count - 1).Value = ""
-            tables_user_admin.Dispose()
+            news_data_lei.Dispose()
         End If
         Dim page_string As String
         If Request.QueryString("page_ye") = "" Then
@@ -113,19 +110,18 @@ Partial Class user_user_adminnews
         If Not Request.Form("adminnews_int_id") = "" Then
             conn.Open()
             cmd.Connection = conn
-            Dim new_bug_bool_int As Integer
+            Dim i As Integer
             Dim data_image As DataTable
-            For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
-                data_image = New DataTable
-                data_image = ubb.tables("select new_image,new_Author from wn_new where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql)
+            For i = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
+                data_image = ubb.tables("select new_image,new_Author from wn_new where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(i)) & lei_sql)
                 If data_image.Rows.Count = 0 Then Continue For
                 If Not data_image.Rows(0).Item("new_image") = "False" Then
                     System.IO.File.Delete(Server.MapPath("../news_file_pages/" & data_image.Rows(0).Item("new_image")))
                     System.IO.File.Delete(Server.MapPath("../news_file_pages/sl/" & data_image.Rows(0).Item("new_image")))
                 End If
-                cmd.CommandText = "delete from wn_new where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int))
+                cmd.CommandText = "delete from wn_new where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(i))
                 cmd.ExecuteNonQuery()
-                cmd.CommandText = "delete from wn_new_pl where pl_uid=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int))
+                cmd.CommandText = "delete from wn_new_pl where pl_uid=" & CLng(Request.Form("adminnews_int_id").Split(",")(i))
                 cmd.ExecuteNonQuery()
                 cmd.commandtext = "update wn_user set user_jifen=user_jifen-" & ubb.xml_tables("web_config.xml", "pz_jifen_add_news") & " where user_uid=@p0"
                 cmd.Parameters.AddWithValue("@p0", data_image.Rows(0).Item("new_Author"))
@@ -141,9 +137,9 @@ Partial Class user_user_adminnews
         If Not Request.Form("adminnews_int_id") = "" Then
             conn.Open()
             cmd.Connection = conn
-            Dim new_bug_bool_int As Integer
-            For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
-                cmd.CommandText = "update wn_new set new_top='True' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql
+            Dim i As Integer
+            For i = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
+                cmd.CommandText = "update wn_new set new_top='True' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(i)) & lei_sql
                 cmd.ExecuteNonQuery()
             Next
             conn.Close()
@@ -154,9 +150,9 @@ Partial Class user_user_adminnews
         If Not Request.Form("adminnews_int_id") = "" Then
             conn.Open()
             cmd.Connection = conn
-            Dim new_bug_bool_int As Integer
-            For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
-                cmd.CommandText = "update wn_new set new_top='False' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql
+            Dim i As Integer
+            For i = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
+                cmd.CommandText = "update wn_new set new_top='False' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(i)) & lei_sql
                 cmd.ExecuteNonQuery()
             Next
             conn.Close()
@@ -168,9 +164,9 @@ Partial Class user_user_adminnews
         If Not Request.Form("adminnews_int_id") = "" Then
             conn.Open()
             cmd.Connection = conn
-            Dim new_bug_bool_int As Integer
-            For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
-                cmd.CommandText = "update wn_new set new_verify='已审' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql
+            Dim i As Integer
+            For i = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
+                cmd.CommandText = "update wn_new set new_verify='已审' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(i)) & lei_sql
                 cmd.ExecuteNonQuery()
             Next
             conn.Close()
@@ -182,9 +178,9 @@ Partial Class user_user_adminnews
         If Not Request.Form("adminnews_int_id") = "" Then
             conn.Open()
             cmd.Connection = conn
-            Dim new_bug_bool_int As Integer
-            For new_bug_bool_int = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
-                cmd.CommandText = "update wn_new set new_verify='未审' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(new_bug_bool_int)) & lei_sql
+            Dim i As Integer
+            For i = 0 To Request.Form("adminnews_int_id").Split(",").Length - 1
+                cmd.CommandText = "update wn_new set new_verify='未审' where new_id=" & CLng(Request.Form("adminnews_int_id").Split(",")(i)) & lei_sql
                 cmd.ExecuteNonQuery()
             Next
             conn.Close()
