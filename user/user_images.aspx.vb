@@ -9,7 +9,7 @@ Partial Class user_user_images
     Dim tmptb As New DataTable
     Dim pds As New PagedDataSource
     Public ubb As New functionubb
-    Public false_sing As String
+    Public folder_name As String
     Protected Sub add_page_ok_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles add_page_ok.Click
         Dim data_name As String = add_page_page.FileName '发布者稿子姓名包括路径 
         Dim houzhui As String = Path.GetExtension(data_name) '后缀
@@ -42,17 +42,17 @@ Partial Class user_user_images
         End If
         image_quantity_delete.Attributes.Add("onclick", "if (!confirm('您是否确认进行批量文件删除操作')) {return false;}")
         If Request.QueryString("file") <> "" Then '附件设置不等于零就选择路径
-            false_sing = Request.QueryString("file") '返回相对路径文件名
+            folder_name = Request.QueryString("file") '返回相对路径文件名
         Else
-            false_sing = "image" '返回相对路径文件名
+            folder_name = "image" '返回相对路径文件名
         End If
-        If Not IsInsideFolder(Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)), Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) + "/" + false_sing) Then
-            false_sing = "image"
+        If Not IsInsideFolder(Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)), Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) + "/" + folder_name) Then
+            folder_name = "image"
         End If
-        If Directory.Exists(Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) + "/" + false_sing) = False Then
-            Directory.CreateDirectory(Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) + "/" + false_sing)
+        If Directory.Exists(Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) + "/" + folder_name) = False Then
+            Directory.CreateDirectory(Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) + "/" + folder_name)
         End If
-        Dim sttk As String()
+        Dim image_files As String()
         Dim i As Integer, page_ye As Integer
         If Request.QueryString("page_ye") = "" Then
             page_ye = 1
@@ -60,10 +60,10 @@ Partial Class user_user_images
             page_ye = CType(Request.QueryString("page_ye"), Integer)
         End If
         tmptb.Columns.Add("imagename")
-        sttk = Directory.GetFiles(Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) + "/" + false_sing)
-        For i = 0 To sttk.Length - 1
+        image_files = Directory.GetFiles(Server.MapPath("user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) + "/" + folder_name)
+        For i = 0 To image_files.Length - 1
             Dim dr As DataRow = tmptb.NewRow
-            dr.ItemArray = New Object() {ubb.url() + "user/user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value) + "/" + false_sing + "/" + Path.GetFileName(sttk(i))}
+            dr.ItemArray = New Object() {ubb.url() + "user/user_document/" + Server.UrlDecode(Request.Cookies("qiye_vip_name").Value) + "/" + folder_name + "/" + Path.GetFileName(image_files(i))}
             tmptb.Rows.Add(dr)
         Next
         pds.DataSource = tmptb.DefaultView
