@@ -42,14 +42,14 @@ Public Class qiye_user_user_dindantext
     Public dd_fkfs_sing As String
     Public user_goods_tb As DataTable
 
-    Public Function payPlatform(ByVal body As String) As String
+    Public Function payPlatform(ByVal platform As String) As String
         payPlatform = "False"
         If ubb.xml_tables("web_config.xml", "pz_payPlatform") <> "" Then
             Dim names As String = ubb.xml_tables("web_config.xml", "pz_payPlatform")
             Dim stringArray As String()
 
             stringArray = names.Split("|"c)
-            If Array.IndexOf(stringArray, body) <> -1 Then
+            If Array.IndexOf(stringArray, platform) <> -1 Then
                 payPlatform = "True"
             End If
         Else
@@ -148,23 +148,23 @@ Public Class qiye_user_user_dindantext
                 '允许创建就处理
                 '判断前：优先于默认流程的物品运算处理（主要是优先处理使用了物品的订单或为处理的。）
                 If userdd_dt.Rows(0)("dd_goods") = "False" And Request.Form("user_goods") <> "notusegoods" And Request.Form("user_goods") <> "" Then  '使用物品
-                    Dim g_quantity As DataTable = ubb.tables("select g_id,g_name,g_manner,g_equation,g_quantity from wn_goods where g_effective='有效' and g_id=@p0 and g_user_id=@p1", Val(Request.Form("user_goods")), Request.Cookies("login_user_id").Value)
-                    If g_quantity.Rows.Count > 0 Then
+                    Dim goods_tb As DataTable = ubb.tables("select g_id,g_name,g_manner,g_equation,g_quantity from wn_goods where g_effective='有效' and g_id=@p0 and g_user_id=@p1", Val(Request.Form("user_goods")), Request.Cookies("login_user_id").Value)
+                    If goods_tb.Rows.Count > 0 Then
                         conn.open
                         cmd.connection = conn
                         Dim goodsArray(2) As String
-                        Select Case g_quantity.Rows(0)("g_equation")
-                            Case "递减" : goodsArray(0) = "-" & g_quantity.Rows(0)("g_quantity")
-                            Case "乘以" : goodsArray(0) = "*" & g_quantity.Rows(0)("g_quantity")
+                        Select Case goods_tb.Rows(0)("g_equation")
+                            Case "递减" : goodsArray(0) = "-" & goods_tb.Rows(0)("g_quantity")
+                            Case "乘以" : goodsArray(0) = "*" & goods_tb.Rows(0)("g_quantity")
                         End Select
-                        Select Case g_quantity.Rows(0)("g_manner")
+                        Select Case goods_tb.Rows(0)("g_manner")
                             Case "运输费用" : goodsArray(1) = "(dd_cp_jg*dd_sl)+(dd_cp_yf" & goodsArray(0) & ")"
                             Case "订单金额" : goodsArray(1) = "(dd_cp_jg*dd_sl+dd_cp_yf)" & goodsArray(0)
                         End Select
-                        cmd.CommandText = "update wn_cp_dd set dd_goods_quantity='" & goodsArray(1) & "',dd_goods='" & g_quantity.Rows(0)("g_name") & ":No." & g_quantity.Rows(0)("g_id") & "' where dd_id=" & Val(Request.QueryString("dd_id"))
+                        cmd.CommandText = "update wn_cp_dd set dd_goods_quantity='" & goodsArray(1) & "',dd_goods='" & goods_tb.Rows(0)("g_name") & ":No." & goods_tb.Rows(0)("g_id") & "' where dd_id=" & Val(Request.QueryString("dd_id"))
                         cmd.ExecuteNonQuery()
 
-                        cmd.commandtext = "update wn_goods set g_effective='已使用',g_use_time='" & Now & "' where g_id=" & g_quantity.Rows(0)("g_id")
+                        cmd.commandtext = "update wn_goods set g_effective='已使用',g_use_time='" & Now & "' where g_id=" & goods_tb.Rows(0)("g_id")
                         cmd.ExecuteNonQuery()
 
                         cmd.commandtext = "update wn_cp_dd set dd_cp_hj=round(" & goodsArray(1) & ",2) where dd_id=" & Val(Request.QueryString("dd_id"))
@@ -175,9 +175,9 @@ Public Class qiye_user_user_dindantext
                 End If
 
                 Dim zfbs As String = "True"
-                Dim goods As String = ""
+                Dim pay_sql As String = ""
                 If Request.Form("fkfs") = "noweb" Then
-                    goods = ",dd_fkfs='货到付',dd_zhifu=11"
+                    pay_sql = ",dd_fkfs='货到付',dd_zhifu=11"
                 ElseIf Request.Form("fkfs") = "redb" Then
                     If ubb.tables("select * from wn_user where user_uid=@p0", Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)).rows(0).item("user_redB") < userdd_dt.Rows(0)("dd_cp_hj") Then
 
@@ -191,13 +191,13 @@ Public Class qiye_user_user_dindantext
                         cmd.Parameters.AddWithValue("@p0", Server.UrlDecode(Request.Cookies("qiye_vip_name").Value))
                         cmd.executenonquery
                         conn.close
-                        goods = ",dd_fkfs='红币支付',dd_zhifu=3"
+                        pay_sql = ",dd_fkfs='红币支付',dd_zhifu=3"
                     End If
                 End If
                 If zfbs = "True" Then
                     conn.Open
                     cmd.Connection = conn
-                    cmd.CommandText = "update wn_cp_dd set dd_sgname='" & ubb.nbb(dd_sgname.Text) & "',dd_dh='" & ubb.nbb(dd_dh.Text) & "',dd_qq='" & ubb.nbb(dd_qq.Text) & "',dd_email='" & ubb.nbb(dd_email.Text) & "',dd_yp='" & ubb.nbb(dd_yp.Text) & "',dd_dz='" & ubb.nbb(dd_dz.Text) & "',dd_nr='" & ubb.nbb(dd_nr.Text) & "'" & goods & " where dd_id=" & Val(Request.QueryString("dd_id"))
+                    cmd.CommandText = "update wn_cp_dd set dd_sgname='" & ubb.nbb(dd_sgname.Text) & "',dd_dh='" & ubb.nbb(dd_dh.Text) & "',dd_qq='" & ubb.nbb(dd_qq.Text) & "',dd_email='" & ubb.nbb(dd_email.Text) & "',dd_yp='" & ubb.nbb(dd_yp.Text) & "',dd_dz='" & ubb.nbb(dd_dz.Text) & "',dd_nr='" & ubb.nbb(dd_nr.Text) & "'" & pay_sql & " where dd_id=" & Val(Request.QueryString("dd_id"))
                     cmd.ExecuteNonQuery()
                     conn.Close()
 
@@ -278,8 +278,8 @@ Public Class qiye_user_user_dindantext
     End Sub
 
     Protected Sub add_qr_ok_Click(ByVal sender As Object, ByVal e As EventArgs) Handles add_qr_ok.Click
-        Dim dd_cp_hj As DataTable = ubb.tables("select dd_cp_hj,dd_cp_yf from wn_cp_dd where dd_id=" & Val(Request.QueryString("dd_id")))
-        Dim jifen As Integer = (dd_cp_hj.Rows(0)("dd_cp_hj") - dd_cp_hj.Rows(0)("dd_cp_yf")) * ubb.xml_tables("web_config.xml", "pz_shop_jf")
+        Dim order_tb As DataTable = ubb.tables("select dd_cp_hj,dd_cp_yf from wn_cp_dd where dd_id=" & Val(Request.QueryString("dd_id")))
+        Dim jifen As Integer = (order_tb.Rows(0)("dd_cp_hj") - order_tb.Rows(0)("dd_cp_yf")) * ubb.xml_tables("web_config.xml", "pz_shop_jf")
         conn.open
         cmd.connection = conn
 
