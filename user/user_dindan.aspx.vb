@@ -5,10 +5,10 @@ Partial Class user_user_dindan
     Public ubb As New functionubb()
     Private pds As New PagedDataSource
     Public random_int As New Random
-    Public Function tb_fkfs(ByVal a As Integer, ByVal b As Integer, ByVal Platform_uid As String, ByVal dd_fkfs As String) As String
-        Select Case a
+    Public Function tb_fkfs(ByVal dd_zhifu As Integer, ByVal dd_id As Integer, ByVal Platform_uid As String, ByVal dd_fkfs As String) As String
+        Select Case dd_zhifu
             Case "0"
-                tb_fkfs = Server.HtmlDecode("<a href=&#34;javascript:openWindow('user_dindantext.aspx?dd_id=" & b & "')&#34; class=&#34;wuse12&#34;><font color=#000000>在线担保交易</font></a>")
+                tb_fkfs = Server.HtmlDecode("<a href=&#34;javascript:openWindow('user_dindantext.aspx?dd_id=" & dd_id & "')&#34; class=&#34;wuse12&#34;><font color=#000000>在线担保交易</font></a>")
             Case "1"
                 If dd_fkfs = "支付宝" Then
                     tb_fkfs = Server.HtmlDecode("<a href=""https://lab.alipay.com/consume/record/buyerConfirmTrade.htm?tradeNo=" & Platform_uid & "&window=new"" target=""_blank""><font color=#ff0000>交易已创建 去付款</font></a>")
@@ -67,7 +67,7 @@ Partial Class user_user_dindan
             Response.Write("<script>alert('亲爱的用户：您长时间没有操作，为了帐号安全请重新登录！');top.location='" & ubb.url() & "index.aspx';</script>")
             Response.End()
         End If
-        Dim a As String
+        Dim page_ye As String
         Dim dt As New DataTable()
         dt = ubb.tables("select dd_id,dd_name,dd_cp_hj,dd_sj,dd_fkfs,dd_zhifu,dd_Platform_uid from wn_cp_dd where dd_xm='" & Replace(Server.UrlDecode(Request.Cookies("qiye_vip_name").Value), "'", "''") & "'order by dd_id desc")
         Dim row As DataRow
@@ -76,14 +76,14 @@ Partial Class user_user_dindan
             row("dd_zhifu") = tb_fkfs(dt.Rows(i)("dd_zhifu"), dt.Rows(i)("dd_id"), dt.Rows(i)("dd_Platform_uid"), dt.Rows(i)("dd_fkfs"))
         Next
         If If(Request.QueryString("page_ye"), Request.QueryString("dd_ye")) = "" Then
-            a = 1
+            page_ye = 1
         Else
-            a = If(Request.QueryString("page_ye"), Request.QueryString("dd_ye"))
+            page_ye = If(Request.QueryString("page_ye"), Request.QueryString("dd_ye"))
         End If
         pds.DataSource = dt.DefaultView
         pds.AllowPaging = True
         pds.PageSize = 20
-        pds.CurrentPageIndex = a - 1
+        pds.CurrentPageIndex = page_ye - 1
         user_dingdan.DataSource = pds
         user_dingdan.DataBind()
         web_page.Text = ubb.web_page(dt.Rows.Count, pds.PageCount)
