@@ -94,7 +94,6 @@ Partial Class user_user_up_news
             Next
 
 
-            Dim grade_qu As New ArrayList
             tmp_huser_grade = ubb.tables("select user_grade from wn_user where user_uid='" & Server.UrlDecode(Request.Cookies("qiye_vip_name").Value).Replace("'", "''") & "'").rows(0).item("user_grade")
 
 
@@ -145,18 +144,18 @@ Partial Class user_user_up_news
         End If
 
 
-        Dim tmp_value As String
+        Dim photo_name As String
         Dim FileExt As String
         Dim intFilelength As Integer
         Dim tmp_newimage As String
         If tmp_ok = True And up_new_tw.Checked = True Then
-            tmp_value = up_new_image.FileName
+            photo_name = up_new_image.FileName
             '获取上传文件的后缀名
-            FileExt = Path.GetExtension(tmp_value)
+            FileExt = Path.GetExtension(photo_name)
             '获取文件长度
             intFilelength = up_new_image.PostedFile.ContentLength
             '生成当前日期格式字符.在加一个随机数.防止重复
-            tmp_newimage = Date.Now.ToString("MM-dd-HH-mm-ss-yyyy-") & Rnd().ToString.Substring(2) & "_" & tmp_value
+            tmp_newimage = Date.Now.ToString("MM-dd-HH-mm-ss-yyyy-") & Rnd().ToString.Substring(2) & "_" & photo_name
         End If
 
         If tmp_ok = True And up_new_tw.Checked = True Then
@@ -188,7 +187,7 @@ Partial Class user_user_up_news
             End If
         End If
 
-        Dim tmp_new_image As String
+        Dim new_image_sql As String
         If tmp_ok = True And up_new_tw.Checked = True And intFilelength > 0 Then
             up_new_image.SaveAs(Server.MapPath("../news_file_pages/" & tmp_newimage))
             Dim TMP_picture As System.Drawing.Image
@@ -226,7 +225,7 @@ Partial Class user_user_up_news
             Catch ex As Exception
 
             End Try
-            tmp_new_image = "new_image='" & tmp_newimage.Replace("'", "''") & "',"
+            new_image_sql = "new_image='" & tmp_newimage.Replace("'", "''") & "',"
 
 
         End If
@@ -240,7 +239,7 @@ Partial Class user_user_up_news
             End If
             conn.Open()
             cmd.Connection = conn
-            cmd.CommandText = "update wn_new set new_flei='" & up_new_lei.Text.Replace("'", "''") & "', new_bt='" & ubb.ubb(update_new_bt.Text) & "',new_tw='" & up_new_tw.Checked & "'," & tmp_new_image & "new_pl='" & up_new_pl.Checked & "',new_nr='" & ubb.nbb(update_new_nr.Text) & "',new_jsplay='" & up_new_js.Checked & "',new_jspage='" & up_new_jspage.Checked & "',new_DownLoad_lei='" & up_new_DownLoad_lei.Text.Replace("'", "''") & "',new_DownLoad='" & tmp_up_new_DownLoad.Replace("'", "''") & "',new_DownLoad_jifen='" & up_new_DownLoad_jifen.Text.Replace("'", "''") & "',new_keywords ='" & ubb.nbb(up_new_keywords.Text) & "',new_description='" & ubb.nbb(up_new_description.Text) & "'where new_id=" & Val(Request.QueryString("update_id"))
+            cmd.CommandText = "update wn_new set new_flei='" & up_new_lei.Text.Replace("'", "''") & "', new_bt='" & ubb.ubb(update_new_bt.Text) & "',new_tw='" & up_new_tw.Checked & "'," & new_image_sql & "new_pl='" & up_new_pl.Checked & "',new_nr='" & ubb.nbb(update_new_nr.Text) & "',new_jsplay='" & up_new_js.Checked & "',new_jspage='" & up_new_jspage.Checked & "',new_DownLoad_lei='" & up_new_DownLoad_lei.Text.Replace("'", "''") & "',new_DownLoad='" & tmp_up_new_DownLoad.Replace("'", "''") & "',new_DownLoad_jifen='" & up_new_DownLoad_jifen.Text.Replace("'", "''") & "',new_keywords ='" & ubb.nbb(up_new_keywords.Text) & "',new_description='" & ubb.nbb(up_new_description.Text) & "'where new_id=" & Val(Request.QueryString("update_id"))
             cmd.ExecuteNonQuery()
             conn.Close()
 
