@@ -67,7 +67,6 @@ Partial Class user_user_add_news
             Next
             add_new_lei.Items.Add("请选择文章的分类")
             add_new_lei.Items(add_new_lei.Items.Count - 1).Value = "False"
-            Dim tmp_list As New ArrayList
             user_grade_str = ubb.tables("select user_grade from wn_user where user_uid='" & sql_str(Server.UrlDecode(Request.Cookies("qiye_vip_name").Value)) & "'").rows(0).item("user_grade")
             If user_grade_str <> "" Then
                 For i = 0 To user_grade_str.Split(",").Length - 1
