@@ -5,7 +5,6 @@ Partial Class user_user_bbs_reply
     Dim ubb As New functionubb
     Dim conn = ubb.system_conn()
     Dim cmd = ubb.system_cmd()
-    Dim new_tb As New DataTable
     Dim page_rows As String
     Dim page_ye As String
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -48,14 +47,14 @@ Partial Class user_user_bbs_reply
         '=============================显示到修改表单中的回复的数据内容结束
         Dim tb As DataTable
         tb = ubb.tables(reply_sql)
-        Dim Rows As DataRow
+        Dim row As DataRow
         Dim i As Integer
         '将内容缩减到35个字符（包括其中的图片也算在内）
         For i = 0 To tb.Rows.Count - 1
-            Rows = tb.Rows(i)
+            row = tb.Rows(i)
 
-            If Rows("bbs_reply_text").length > 35 Then
-                Rows("bbs_reply_text") = Rows("bbs_reply_text").Remove(35)
+            If row("bbs_reply_text").length > 35 Then
+                row("bbs_reply_text") = row("bbs_reply_text").Remove(35)
             End If
         Next i
         bbs_Repeater.DataSource = tb
