@@ -13,8 +13,8 @@ Partial Class qiye_admin_add_cp_dd
     ''' Maps a dd_zhifu status code to the HTML shown in the list; codes 1 and 2 with any payment
     ''' method other than the two named ones, and codes above 11, return Nothing.
     ''' </summary>
-    Function tb_fkfs(ByVal a As Integer, ByVal Platform_uid As String, ByVal dd_fkfs As String) As String
-        Select Case a
+    Function tb_fkfs(ByVal dd_zhifu As Integer, ByVal Platform_uid As String, ByVal dd_fkfs As String) As String
+        Select Case dd_zhifu
             Case "0"
                 tb_fkfs = Server.HtmlDecode("<font color=#999999>待对方创建交易</font>")
             Case "1"
@@ -58,7 +58,7 @@ Partial Class qiye_admin_add_cp_dd
 
     Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ubb.cms_anquan()
-        Dim dd_fkfs As String
+        Dim sql_where As String
         Dim ye As Integer
         If Request.QueryString("page_ye") = "" Then
             ye = 1
@@ -66,14 +66,14 @@ Partial Class qiye_admin_add_cp_dd
             ye = Request.QueryString("page_ye")
         End If
         If Request.QueryString("dd_zhifu") <> "" Then
-            dd_fkfs = "where dd_zhifu='" & Replace(Request.QueryString("dd_zhifu"), "'", "''") & "'"
+            sql_where = "where dd_zhifu='" & Replace(Request.QueryString("dd_zhifu"), "'", "''") & "'"
         End If
         ' Checked after the status filter and replaces it, so when both parameters are given only
         ' the order-number search applies.
         If Request.QueryString("sou") <> "" Then
-            dd_fkfs = "where dd_uid like '%" & Replace(Request.QueryString("sou"), "'", "''") & "%' "
+            sql_where = "where dd_uid like '%" & Replace(Request.QueryString("sou"), "'", "''") & "%' "
         End If
-        dd_tb = ubb.tables("select dd_id,dd_Platform_uid,dd_uid,dd_name,dd_sl,dd_cp_hj,dd_cp_yf,dd_sgname,dd_sj,dd_fkfs,dd_zhifu from wn_cp_dd " & dd_fkfs & " order by dd_id desc")
+        dd_tb = ubb.tables("select dd_id,dd_Platform_uid,dd_uid,dd_name,dd_sl,dd_cp_hj,dd_cp_yf,dd_sgname,dd_sj,dd_fkfs,dd_zhifu from wn_cp_dd " & sql_where & " order by dd_id desc")
         Dim dd_tb_r As DataRow
         Dim i As Integer
         ' Overwrites each row's numeric dd_zhifu with display HTML before binding; the delete
