@@ -95,9 +95,9 @@ Partial Public Class qiye_admin_admin_changpin
             cp_sou_lei.DataValueField = "cp_lei_id"
             cp_sou_lei.DataBind()
             If Request.QueryString("sou_flei") <> "" Then
-                Dim cp_pp_lei_dt As New DataTable
-                cp_pp_lei_dt = ubb.tables("select cp_lei_bt from wn_cp_lei where cp_lei_id=" & CLng(Val(Request.QueryString("sou_flei"))))
-                cp_sou_lei.Items.Add(cp_pp_lei_dt.Rows(0).Item("cp_lei_bt"))
+                Dim sou_flei_dt As New DataTable
+                sou_flei_dt = ubb.tables("select cp_lei_bt from wn_cp_lei where cp_lei_id=" & CLng(Val(Request.QueryString("sou_flei"))))
+                cp_sou_lei.Items.Add(sou_flei_dt.Rows(0).Item("cp_lei_bt"))
             Else
                 cp_sou_lei.Items.Add("显示所有分类")
             End If
@@ -114,9 +114,9 @@ Partial Public Class qiye_admin_admin_changpin
                 cp_sou_zlei.DataBind()
 
                 If Request.QueryString("sou_zlei") <> "" Then
-                    Dim cp_zlei_dt_a As New DataTable
-                    cp_zlei_dt_a = ubb.tables("select cp_lei_bt from wn_cp_lei where cp_lei_id=" & CLng(Val(Request.QueryString("sou_zlei"))))
-                    cp_sou_zlei.Items.Add(cp_zlei_dt_a.Rows(0).Item("cp_lei_bt"))
+                    Dim sou_zlei_dt As New DataTable
+                    sou_zlei_dt = ubb.tables("select cp_lei_bt from wn_cp_lei where cp_lei_id=" & CLng(Val(Request.QueryString("sou_zlei"))))
+                    cp_sou_zlei.Items.Add(sou_zlei_dt.Rows(0).Item("cp_lei_bt"))
                 Else
                     cp_sou_zlei.Items.Add("显示所有分类")
                 End If
