@@ -41,10 +41,10 @@ Partial Class qiye_admin_admin_add_changpin
         If add_cp_lei.Text = "-1" Or add_cp_jg.Text = "" Or add_cp_yf.Text = "" Then
             add_cp_ts.Text = "有必填项未填请修正后重试"
         Else
-            Dim file As String
+            Dim file_ext As String
             Dim filesize As Integer
-            file = add_cp_image.FileName
-            file = Path.GetExtension(file)
+            file_ext = add_cp_image.FileName
+            file_ext = Path.GetExtension(file_ext)
             filesize = add_cp_image.PostedFile.ContentLength
             ' pz_kb is in kilobytes, counted as 1000 bytes each, so a value of 200 allows uploads
             ' up to 200,000 bytes.
@@ -53,16 +53,16 @@ Partial Class qiye_admin_admin_add_changpin
             Else
                 ' The match is case-sensitive, so only these four spellings pass and a name like
                 ' ".Jpg" is rejected.
-                If file = ".jpg" Or file = ".JPG" Or file = ".gif" Or file = ".GIF" Then
+                If file_ext = ".jpg" Or file_ext = ".JPG" Or file_ext = ".gif" Or file_ext = ".GIF" Then
                     Dim cp_image As String
-                    Dim cp_id As String
+                    Dim cp_hh As String
                     Dim cp_name As String
                     Dim cp_nr As String
-                    Dim s As String()
+                    Dim cp_pp_lei As String()
 
                     ' The name is the timestamp plus the digits after "0." of Rnd(), so 0.7055475
                     ' adds "7055475". Spaces are removed from the result.
-                    cp_image = Replace(Date.Now.ToString("MM-dd-HH-mm-ss-yyyy-") & Rnd().ToString.Substring(2) & file, " ", "", 1, -1, CompareMethod.Binary)
+                    cp_image = Replace(Date.Now.ToString("MM-dd-HH-mm-ss-yyyy-") & Rnd().ToString.Substring(2) & file_ext, " ", "", 1, -1, CompareMethod.Binary)
 
                     ' The original must be on disk before the thumbnail step, because the
                     ' thumbnail is read back from this saved file.
@@ -96,7 +96,7 @@ Partial Class qiye_admin_admin_add_changpin
                     img.Dispose()
                     ' This value is stored in cp_hh. It uses the same time and random scheme as
                     ' the image name, without separators.
-                    cp_id = Date.Now.ToString("MMddHHmmssyyyy") + Rnd().ToString.Substring(2)
+                    cp_hh = Date.Now.ToString("MMddHHmmssyyyy") + Rnd().ToString.Substring(2)
                     If add_cp_name.Text = "" Then
                         ' The extension check above means the file name contains a dot, so
                         ' LastIndexOf does not return -1 here.
@@ -104,15 +104,15 @@ Partial Class qiye_admin_admin_add_changpin
                     Else
                         cp_name = add_cp_name.Text
                     End If
-                    ReDim s(1)
+                    ReDim cp_pp_lei(1)
                     ' With no brand chosen, both brand columns get the text "False" instead of an
                     ' id.
                     If add_cp_pp_lei.Text = "-1" Then
-                        s(0) = "False"
-                        s(1) = "False"
+                        cp_pp_lei(0) = "False"
+                        cp_pp_lei(1) = "False"
                     Else
-                        s(0) = add_cp_pp_lei.Text
-                        s(1) = add_cp_pp_zlei.Text
+                        cp_pp_lei(0) = add_cp_pp_lei.Text
+                        cp_pp_lei(1) = add_cp_pp_zlei.Text
                     End If
                     cp_nr = add_cp_nr.Text
                     If loadwebfile.Checked = True Then
@@ -126,20 +126,20 @@ Partial Class qiye_admin_admin_add_changpin
                     ' calls must stay in the same order as this column list.
                     cmd.CommandText = "insert into wn_cp(cp_flei,cp_zlei,cp_pp_flei,cp_pp_zlei,cp_name,cp_ss,cp_jg,cp_tjjg,cp_tj,cp_bz,cp_cs,cp_nr,cp_hh,cp_image,cp_yf,cp_zt,cp_newzt,cp_goodzt,cp_hotzt,cp_keywords,cp_description,cp_vipdz)values(?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)"
                     cmd.Parameters.Clear()
-                    cmd.Parameters.AddWithValue("?", CStr(add_cp_lei.Text))
-                    cmd.Parameters.AddWithValue("?", CStr(add_cp_zlei.Text))
-                    cmd.Parameters.AddWithValue("?", CStr(s(0)))
-                    cmd.Parameters.AddWithValue("?", CStr(s(1)))
-                    cmd.Parameters.AddWithValue("?", CStr(ubb.nbb(cp_name)))
-                    cmd.Parameters.AddWithValue("?", CStr(ubb.nbb(add_cp_ss.Text)))
-                    cmd.Parameters.AddWithValue("?", CStr(ubb.nbb(add_cp_jg.Text)))
-                    cmd.Parameters.AddWithValue("?", CStr(ubb.nbb(add_cp_tjjg.Text)))
+                    cmd.Parameters.AddWithValue("?", add_cp_lei.Text)
+                    cmd.Parameters.AddWithValue("?", add_cp_zlei.Text)
+                    cmd.Parameters.AddWithValue("?", cp_pp_lei(0))
+                    cmd.Parameters.AddWithValue("?", cp_pp_lei(1))
+                    cmd.Parameters.AddWithValue("?", ubb.nbb(cp_name))
+                    cmd.Parameters.AddWithValue("?", ubb.nbb(add_cp_ss.Text))
+                    cmd.Parameters.AddWithValue("?", ubb.nbb(add_cp_jg.Text))
+                    cmd.Parameters.AddWithValue("?", ubb.nbb(add_cp_tjjg.Text))
                     cmd.Parameters.AddWithValue("?", add_cp_tj.Checked.ToString())
-                    cmd.Parameters.AddWithValue("?", CStr(ubb.ubb(add_cp_bz.Text)))
-                    cmd.Parameters.AddWithValue("?", CStr(ubb.nbb(add_cp_cs.Text)))
-                    cmd.Parameters.AddWithValue("?", CStr(ubb.nbb(cp_nr)))
-                    cmd.Parameters.AddWithValue("?", CStr(cp_id))
-                    cmd.Parameters.AddWithValue("?", CStr(cp_image))
+                    cmd.Parameters.AddWithValue("?", ubb.ubb(add_cp_bz.Text))
+                    cmd.Parameters.AddWithValue("?", ubb.nbb(add_cp_cs.Text))
+                    cmd.Parameters.AddWithValue("?", ubb.nbb(cp_nr))
+                    cmd.Parameters.AddWithValue("?", cp_hh)
+                    cmd.Parameters.AddWithValue("?", cp_image)
                     ' Shipping is read as a number by Val, as the edit page does, so other text
                     ' gives 0. The check above only rejects empty input.
                     cmd.Parameters.AddWithValue("?", Val(add_cp_yf.Text))
@@ -147,8 +147,8 @@ Partial Class qiye_admin_admin_add_changpin
                     cmd.Parameters.AddWithValue("?", add_cp_newzt.Checked.ToString())
                     cmd.Parameters.AddWithValue("?", add_cp_goodzt.Checked.ToString())
                     cmd.Parameters.AddWithValue("?", add_cp_hotzt.Checked.ToString())
-                    cmd.Parameters.AddWithValue("?", CStr(ubb.nbb(add_cp_keywords.Text)))
-                    cmd.Parameters.AddWithValue("?", CStr(ubb.nbb(add_cp_description.Text)))
+                    cmd.Parameters.AddWithValue("?", ubb.nbb(add_cp_keywords.Text))
+                    cmd.Parameters.AddWithValue("?", ubb.nbb(add_cp_description.Text))
                     cmd.Parameters.AddWithValue("?", add_cp_vipdz.Checked.ToString())
                     cmd.ExecuteNonQuery()
                     cmd.Parameters.Clear()
