@@ -9,11 +9,11 @@ Partial Class qiye_admin_admin_add_lei
         Dim new_lei_stb As New DataTable
         new_lei_stb = ubb.tables("select new_lei_pag,new_lei_tougao,new_lei_photo,new_lei_look,new_lei_tougao_sh,new_lei_wz,new_lei_px,new_lei_bt,new_lei_jsnumber,new_lei_id from wn_new_lei where new_lei_fid=" & tin & " order by new_lei_px asc")
         For i = 0 To new_lei_stb.Rows.Count - 1
-            Dim bt As Integer = 0
+            Dim indent As Integer = 0
             For j = 0 To (new_lei_stb.Rows(i)("new_lei_pag").ToString.Remove(0, 1).Split("/".ToCharArray).Length - 1)
-                bt = bt + 5
+                indent = indent + 5
             Next
-            new_lei_tables.Text = new_lei_tables.Text & "<table width=""100%"" border=""0"" cellpadding=""0"" cellspacing=""3"" onMouseOver=""this.bgColor='#DBDBDB';"" onMouseOut=""this.bgColor='#F7F7F7';""  bgcolor=""#F7F7F7""><tr><td width=""3%"" align=""right"">&nbsp;</td><td width=""" & bt & "%"" align=""right""><img src=""image/gif-0900.gif"" width=""12"" height=""17"" /></td><td class=""wuse12"">"
+            new_lei_tables.Text = new_lei_tables.Text & "<table width=""100%"" border=""0"" cellpadding=""0"" cellspacing=""3"" onMouseOver=""this.bgColor='#DBDBDB';"" onMouseOut=""this.bgColor='#F7F7F7';""  bgcolor=""#F7F7F7""><tr><td width=""3%"" align=""right"">&nbsp;</td><td width=""" & indent & "%"" align=""right""><img src=""image/gif-0900.gif"" width=""12"" height=""17"" /></td><td class=""wuse12"">"
             new_lei_tables.Text += "<a href=""javascript:copyToClipBoard('news_tables.aspx?new_lei=" & new_lei_stb.Rows(i)("new_lei_id") & "');"" onmouseover=""wsug(event, '<table width=200 border=0 cellpadding=0 cellspacing=5 class=wuse12><tr><td width=67>图文显示：</td><td width=118 class=hongse12>" & new_lei_stb.Rows(i)("new_lei_photo").ToString.Replace("True", "是").Replace("False", "否") & "</td></tr><tr><td>投稿权限：</td><td>"
             Try
                 If new_lei_stb.Rows(i)("new_lei_tougao") = "False" Then
