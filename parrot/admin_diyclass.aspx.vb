@@ -110,9 +110,7 @@ Class parrot_admin_diyclass
         If Request.Form("checkbox_diyclass") <> "" Then
             conn.open()
             cmd.connection = conn
-            Dim types As DataTable
             For i = 0 To Request.Form("checkbox_diyclass").Split(",").Length - 1
-                types = New DataTable
                 cmd.CommandText = "delete from  wn_diyclass where class_id=" & CLng(Val(Request.Form("checkbox_diyclass").Split(",")(i)))
                 cmd.ExecuteNonQuery()
             Next
