@@ -7,7 +7,6 @@ Partial Class qiye_admin_admin_gg
     Dim conn = ubb.system_conn
     Dim cmd = ubb.system_cmd
     Dim dt As New DataTable
-    Dim dt2 As New DataTable
     Dim gg_sql = False
 
 
