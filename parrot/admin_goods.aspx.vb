@@ -7,8 +7,8 @@ Partial Public Class parrot_admin_goods
     Dim conn = ubb.system_conn()
     Dim cmd = ubb.system_cmd()
 
-    Sub repeater_tb(ByVal a)
-        Dim table As DataTable = ubb.tables(a)
+    Sub repeater_tb(ByVal sql)
+        Dim table As DataTable = ubb.tables(sql)
         For i As Integer = 0 To table.Rows.Count - 1
             Dim row As DataRow = table.Rows(i)
             If row("g_user_id") <> "未发放" Then
@@ -41,11 +41,11 @@ Partial Public Class parrot_admin_goods
         Dim table1 As DataTable = ubb.tables("select g_id,g_effective_time from  wn_goods where g_effective='已过期' or g_effective='有效'")
         conn.open()
         cmd.connection = conn
-        Dim time2, time1 As Date
+        Dim expiry, today_date As Date
         For i As Integer = 0 To table1.Rows.Count - 1
-            time1 = DateTime.Now.ToString("yyyy-MM-dd")
-            time2 = table1.Rows(i)("g_effective_time")
-            If DateDiff(DateInterval.Day, time1, time2).ToString < 0 Then
+            today_date = DateTime.Now.ToString("yyyy-MM-dd")
+            expiry = table1.Rows(i)("g_effective_time")
+            If DateDiff(DateInterval.Day, today_date, expiry) < 0 Then
                 cmd.commandtext = "update wn_goods set g_effective='已过期' where g_id=" & table1.Rows(i)("g_id")
             Else
                 cmd.commandtext = "update wn_goods set g_effective='有效' where g_id=" & table1.Rows(i)("g_id")
