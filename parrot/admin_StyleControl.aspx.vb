@@ -35,20 +35,20 @@ Public Class parrot_admin_StyleControl
 
         'form负责控件中ViewState the
 
-        Dim form1 As Regex
-        form1 = New Regex("(\[\!--FormServer--\])", RegexOptions.IgnoreCase)
+        Dim form_start As Regex
+        form_start = New Regex("(\[\!--FormServer--\])", RegexOptions.IgnoreCase)
         Dim mstr1 As String
         mstr1 = "<form id=""form1"" runat=""server"">"
-        sing = form1.Replace(sing, mstr1, 1)
+        sing = form_start.Replace(sing, mstr1, 1)
 
-        Dim form2 As Regex
-        form2 = New Regex("(\[\!--\/FormServer--\])", RegexOptions.IgnoreCase)
+        Dim form_end As Regex
+        form_end = New Regex("(\[\!--\/FormServer--\])", RegexOptions.IgnoreCase)
         Dim i2 As Integer
         Dim mstr2 As String
         mstr2 = "</form>"
         i2 = sing.ToLower.LastIndexOf("[!--/formserver--]")
         If i2 > 0 Then
-            sing = form2.Replace(sing, mstr2, 1, i2)
+            sing = form_end.Replace(sing, mstr2, 1, i2)
         End If
 
         sing = System.Text.RegularExpressions.Regex.Replace(sing, "(\[\!--Background--\])", "<link href=""web_css/bj_body.css"" rel=""stylesheet"" type=""text/css""/>", RegexOptions.IgnoreCase)
@@ -92,16 +92,14 @@ Public Class parrot_admin_StyleControl
         End If
 
         '处理列表少NEWS_LB
-        Dim string_t As String
         Dim new_string As String = ""
         Dim str() As String = System.Text.RegularExpressions.Regex.Split(sing, "(\[\!--.*?--\])", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         For line As Integer = 0 To str.Length - 1
             new_string = new_string & ubb.replace_code(str(line), line, Request.QueryString("path"))
         Next
-        string_t = new_string
 
 
-        html_code = string_t
+        html_code = new_string
 
     End Function
 
