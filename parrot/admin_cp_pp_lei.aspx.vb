@@ -29,25 +29,25 @@ Partial Class qiye_admin_admin_cp_pp_lei
         ubb.cms_anquan()
 
         If Request.QueryString("admin_url") = "add" Then
-            Dim dt1 As New DataTable
+            Dim flei_tb As New DataTable
             ' A missing or non-numeric fleiid becomes 0. With no matching row, Rows(0) throws.
-            dt1 = ubb.tables("select cp_pp_lei_id,cp_pp_lei_bt from wn_cp_pp_lei where cp_pp_lei_id=" & CLng(Val(Request.QueryString("fleiid"))))
+            flei_tb = ubb.tables("select cp_pp_lei_id,cp_pp_lei_bt from wn_cp_pp_lei where cp_pp_lei_id=" & CLng(Val(Request.QueryString("fleiid"))))
 
             ' The fields are filled only on first load, so a postback keeps what the user typed.
             If Not IsPostBack Then
-                add_cp_pp_flei_id.Text = dt1.Rows(0).Item("cp_pp_lei_id")
-                add_cp_pp_flei_bt.Text = ubb.fnbb(dt1.Rows(0).Item("cp_pp_lei_bt"))
+                add_cp_pp_flei_id.Text = flei_tb.Rows(0).Item("cp_pp_lei_id")
+                add_cp_pp_flei_bt.Text = ubb.fnbb(flei_tb.Rows(0).Item("cp_pp_lei_bt"))
             End If
 
-            dt1.Dispose()
+            flei_tb.Dispose()
         End If
 
         If Request.QueryString("admin_url") = "upzlei" Then
             If Not IsPostBack Then
-                Dim dt1 As New DataTable
+                Dim flei_tb As New DataTable
                 ' Only rows with parent id 0 are offered as parents.
-                dt1 = ubb.tables("select cp_pp_lei_bt,cp_pp_lei_id from wn_cp_pp_lei where cp_pp_lei_fid=0 order by cp_pp_lei_id asc")
-                up_cp_pp_flei.DataSource = dt1
+                flei_tb = ubb.tables("select cp_pp_lei_bt,cp_pp_lei_id from wn_cp_pp_lei where cp_pp_lei_fid=0 order by cp_pp_lei_id asc")
+                up_cp_pp_flei.DataSource = flei_tb
                 up_cp_pp_flei.DataTextField = "cp_pp_lei_bt"
                 up_cp_pp_flei.DataValueField = "cp_pp_lei_id"
                 up_cp_pp_flei.DataBind()
