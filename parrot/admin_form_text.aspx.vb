@@ -20,10 +20,10 @@ Partial Public Class parrot_admin_form_text
     ''' Replaces each type keyword in a with its HTML control, sizing it with w and h in pixels.
     ''' Text with no keyword comes back unchanged.
     ''' </summary>
-    Public Function form_replace_text(ByVal [a] As String, ByVal [w] As String, ByVal [h] As String) As String
-        a = a.Replace("文本单行", "<input type=""text"" style=""WIDTH:" & [w] & "px; HEIGHT:" & [h] & "px"" class=""text_autox22_cccccc""/>")
-        a = a.Replace("文本多行", "<textarea style=""WIDTH:" & [w] & "px; HEIGHT:" & [h] & "px"" class=""text_autox22_cccccc""></textarea>")
-        a = a.Replace("文本密码", "<input type=""password"" style=""WIDTH:" & [w] & "px; HEIGHT:" & [h] & "px"" class=""text_autox22_cccccc""/>")
+    Public Function form_replace_text(ByVal a As String, ByVal w As String, ByVal h As String) As String
+        a = a.Replace("文本单行", "<input type=""text"" style=""WIDTH:" & w & "px; HEIGHT:" & h & "px"" class=""text_autox22_cccccc""/>")
+        a = a.Replace("文本多行", "<textarea style=""WIDTH:" & w & "px; HEIGHT:" & h & "px"" class=""text_autox22_cccccc""></textarea>")
+        a = a.Replace("文本密码", "<input type=""password"" style=""WIDTH:" & w & "px; HEIGHT:" & h & "px"" class=""text_autox22_cccccc""/>")
         a = a.Replace("拉下性别", "<select><option>男</option><option>女</option></select>")
         form_replace_text = a
     End Function
