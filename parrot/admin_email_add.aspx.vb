@@ -48,7 +48,7 @@ Partial Class parrot_admin_email_add
             add_email_ts.Text = "信件发送成功，并已存到发件箱中，请注意查阅"
             Exit Sub
         End If
-        Dim flg As String = True
+        Dim flg As Boolean = True
         Dim username As String
         If add_email_user_lei.Text = "自定输入" Then
             If add_email_your_names.Text = "" Then
