@@ -26,8 +26,8 @@ Partial Class parrot_admin_user_goods
     ''' Rewrites each row for display before binding: the owner id becomes the member's user_uid
     ''' plus the id, and the image gets a status stamp.
     ''' </summary>
-    Sub repeater_tb(ByVal a)
-        Dim data As DataTable = ubb.tables(a)
+    Sub repeater_tb(ByVal sql)
+        Dim data As DataTable = ubb.tables(sql)
         For i As Integer = 0 To data.Rows.Count - 1
             With data.Rows(i)
                 ' "未发放" marks a voucher not yet given out; it has no member to look up, so it is
@@ -103,14 +103,14 @@ Partial Class parrot_admin_user_goods
     ''' condition. Every clause starts with "and" so it can follow the owner condition.
     ''' </summary>
     Protected Sub select_button_ok_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles select_button_ok.Click
-        Dim a As String = ""
-        If select_g_site.Text <> "使用方式" Then a += "and g_site='" & sql_str(select_g_site.Text) & "' "
-        If select_g_manner.Text <> "运算对象" Then a += "and g_manner='" & sql_str(select_g_manner.Text) & "' "
-        If select_g_equation.Text <> "运算方式" Then a += "and g_equation='" & sql_str(select_g_equation.Text) & "' "
-        If select_g_effective_time.Text <> "有效时间" Then a += "and g_effective_time='" & sql_str(select_g_effective_time.Text) & "' "
-        If select_g_effective.Text <> "筛选状态" Then a += "and g_effective='" & sql_str(select_g_effective.Text) & "' "
-        If select_string.Text <> "请输入筛选关键字..." Then a += "and g_name like '%" & sql_str(select_string.Text) & "%' "
-        repeater_tb("select * from wn_goods where g_user_id='" & sql_str(Request.QueryString("user_id")) & "' " & a & " order by g_id asc")
+        Dim strtj As String = ""
+        If select_g_site.Text <> "使用方式" Then strtj += "and g_site='" & sql_str(select_g_site.Text) & "' "
+        If select_g_manner.Text <> "运算对象" Then strtj += "and g_manner='" & sql_str(select_g_manner.Text) & "' "
+        If select_g_equation.Text <> "运算方式" Then strtj += "and g_equation='" & sql_str(select_g_equation.Text) & "' "
+        If select_g_effective_time.Text <> "有效时间" Then strtj += "and g_effective_time='" & sql_str(select_g_effective_time.Text) & "' "
+        If select_g_effective.Text <> "筛选状态" Then strtj += "and g_effective='" & sql_str(select_g_effective.Text) & "' "
+        If select_string.Text <> "请输入筛选关键字..." Then strtj += "and g_name like '%" & sql_str(select_string.Text) & "%' "
+        repeater_tb("select * from wn_goods where g_user_id='" & sql_str(Request.QueryString("user_id")) & "' " & strtj & " order by g_id asc")
 
     End Sub
 
@@ -121,18 +121,18 @@ Partial Class parrot_admin_user_goods
             For i As Integer = 0 To Request.Form("checkbox_id").Split(",").Length - 1
                 If ubb.scalar("select count(*) from wn_goods where g_effective='有效' and g_id=" & sql_id(Request.Form("checkbox_id").Split(",")(i))) > 0 Then
                     Dim data As DataTable = ubb.tables("select * from wn_goods where g_id=" & sql_id(Request.Form("checkbox_id").Split(",")(i)))
-                    Dim a As String
+                    Dim outuser_time As String
                     ' A copy of an issued voucher gets the current time as its issue time; a copy
                     ' of an unissued one stays marked 未发放.
                     If data.rows(0).item("g_outuser_time") <> "未发放" Then
-                        a = Now()
+                        outuser_time = Now()
                     Else
-                        a = "未发放"
+                        outuser_time = "未发放"
                     End If
                     cmd.commandtext = "insert into wn_goods(g_name,g_img_url,g_site,g_manner,g_equation,g_quantity,g_effective_time,g_user_id,g_outuser_time)" & _
                     "values('" & sql_str(data.rows(0).item("g_name")) & "','" & sql_str(data.rows(0).item("g_img_url")) & "','" & sql_str(data.rows(0).item("g_site")) & "','" & sql_str(data.rows(0).item("g_manner")) _
                     & "','" & sql_str(data.rows(0).item("g_equation")) & "','" & sql_str(data.rows(0).item("g_quantity")) & "','" & sql_str(data.rows(0).item("g_effective_time")) _
-                    & "','" & sql_str(data.rows(0).item("g_user_id")) & "','" & a & "')"
+                    & "','" & sql_str(data.rows(0).item("g_user_id")) & "','" & outuser_time & "')"
                     cmd.executenonquery()
                 End If
             Next
