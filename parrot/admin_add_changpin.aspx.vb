@@ -43,8 +43,7 @@ Partial Class qiye_admin_admin_add_changpin
         Else
             Dim file_ext As String
             Dim filesize As Integer
-            file_ext = add_cp_image.FileName
-            file_ext = Path.GetExtension(file_ext)
+            file_ext = Path.GetExtension(add_cp_image.FileName)
             filesize = add_cp_image.PostedFile.ContentLength
             ' pz_kb is in kilobytes, counted as 1000 bytes each, so a value of 200 allows uploads
             ' up to 200,000 bytes.
